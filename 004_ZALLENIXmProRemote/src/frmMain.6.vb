@@ -24,23 +24,6 @@ Partial Public Class frmMain
     Private WithEvents UltraLabel3 As Infragistics.Win.Misc.UltraLabel
     Friend WithEvents Panel1 As Panel
 
-#Region "Delegate"
-
-    ''' <summary>
-    ''' The parameter list fixes the order and types a caller must pass when this delegate is
-    ''' invoked; changing it breaks every place that builds one.
-    ''' </summary>
-    Private Delegate Sub dlgSwUpdate_StatusUpdate(ByVal SwUpdateClass As SwUpdateClass,
-                                                  ByVal value As Integer,
-                                                  ByVal UpdateState As ZALLENIX.ZallenixRemoteInstallLib.EnumRemoteUpdateState,
-                                                  ByVal CanBeAborted As Boolean)
-
-    Private Delegate Sub dlgSwUpdate_Error(ByVal SwUpdateClass As SwUpdateClass, ByVal message As String)
-
-    Private Delegate Sub dlgUpdateTreeUpdateInfo(ByVal LastEndDate As DateTime, ByVal sInfo As String, ByVal tsTimeSpan As TimeSpan, ByVal NextRunProgressBarValue As Integer, ByVal NextRunProgressBarMaxValue As Integer)
-
-#End Region
-
 #Region "Structure"
 
     Public Structure stConntrollerInfo

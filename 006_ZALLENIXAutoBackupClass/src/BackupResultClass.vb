@@ -1,4 +1,4 @@
-Imports ZALLENIX.Atglib
+Imports ZALLENIX.ZallenixLib
 Imports System.Data
 Imports Strukturen
 
@@ -232,7 +232,7 @@ Public Class BackupResultClass
     ''' <returns>enParameterBackupState : last state of parameter backup for this controller or nothing</returns>
     ''' <remarks></remarks>
     Public Function GetLastControllerBackupState(ByVal ip As String, ByVal name As String) As enParameterBackupState
-        Dim lastState As enParameterBackupState = enParameterBackupState.enParameterBackupUnknown
+        Dim lastState As enParameterBackupState = enParameterBackupState.Unbekannt
         Dim BackupTime As DateTime = Nothing
         Dim Criteria As String
         Dim rows() As DataRow
@@ -240,7 +240,7 @@ Public Class BackupResultClass
         ' caller even when a LogBuch is set.
         Dim ControllerIdx As Integer = GetExistingControllerId(ip, name)
         Try
-            ' enParameterBackupUnknown is returned when there are no results or the controller is
+            ' Unbekannt is returned when there are no results or the controller is
             ' unknown. It is also returned after an error that was logged.
             If Not m_ResultData.BackupResults.Rows.Count = 0 Then
 

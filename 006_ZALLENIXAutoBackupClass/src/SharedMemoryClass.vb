@@ -18,9 +18,9 @@ Public Class SharedMemoryClass
     Private m_SharedMemory As stSharedMemory
     Public Enum BackupStatusEnum
         Started = 0
-        Finished_OK
-        Finished_Few_NOK
-        Finished_All_NOK
+        Succeeded
+        PartiallySucceeded
+        NotSucceeded
     End Enum
 
     Public Event OnSharedMemoryChanged(ByRef SharedMemory As SharedMemoryClass)
@@ -34,6 +34,10 @@ Public Class SharedMemoryClass
     Private m_ProcessType As enProcessTyp = enProcessTyp.enProcessNotSet
     Private Const m_MappedFileName As String = "Global\ATGmProRemoteBackupData"
     Private Const m_LockedName As String = "Global\ATGmProRemoteBackupParaLocked"
+    ' Mono keeps named maps inside one process, so there the map is backed by a file in the
+    ' temp folder that every process on the machine shares.
+    Private Shared ReadOnly m_IsMono As Boolean = Type.GetType("Mono.Runtime") IsNot Nothing
+    Private Shared ReadOnly m_MonoMappedFile As String = Path.Combine(Path.GetTempPath(), m_MappedFileName.Replace("\", "_"))
 
     Public Sub New(ByVal ProcessTyp As enProcessTyp)
         If IsNothing(ProcessTyp) Or enProcessTyp.enProcessNotSet Then Throw New ArgumentException
@@ -112,10 +116,18 @@ Public Class SharedMemoryClass
         mfSecurity.AddAccessRule(New AccessRule(Of MemoryMappedFileRights)(sid, MemoryMappedFileRights.FullControl, AccessControlType.Allow))
         Try
             If m_ProcessType = enProcessTyp.enProcessMaster Then
-                m_MappedFile = MemoryMappedFile.CreateOrOpen(m_MappedFileName, Marshal.SizeOf(m_SharedMemory), MemoryMappedFileAccess.ReadWrite, MemoryMappedFileOptions.DelayAllocatePages, mfSecurity, HandleInheritability.Inheritable)
+                If m_IsMono Then
+                    m_MappedFile = MemoryMappedFile.CreateFromFile(m_MonoMappedFile, FileMode.OpenOrCreate, Nothing, Marshal.SizeOf(m_SharedMemory))
+                Else
+                    m_MappedFile = MemoryMappedFile.CreateOrOpen(m_MappedFileName, Marshal.SizeOf(m_SharedMemory), MemoryMappedFileAccess.ReadWrite, MemoryMappedFileOptions.DelayAllocatePages, mfSecurity, HandleInheritability.Inheritable)
+                End If
             ElseIf m_ProcessType = enProcessTyp.enProcessSlave Then
                 ' Open existing MemoryMapped File
-                m_MappedFile = MemoryMappedFile.OpenExisting(m_MappedFileName)
+                If m_IsMono Then
+                    m_MappedFile = MemoryMappedFile.CreateFromFile(m_MonoMappedFile, FileMode.Open, Nothing, Marshal.SizeOf(m_SharedMemory))
+                Else
+                    m_MappedFile = MemoryMappedFile.OpenExisting(m_MappedFileName)
+                End If
             End If
         Catch ex As FileNotFoundException
             Throw

@@ -1,19 +1,21 @@
 Public Enum enParameterBackupState
-    enParameterBackupNotRunning = -1
-    enParameterBackupUnknown = 0
-    enParameterBackupOK = 1
-    enParameterBackupNok = 2
-    enParamaterBackupNokFolderFormatError = 3
-    enParameterBackupNokNoConnection = 4
-    enParamaterBackupNokHdError = 5
-    enParameterBackupNokAbort = 6
-    enParameterBackupNokException = 7
+    Deaktiviert = -1
+    Unbekannt = 0
+    Ok = 1
+    NoError = Ok
+    Nok = 2
+    NokFolderFormatError = 3
+    NokTcpError = 4
+    NokHdError = 5
+    NokUserAbort = 6
+    NokException = 7
 End Enum
 
 Public Enum enProcessTyp
     enProcessNotSet = 0
     enProcessMaster
     enProcessSlave
+    ProRemoteClient = enProcessSlave
 End Enum
 
 Public Module enums

@@ -1,0 +1,65 @@
+// Stand-in for the telnet service of an mPro controller: user and password prompts on port 23, then the
+// controller shell (Shell) with its prompt; the server echoes each command line as a telnet server does.
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Net;
+using System.Net.Sockets;
+using System.Text;
+using System.Threading;
+
+namespace Controller
+{
+    public class TelnetServer
+    {
+        readonly IPAddress address;
+        readonly string diskFolder;
+        readonly List<string> modules = Shell.BaseModules();
+        TcpListener listener;
+
+        public TelnetServer(IPAddress address, string diskFolder)
+        {
+            this.address = address;
+            this.diskFolder = diskFolder;
+        }
+
+        public void Start()
+        {
+            listener = new TcpListener(address, 23);
+            listener.Start();
+            new Thread(() => { try { while (true) { var c = listener.AcceptTcpClient(); new Thread(() => Session(c)) { IsBackground = true }.Start(); } } catch (SocketException) { } catch (ObjectDisposedException) { } }) { IsBackground = true }.Start();
+        }
+
+        public void Stop()
+        {
+            listener.Stop();
+        }
+
+        void Session(TcpClient client)
+        {
+            using (client)
+            {
+                var stream = client.GetStream();
+                var reader = new StreamReader(stream, Encoding.ASCII);
+                Action<string> send = s => { var b = Encoding.ASCII.GetBytes(s); stream.Write(b, 0, b.Length); };
+                try
+                {
+                    send(Shell.Banner + "\r\nUser name?");
+                    string line = reader.ReadLine();
+                    if (line == null) return;
+                    send(line.TrimEnd('\r') + "\r\nPassword: ");
+                    if (reader.ReadLine() == null) return;
+                    send("\r\n" + Shell.Prompt);
+                    var shell = new Shell(diskFolder, modules);
+                    while ((line = reader.ReadLine()) != null && line.Trim() != "logout")
+                    {
+                        line = line.TrimEnd('\r');
+                        var text = shell.Execute(line.Trim());
+                        send(line + "\r\n" + (text.Length > 0 ? text.Replace("\n", "\r\n") + "\r\n" : "") + Shell.Prompt);
+                    }
+                }
+                catch (IOException) { }
+            }
+        }
+    }
+}
