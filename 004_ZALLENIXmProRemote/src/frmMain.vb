@@ -623,5 +623,285 @@ Partial Public Class frmMain
 
 #End Region
 
+#Region "Start"
+
+    Public Sub New()
+        m_Log = New LogBuch
+        m_ZallenixTranslate = New ZallenixTranslate(m_Log, "ZALLENIX.mProRemote.Strings", My.Settings.CultureInfo, My.Application.Info.Version.ToString)
+        ' The start-up language, compared on closing with the one then in force.
+        m_ciSave = m_ZallenixTranslate.GetCultureInfo
+        Threading.Thread.CurrentThread.CurrentUICulture = m_ciSave
+        Threading.Thread.CurrentThread.CurrentCulture = m_ciSave
+        m_mProController = New List(Of mPro)
+        m_mProOnlineList = New List(Of ucStation)
+        m_mProUpdateList = New List(Of ucSwUpdate)
+        m_ActiveUpdatedStationsNodes = New UltraTreeNode() {}
+        m_OpcInfo = New ucOpcInfo() {}
+        m_SyncLockLastRunEndTime = New Object
+        m_SyncLockSwUpdate = New Object
+        m_SyncLockboUpdatesFinished = New Object
+        m_boUpdatesFinished = True
+        m_LicenseManager = New CssLicensing.MimevexLicenseManager
+
+        InitializeComponent()
+
+        m_gbColor = gbStationsÜbersicht.Appearance.BackColor
+        m_NotifyIcon = New NotifyIcon(components)
+        m_NotifyIcon.Icon = Icon
+        m_NotifyIcon.Text = Text
+        m_NotifyIcon.ContextMenuStrip = New ContextMenuStrip(components)
+        m_NotifyIcon.ContextMenuStrip.Items.Add(m_ZallenixTranslate.TranslateText("Öffnen"), Nothing, AddressOf menuItemOpenOnClick)
+        m_NotifyIcon.ContextMenuStrip.Items.Add(m_ZallenixTranslate.TranslateText("Beenden"), Nothing, AddressOf menuItemExitOnClick)
+        m_NotifyIcon.Visible = True
+    End Sub
+
+    Private Sub frmMain_Load(sender As Object, e As EventArgs) Handles Me.Load
+        SetDefaultFolders()
+        CopyFromRemoteNetOrCreateAppDataPathForCurrentUser()
+        SetEnvironmentVariables()
+        CopyTreeAndUserSettingsFromNetwork()
+        m_ZallenixTranslate.TranslateForm(Me)
+        m_ZallenixTranslate.TranslateUltraWinToolbarManager(ToolbarsManager)
+        ReadTreeAndUserSettings()
+        LoadFormStatus()
+        ActivatemProParaBackupFunction()
+        tmrStOnline.Start()
+        ' A connection file (*.atgr) given on the command line of the first start connects at once.
+        LoadConnectionValues(String.Empty)
+    End Sub
+
+    Private Sub TreeAuswahl_AfterSelect(sender As Object, e As SelectEventArgs) Handles TreeAuswahl.AfterSelect
+        UpdateStationInfo()
+        UpdateStationContextMenueEnabled()
+    End Sub
+
+    Private Sub btnPing_Click(sender As Object, e As EventArgs) Handles btnPing.Click
+        ToolbarsManager_ToolClick(ToolbarsManager, New ToolClickEventArgs(ToolbarsManager.Tools("PingTree")))
+    End Sub
+
+    Private Sub btnRemote_Click(sender As Object, e As EventArgs) Handles btnRemote.Click
+        ToolbarsManager_ToolClick(ToolbarsManager, New ToolClickEventArgs(ToolbarsManager.Tools("RemoteTree")))
+    End Sub
+
+#End Region
+
+#Region "Tree commands, connection files and configuration files"
+
+    Private Const ControllerExceptionLog As String = "/h0/LOG/exception.log"
+
+    Private Delegate Sub AktualisiereDelegate()
+
+    ''' <summary>
+    ''' Values SetTreeStatus maps to the station images 8, 9, 10 and 4.
+    ''' </summary>
+    Enum TreeStatus
+        Offline = 0
+        Online = 1
+        UpdateRunning = 2
+        UpdateAvailable = 3
+    End Enum
+
+    ''' <summary>
+    ''' Redraws the station tree after nodes were added from another thread.
+    ''' </summary>
+    Private Sub ShowData()
+        TreeAuswahl.Refresh()
+    End Sub
+
+    Private Function AppName() As String
+        Return My.Application.Info.ProductName
+    End Function
+
+    ''' <summary>
+    ''' Runs a TreeCommands job on every station at or below a node. Params: top node, node,
+    ''' TreeCommands, software package file, show in event log. Also runs as a thread start.
+    ''' </summary>
+    Private Sub EditTree(ByVal Params As Object)
+        Dim Args() As Object = CType(Params, Object())
+        Dim Stations As New List(Of UltraTreeNode)
+        Try
+            CollectStations(CType(Args(1), UltraTreeNode), Stations)
+            Select Case CType(Args(2), TreeCommands)
+                Case TreeCommands.Ping
+                    For Each Station As UltraTreeNode In Stations
+                        Dim Result As Boolean = Ping(GetHost(Station), CBool(Args(4)))
+                        RunOnUiThread(Sub()
+                                          ChangeTreeNodeImage(Station, ImageList.Images(If(Result, 9, 10)))
+                                          Station.CheckedState = If(Result, CheckState.Checked, CheckState.Unchecked)
+                                      End Sub)
+                    Next
+                Case TreeCommands.ReadSwVersion
+                    For Each Station As UltraTreeNode In Stations
+                        RefreshNodeInfo(New Object() {GetHost(Station), Station})
+                    Next
+                Case TreeCommands.SwUpdate
+                    Stations.RemoveAll(Function(Station) Station.CheckedState <> CheckState.Checked)
+                    If Stations.Count = 0 Then
+                        MsgBox(m_ZallenixTranslate.TranslateText("SelectStation", ""), MsgBoxStyle.Information)
+                        Exit Select
+                    End If
+                    SetSemaphore(Stations.Count)
+                    For Each Station As UltraTreeNode In Stations
+                        Dim Update As New SwUpdateClass(m_semaphore, mPro400User, mPro400Password, Station.Text, GetHost(Station), CStr(Args(3)),
+                                                        CellText(Station, "sControllerSoftwareInfo"), CellText(Station, "sControllerMppccVersion"), m_ZallenixTranslate, m_Log)
+                        AddHandler Update.OnNewUpdateState, AddressOf SwUpdate_StatusUpdate
+                        AddHandler Update.OnError, AddressOf SwUpdate_Error
+                        ' A declined or unsupported update starts no thread and gets no tile.
+                        If Update.DoSWUpdate() Then
+                            Dim Tile As New ucSwUpdate(Station.Text, GetHost(Station))
+                            AddHandler Tile.StopUpdate, AddressOf StopUpdate
+                            SyncLock m_SyncLockSwUpdate
+                                If IsNothing(m_SwUpdate) Then ReDim m_SwUpdate(-1)
+                                ReDim Preserve m_SwUpdate(m_SwUpdate.Length)
+                                m_SwUpdate(m_SwUpdate.Length - 1) = Update
+                                ReDim Preserve m_ActiveUpdatedStationsNodes(m_ActiveUpdatedStationsNodes.Length)
+                                m_ActiveUpdatedStationsNodes(m_ActiveUpdatedStationsNodes.Length - 1) = Station
+                                m_mProUpdateList.Add(Tile)
+                            End SyncLock
+                            SyncLock m_SyncLockboUpdatesFinished
+                                m_boUpdatesFinished = False
+                            End SyncLock
+                        End If
+                    Next
+                    RefreshSwUpdateStatus()
+                    If Not m_boUpdatesFinished Then tmrYellowBlink.Start()
+            End Select
+        Catch ex As Exception
+            Log(ex.ToString, LogLevelEnum.Error)
+        End Try
+    End Sub
+
+    Private Sub CollectStations(ByVal Node As UltraTreeNode, ByVal Stations As List(Of UltraTreeNode))
+        If Node.Key.StartsWith("STATION;") Then Stations.Add(Node)
+        For Each Child As UltraTreeNode In Node.Nodes
+            CollectStations(Child, Stations)
+        Next
+    End Sub
+
+    ''' <summary>
+    ''' Host of a station node, from the "Host:" part of its key "STATION;Host:...[;...]".
+    ''' </summary>
+    Private Function GetHost(ByVal Station As UltraTreeNode) As String
+        For Each KeyPart As String In Station.Key.Split(";"c)
+            If KeyPart.StartsWith("Host:") Then Return KeyPart.Substring(5)
+        Next
+        Return String.Empty
+    End Function
+
+    Private Function CellText(ByVal Station As UltraTreeNode, ByVal Column As String) As String
+        If Station.Cells.Count = 0 Then Return String.Empty
+        Return CStr(Station.Cells(Column).Value)
+    End Function
+
+    Private Sub RunOnUiThread(ByVal Work As MethodInvoker)
+        If InvokeRequired Then
+            Invoke(Work)
+        Else
+            Work()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Writes a connection file (*.atgr, read by LoadConnectionValues) for the typed IP address,
+    ''' the chosen COM port or the selected station, on the desktop or where the user chooses.
+    ''' </summary>
+    Private Sub CreateShortcut(ByVal OnDesktop As Boolean, ByVal Serial As Boolean, ByVal FromTree As Boolean)
+        Dim StationName As String
+        Dim Address As String
+        If FromTree Then
+            StationName = lblName.Text
+            Address = lblHostname.Text.Trim
+        ElseIf Serial Then
+            Address = CType(ToolbarsManager.Tools(20), ComboBoxTool).Text.Trim
+            StationName = "COM" & Address
+            If Not IsNumeric(Address) Then
+                Log(String.Format(m_ZallenixTranslate.TranslateText("PortNio", ""), Address), LogLevelEnum.Warning)
+                Return
+            End If
+        Else
+            Address = CType(ToolbarsManager.Tools(3), TextBoxTool).Text.Trim
+            StationName = Address
+            If Not IpAddressValid(Address) Then
+                Log(String.Format(m_ZallenixTranslate.TranslateText("IpNio", ""), Address), LogLevelEnum.Warning)
+                Return
+            End If
+        End If
+
+        Dim FileName As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory), StationName & ".atgr")
+        If Not OnDesktop Then
+            Dim Dialog As New SaveFileDialog With {.Filter = "mProRemote (*.atgr)|*.atgr", .FileName = StationName & ".atgr"}
+            If Dialog.ShowDialog <> DialogResult.OK Then Return
+            FileName = Dialog.FileName
+        End If
+        Directory.CreateDirectory(Path.GetDirectoryName(FileName))
+        Dim Station As New XElement("Station", New XElement("Name", StationName), New XElement(If(Serial, "Com", "IP"), Address))
+        Call New XDocument(New XElement("Connection", Station)).Save(FileName)
+        Log(String.Format(m_ZallenixTranslate.TranslateText("ShortcutCreated", ""), FileName), LogLevelEnum.Info)
+    End Sub
+
+    ''' <summary>
+    ''' Loads a station tree file into the tree. With AskForFile the user picks the file, which then
+    ''' becomes the current tree; otherwise the current tree is loaded again.
+    ''' </summary>
+    Private Sub LoadConfig(ByVal AskForFile As Boolean)
+        Dim CurrentTree As String = Allgemein.AppDataPathCurrentUser() & "\mProTree.xml"
+        Dim FileName As String = CurrentTree
+        If AskForFile Then
+            If OpenFileDialog.ShowDialog <> DialogResult.OK Then Return
+            FileName = OpenFileDialog.FileName
+        End If
+        Dim FormatOK As Boolean
+        LoadTreeConfig(FileName, FormatOK)
+        If FormatOK AndAlso AskForFile Then
+            File.Copy(FileName, CurrentTree, True)
+            Log(String.Format(m_ZallenixTranslate.TranslateText("ConfigLoaded", ""), FileName), LogLevelEnum.allg)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Reads a user-rights file the user picks; only a file with the nine levels replaces the
+    ''' current rights (Benutzerrechte.xml), otherwise the current rights are read back.
+    ''' </summary>
+    Private Sub loadUserConfig()
+        Dim CurrentRights As String = Allgemein.AppDataPathCurrentUser() & "\Benutzerrechte.xml"
+        If OpenFileDialog.ShowDialog <> DialogResult.OK Then Return
+        DsBenutzerRecht.Clear()
+        DsBenutzerRecht.ReadXml(OpenFileDialog.FileName)
+        If DsBenutzerRecht.Benutzerecht.Count = 9 Then
+            DsBenutzerRecht.WriteXml(CurrentRights)
+            Log(String.Format(m_ZallenixTranslate.TranslateText("UserConfigLoaded", ""), OpenFileDialog.FileName), LogLevelEnum.allg)
+        Else
+            DsBenutzerRecht.Clear()
+            If File.Exists(CurrentRights) Then DsBenutzerRecht.ReadXml(CurrentRights)
+            Log(String.Format(m_ZallenixTranslate.TranslateText("UserPrivsReadError", ""), OpenFileDialog.FileName), LogLevelEnum.Error)
+            MsgBox(String.Format(m_ZallenixTranslate.TranslateText("UserPrivsReadError", ""), OpenFileDialog.FileName), MsgBoxStyle.Exclamation)
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Fetches the exception log of the selected station from the controller (SFTP or FTP) into a
+    ''' file the user chooses.
+    ''' </summary>
+    Private Sub ExportExceptionLog()
+        Dim Station As UltraTreeNode = TreeAuswahl.SelectedNodes(0)
+        Dim Dialog As New SaveFileDialog With {.Filter = "Log (*.log)|*.log|All files (*.*)|*.*", .FileName = Station.Text & "_" & Path.GetFileName(ControllerExceptionLog)}
+        If Dialog.ShowDialog <> DialogResult.OK Then Return
+
+        Dim Transfer As New ZALLENIX.DravaRo.DravaRo(GetHost(Station), mPro400User, mPro400Password)
+        Dim Message As String = Transfer.Connect()
+        If Message = String.Empty Then
+            Dim Result As Long = Transfer.ZallenixFileDownload(ControllerExceptionLog, Dialog.FileName)
+            Transfer.Disconnect()
+            If Result >= 0 Then
+                Log(String.Format(m_ZallenixTranslate.TranslateText("ExceptionLogSaved", ""), Station.Text, Dialog.FileName), LogLevelEnum.Info)
+                Return
+            End If
+            Message = ControllerExceptionLog
+        End If
+        Log(String.Format(m_ZallenixTranslate.TranslateText("ExceptionLogError", ""), Station.Text, Message), LogLevelEnum.Error)
+        MsgBox(String.Format(m_ZallenixTranslate.TranslateText("ExceptionLogError", ""), Station.Text, Message), MsgBoxStyle.Exclamation)
+    End Sub
+
+#End Region
 
 End Class

@@ -1,5 +1,4 @@
 Imports System.IO
-Imports System.Xml.Linq
 
 ''' <summary>
 ''' The backup plans and their controllers, kept in AutoBackupParameters.xml. The settings dialog

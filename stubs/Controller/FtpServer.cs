@@ -117,13 +117,13 @@ namespace Controller
             }
         }
 
-        static void Transfer(Action<string> reply, ref TcpListener pasv, IPEndPoint port, Action<Stream> work)
+        void Transfer(Action<string> reply, ref TcpListener pasv, IPEndPoint port, Action<Stream> work)
         {
             if (pasv == null && port == null) { reply("425 Use PASV or PORT first"); return; }
             reply("150 Opening data connection");
             TcpClient data;
             if (pasv != null) { data = pasv.AcceptTcpClient(); pasv.Stop(); pasv = null; }
-            else { data = new TcpClient(); data.Connect(port); }
+            else { data = new TcpClient(new IPEndPoint(address, 0)); data.Connect(port); }
             using (data)
             using (var s = data.GetStream()) work(s);
             reply("226 Transfer complete");

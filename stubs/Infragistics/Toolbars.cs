@@ -629,6 +629,7 @@ namespace Infragistics.Win.UltraWinToolbars
         {
             List<ToolStripItem> groupItems = new List<ToolStripItem>();
             ToolStripLabel label = new ToolStripLabel();
+            label.Font = new Font(strip.Font, FontStyle.Bold);
             groupItems.Add(label);
             updates.Add(() =>
             {

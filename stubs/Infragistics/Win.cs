@@ -120,11 +120,6 @@ namespace Infragistics.Win
             OnChanged();
         }
 
-        public int IndexOf(ValueListItem item)
-        {
-            return items.IndexOf(item);
-        }
-
         public IEnumerator GetEnumerator()
         {
             return items.ToArray().GetEnumerator();

@@ -3,7 +3,7 @@
 // and their values, set by a test, or at start through the environment variable
 // OPCAUTOMATION_ITEMS="ItemID=Value;ItemID=Value" (read at Connect). Reads answer with those values;
 // an item ID it does not hold is refused by AddItems with OPC_E_UNKNOWNITEMID, as a server does.
-// Collections and the AddItems arrays are 1-based, as in the automation wrapper.
+// The AddItems arrays hold entries 1..numItems; OPCItems is indexed 0..Count-1, as CPTOPC reads it.
 // Only the members CPTOPC calls.
 using System;
 using System.Collections.Concurrent;
@@ -74,15 +74,7 @@ namespace OPCAutomation
 
         public int Count => m_Items.Count;
 
-        // 1-based; another index throws, as the wrapper does.
-        public OPCItem this[int index]
-        {
-            get
-            {
-                if (index < 1 || index > m_Items.Count) throw new ArgumentException("The index is not in the collection (1.." + m_Items.Count + ").", nameof(index));
-                return m_Items[index - 1];
-            }
-        }
+        public OPCItem this[int index] => m_Items[index];
 
         // itemIDs and clientHandles hold entries 1..numItems; the results are filled the same way.
         public void AddItems(int numItems, Array itemIDs, Array clientHandles, out Array serverHandles, out Array errors)
