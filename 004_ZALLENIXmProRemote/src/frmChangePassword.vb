@@ -32,7 +32,7 @@ Public Class frmChangePassword
 
         ' Passwort entschlüsseln - - - - - - - - - - - - - - - - - - - - - - - -
         Dim CptPassword As New CptPassword
-        If Me.txtOldPw.Text = CptPassword.DecodeString(My.Settings.UserPasswort, "YOUR_PASSWORD_KEY") Then
+        If Me.txtOldPw.Text = CptPassword.DecodeString(My.Settings.UserPasswort, frmMain.PasswortCode) Then
             ' Neues Passwort prüfen - - - - - - - - - - - - - - - - - - - - - - -
             If Me.txtNewPw.Text = Me.txtNewPwRe.Text Then
                 ' Passwort bestätigen - - - - - - - - - - - - - - - - - - - - - - -

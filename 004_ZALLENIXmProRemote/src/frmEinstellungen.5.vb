@@ -115,7 +115,7 @@ Partial Public Class frmEinstellungen
             If strNewPw <> String.Empty Then
                 ' Only the encoded form is stored in user settings. An empty entry leaves the
                 ' stored password unchanged.
-                strNewPwCrypto = pass.EncodeString(strNewPw, "PASSWORD_KEY_PLACEHOLDER")
+                strNewPwCrypto = pass.EncodeString(strNewPw, frmMain.PasswortCode)
                 My.Settings.UserPasswort = strNewPwCrypto
 
             Else

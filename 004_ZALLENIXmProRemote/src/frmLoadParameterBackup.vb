@@ -109,7 +109,7 @@ Public Class frmLoadParameterBackup
                     dgParameterBackupState.Item("HostIP", i).Value = strBackupStations_m(i).HostIP
                     dgParameterBackupState.Item("DestFolder", i).Value = strBackupStations_m(i).ParameterBackup.FullDestinationFolder
                     Select Case strBackupStations_m(i).ParameterBackup.RemoteBackupState
-                        Case ZallenixRemoteBackupState.Ready
+                        Case ZallenixRemoteBackupState.None
                             dgParameterBackupState.Rows(i).DefaultCellStyle.BackColor = Color.Transparent
                             dgParameterBackupState.Item("Message", i).Value = ""
                         Case ZallenixRemoteBackupState.Running
@@ -121,14 +121,14 @@ Public Class frmLoadParameterBackup
                         Case ZallenixRemoteBackupState.Running_Copying
                             dgParameterBackupState.Rows(i).DefaultCellStyle.BackColor = Color.LightYellow
                             dgParameterBackupState.Item("Message", i).Value = ZallenixTranslate_m.TranslateText("ZallenixRemoteBackupStateRunning_Copying", "RefreshInfoTable")
-                        Case ZallenixRemoteBackupState.Success
+                        Case ZallenixRemoteBackupState.Done
                             dgParameterBackupState.Rows(i).DefaultCellStyle.BackColor = Color.LimeGreen
                             dgParameterBackupState.Item("Message", i).Value = ZallenixTranslate_m.TranslateText("ZallenixRemoteBackupStateReady", "RefreshInfoTable")
                             StationSave += 1
                             ' After success, further messages from this station no longer trigger
                             ' refreshes.
                             RemoveHandler strBackupStations_m(i).ParameterBackup.OnInfoMessage, AddressOf GetMessageFromBackupClass
-                        Case ZallenixRemoteBackupState.ErrorOccured
+                        Case ZallenixRemoteBackupState.Error
                             dgParameterBackupState.Rows(i).DefaultCellStyle.BackColor = Color.OrangeRed
                             dgParameterBackupState.Item("Message", i).Value = ZallenixTranslate_m.TranslateText("Error_DP", "RefreshInfoTable") & " " & strBackupStations_m(i).ParameterBackup.LastInfoMsg
                             StationSave += 1

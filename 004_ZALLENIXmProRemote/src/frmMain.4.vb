@@ -57,9 +57,9 @@ Partial Public Class frmMain
 				Message = RemoteShell.Connect
 				' A serial or TCP connection both count as connected. Any other state is
 				' logged with the text returned by Connect.
-				If RemoteShell.GetState = ConnectionType.Seriell Or RemoteShell.GetState = ConnectionType.Tcp Then
+				If RemoteShell.GetState = ConnectionType.CONNECTION_TYPE_SSH Or RemoteShell.GetState = ConnectionType.CONNECTION_TYPE_TELNET Then
 					'Check if SwUpdate folder is in the mdir, othewise load the folder
-					Data = RemoteShell.SendCommand("mdir |grep SwUpdate") 'get something back (err / swo / allg), if so swupdate directory already exists on the controller
+					Data = RemoteShell.SendCommand("mdir |grep SwUpdate", 0) 'get something back (err / swo / allg), if so swupdate directory already exists on the controller
 					' An empty grep result means SwUpdate is not listed in the module
 					' directory, so it is loaded from /h0/MPRO first.
 					If RemoteShell.GetLastReturnValue.Length = 0 Then
@@ -67,11 +67,11 @@ Partial Public Class frmMain
 						Data = RemoteShell.SendCommand(Command, 5)
 					End If
 					'Check if swUpdateGenerateReport is in the mdir, othewise option is not available after logon
-					Data = RemoteShell.SendCommand("mdir |grep swUpdateGenerateReport")
+					Data = RemoteShell.SendCommand("mdir |grep swUpdateGenerateReport", 0)
 					' Without swUpdateGenerateReport no report can be made. The node's cells
 					' are then refreshed from an empty report object.
 					If RemoteShell.GetLastReturnValue.Length > 0 Then
-						Data = RemoteShell.SendCommand("swUpdateGenerateReport -c")
+						Data = RemoteShell.SendCommand("swUpdateGenerateReport -c", 0)
 						' An empty result from "-c" means no report was generated. In that
 						' case an XML file already in /h0/temp is read instead.
 						If RemoteShell.GetLastReturnValue.Length > 0 Then
@@ -79,7 +79,7 @@ Partial Public Class frmMain
 						Else
 							'genreate file failed (most propably permission denied) - so we nned to check if there is an old file present...
 							'check if directory contains xml files
-							RemoteShell.SendCommand("dir /h0/temp/*.xml")
+							RemoteShell.SendCommand("dir /h0/temp/*.xml", 0)
 							Data = RemoteShell.GetLastReturnValue.Trim
 							' The file name is taken as the last space-separated token of the
 							' listing, e.g. "a.xml b.xml" gives "b.xml". If the listing has no
@@ -90,7 +90,7 @@ Partial Public Class frmMain
 							' The name is kept because Data is overwritten with the file
 							' contents before the file is deleted.
 							Dim strName = Data
-							RemoteShell.SendCommand("list /h0/temp/" & Data)
+							RemoteShell.SendCommand("list /h0/temp/" & Data, 0)
 							Data = RemoteShell.GetLastReturnValue.Trim
 							'remove file...
 							RemoteShell.SendCommand("del /h0/temp/" & strName, 4)
@@ -421,7 +421,7 @@ Partial Public Class frmMain
 						' Saving the configuration copies the current user's tree file and
 						' overwrites the target. If the file does not exist, only a message is
 						' shown.
-						Dim f As New FileInfo(AppDataPathCurrentUser() & "\mProTree.xml")
+						Dim f As New FileInfo(Allgemein.AppDataPathCurrentUser() & "\mProTree.xml")
 						If f.Exists Then
 							f.CopyTo(SaveFileDialog.FileName, True)
 							Log(String.Format(m_ZallenixTranslate.TranslateText("SaveConfig", ""), SaveFileDialog.FileName), LogLevelEnum.allg)

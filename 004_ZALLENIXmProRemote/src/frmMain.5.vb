@@ -209,11 +209,11 @@ Partial Public Class frmMain
 #End Region
 
 #Region "OPC Methoden"
-    Private Sub Controller_LogMeldung(ByVal Meldung As String, ByVal ll As LogLevelEnum)
+    Private Sub Controller_LogMeldung(ByVal Meldung As String, ByVal ll As LogLevelEnum) Handles m_Controller.LogMeldung
         Log(Meldung, ll)
     End Sub
 
-    Private Sub OpcServer_ErrorMsg(ByVal Meldung As String)
+    Private Sub OpcServer_ErrorMsg(ByVal Meldung As String) Handles m_OpcServer.ErrorMsg
         Log(Meldung, LogLevelEnum.Error)
     End Sub
 
@@ -223,7 +223,7 @@ Partial Public Class frmMain
     ''' <param name="Key"></param>
     ''' <param name="value"></param>
     ''' <remarks></remarks>
-    Private Sub OpcServer_UpdateValues(ByVal Key As String, ByVal value As String)
+    Private Sub OpcServer_UpdateValues(ByVal Key As String, ByVal value As String) Handles m_OpcServer.UpdateValues
         Try
             Dim rights As String = String.Empty
             Dim ToolTips As String = String.Empty
@@ -597,7 +597,7 @@ Partial Public Class frmMain
 
 #Region "tlbMainMenu Handling"
 
-    Private Sub frmMain_Resize(sender As Object, e As System.EventArgs)
+    Private Sub frmMain_Resize(sender As Object, e As System.EventArgs) Handles Me.Resize
         ' Both conditions are evaluated. The window leaves the taskbar only when minimized and
         ' only if SystrayLaunch is set.
         If Me.WindowState = FormWindowState.Minimized And My.Settings.SystrayLaunch Then
@@ -613,7 +613,7 @@ Partial Public Class frmMain
         Me.Show()
     End Sub
 
-    Private Sub NotifyIconOnClick()
+    Private Sub NotifyIconOnClick() Handles m_NotifyIcon.Click
         ShowInTaskbar = True
         Me.Show()
     End Sub

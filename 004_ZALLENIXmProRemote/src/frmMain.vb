@@ -40,7 +40,7 @@ Partial Public Class frmMain
 
 #Region "Private Functions"
 
-    Private Sub frmMain_FormClosing(sender As Object, e As FormClosingEventArgs)
+    Private Sub frmMain_FormClosing(sender As Object, e As FormClosingEventArgs) Handles Me.FormClosing
         ' Closing is refused while updates run, before any thread is stopped or layout saved, so a
         ' cancelled close changes nothing.
         If Not m_boUpdatesFinished Then

@@ -80,7 +80,9 @@ Public Class ZallenixRemoteInstall
             InstalledVersion = Command("swUpdateVersion " & SoftwareFolder)
             RaiseEvent OnMessage(hostAddress & ": installed software " & InstalledVersion & ", new software " & PackageVersion)
 
+            ' As on logon, the SwUpdate modules are loaded when swUpdateGenerateReport is missing.
             If Not NextState(65, EnumRemoteUpdateState.GeneratingInstallReport) Then Return False
+            If Command("mdir |grep swUpdateGenerateReport") = String.Empty Then Command("load -d " & SoftwareFolder & "/SwUpdate")
             Report = Command("swUpdateGenerateReport -c")
             If Report = String.Empty Then Throw New Exception("No install report generated on " & hostAddress)
             RaiseEvent OnMessage(Report)

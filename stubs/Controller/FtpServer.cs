@@ -20,7 +20,7 @@ namespace Controller
         public FtpServer(IPAddress address, string diskFolder)
         {
             this.address = address;
-            disk = new Shell(diskFolder, null);
+            disk = new Shell(diskFolder);
         }
 
         public void Start()

@@ -18,18 +18,12 @@ namespace Controller
 
         readonly string disk;
 
-        /// <summary>Module directory (what mdir shows); shared by the sessions of one controller.</summary>
-        public readonly List<string> Modules;
+        /// <summary>Module directory (what mdir shows) of this session.</summary>
+        public readonly List<string> Modules = new List<string> { "kernel", "init", "shell", "mdir", "load", "dir", "list", "del", "sleep" };
 
-        public Shell(string diskFolder, List<string> modules)
+        public Shell(string diskFolder)
         {
             disk = Path.GetFullPath(diskFolder);
-            Modules = modules;
-        }
-
-        public static List<string> BaseModules()
-        {
-            return new List<string> { "kernel", "init", "shell", "mdir", "load", "dir", "list", "del", "sleep" };
         }
 
         public static string Error(string name)
@@ -142,7 +136,7 @@ namespace Controller
         /// <summary>Shell on stdin/stdout (login shell under sshd; the pty echoes the input).</summary>
         public static void RunConsole(string diskFolder)
         {
-            var shell = new Shell(diskFolder, BaseModules());
+            var shell = new Shell(diskFolder);
             var input = new StreamReader(Console.OpenStandardInput(), Encoding.ASCII);
             var output = Console.OpenStandardOutput();
             Action<string> send = s => { var b = Encoding.ASCII.GetBytes(s); output.Write(b, 0, b.Length); output.Flush(); };

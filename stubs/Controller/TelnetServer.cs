@@ -1,7 +1,6 @@
 // Stand-in for the telnet service of an mPro controller: user and password prompts on port 23, then the
 // controller shell (Shell) with its prompt; the server echoes each command line as a telnet server does.
 using System;
-using System.Collections.Generic;
 using System.IO;
 using System.Net;
 using System.Net.Sockets;
@@ -14,7 +13,6 @@ namespace Controller
     {
         readonly IPAddress address;
         readonly string diskFolder;
-        readonly List<string> modules = Shell.BaseModules();
         TcpListener listener;
 
         public TelnetServer(IPAddress address, string diskFolder)
@@ -50,7 +48,7 @@ namespace Controller
                     send(line.TrimEnd('\r') + "\r\nPassword: ");
                     if (reader.ReadLine() == null) return;
                     send("\r\n" + Shell.Prompt);
-                    var shell = new Shell(diskFolder, modules);
+                    var shell = new Shell(diskFolder);
                     while ((line = reader.ReadLine()) != null && line.Trim() != "logout")
                     {
                         line = line.TrimEnd('\r');

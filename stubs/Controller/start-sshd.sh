@@ -18,6 +18,7 @@ printf 'mpro:mpro\nmprosftp:mpro\n' | chpasswd
 chown root:root "$disk"
 chmod 755 "$disk"
 find "$disk" -mindepth 1 -exec chgrp mpro {} + -exec chmod g+w {} +
+for d in /tmp/mpro-sshd.*; do [ -s "$d/sshd.pid" ] && ! kill -0 "$(cat "$d/sshd.pid")" 2>/dev/null && rm -rf "$d"; done  # ended runs
 tmp=$(mktemp -d /tmp/mpro-sshd.XXXXXX)
 ssh-keygen -q -t ed25519 -N '' -f "$tmp/host_key"
 mkdir -p /run/sshd
@@ -40,5 +41,5 @@ Match User mprosftp
 CONF
 /usr/sbin/sshd -f "$tmp/sshd_config" -E "$tmp/sshd.log"
 for _ in $(seq 50); do [ -s "$tmp/sshd.pid" ] && break; sleep 0.1; done
-[ -s "$tmp/sshd.pid" ] || { cat "$tmp/sshd.log" >&2; exit 1; }
+[ -s "$tmp/sshd.pid" ] || { cat "$tmp/sshd.log" >&2; rm -rf "$tmp"; exit 1; }
 cat "$tmp/sshd.pid"

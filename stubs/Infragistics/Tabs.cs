@@ -101,7 +101,7 @@ namespace Infragistics.Win.UltraWinTabControl
         public UltraTab ActiveTab { get { return selectedTab; } }
         public UltraTabSharedControlsPage SharedControlsPage { get; set; }
         public bool AllowTabClosing { get; set; }
-        public TabLayoutStyle TabLayoutStyle { get; set; }
+        public UltraWinTabs.TabLayoutStyle TabLayoutStyle { get; set; }
         public ViewStyle ViewStyle { get; set; }
 
         // Shows the pages of the visible tabs in tab order and keeps the selection where it can.

@@ -22,9 +22,7 @@ namespace CSharpTests
         {
             withSsh = new StandIn(Ssh, MakeDisk(Ssh));
             withoutSsh = new StandIn(NoSsh, MakeDisk(NoSsh));
-            string dir = AppDomain.CurrentDomain.BaseDirectory;
-            while (!File.Exists(Path.Combine(dir, "stubs/Controller/start-sshd.sh"))) dir = Path.GetDirectoryName(dir);
-            var start = new ProcessStartInfo("bash", "\"" + Path.Combine(dir, "stubs/Controller/start-sshd.sh") + "\" " + Ssh + " \"" + Disk(Ssh) + "\"")
+            var start = new ProcessStartInfo("bash", "\"" + RepoFile("stubs/Controller/start-sshd.sh") + "\" " + Ssh + " \"" + Disk(Ssh) + "\"")
             { UseShellExecute = false, RedirectStandardOutput = true, RedirectStandardError = true };
             using (var p = Process.Start(start))
             {
@@ -33,6 +31,13 @@ namespace CSharpTests
                 if (p.ExitCode != 0) throw new Exception("start-sshd.sh failed: " + error);
                 sshdPid = int.Parse(pid.Trim());
             }
+        }
+
+        public static string RepoFile(string relative)
+        {
+            string dir = AppDomain.CurrentDomain.BaseDirectory;
+            while (!File.Exists(Path.Combine(dir, relative))) dir = Path.GetDirectoryName(dir);
+            return Path.Combine(dir, relative);
         }
 
         public string Disk(string address)

@@ -76,4 +76,20 @@ namespace CSharpTests.DravaRoTests
             Assert.Throws<Exception>(() => c.GetFileList("/h0/mypara"));
         }
     }
+
+    public class FileListInfoTests
+    {
+        [Fact]
+        public void SetAttributes_ReadsASixteenCharacterOs9String_AndNothingFromAnotherLength()
+        {
+            var info = new FileListInfo();
+            info.SetAttributes("d----e-r--w----r");
+            Assert.Equal(new[] { true, true, false, true, false, true, false, false, false, true },
+                new[] { info.IsAttributeDirectory(), info.IsAttributeOwnerExecute(), info.IsAttributeOwnerWrite(), info.IsAttributeOwnerRead(),
+                        info.IsAttributeGroupExecute(), info.IsAttributeGroupWrite(), info.IsAttributeGroupRead(),
+                        info.IsAttributeExecute(), info.IsAttributeWrite(), info.IsAttributeRead() });
+            info.SetAttributes("d-ewrewr");
+            Assert.False(info.IsAttributeDirectory() || info.IsAttributeOwnerRead() || info.IsAttributeRead());
+        }
+    }
 }

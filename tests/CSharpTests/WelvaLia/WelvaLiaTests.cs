@@ -1,0 +1,88 @@
+using System;
+using System.IO;
+using System.Xml;
+using Xunit;
+using ZALLENIX.WelvaLia;
+using F = CSharpTests.ControllerFixture;
+
+namespace CSharpTests.WelvaLiaTests
+{
+    [Collection("Controller")]
+    public class WelvaLiaTests
+    {
+        readonly F f;
+
+        public WelvaLiaTests(F fixture)
+        {
+            f = fixture;
+        }
+
+        [Fact]
+        public void Connect_TakesSshFirst_TelnetOtherwise_FindsThePrompt_AndJoinsBothErrorsWhenNeither()
+        {
+            var ssh = new WelvaLia(F.Ssh, F.ShellUser, F.Password);
+            ssh.Connect();
+            Assert.Equal(ConnectionType.CONNECTION_TYPE_SSH, ssh.GetState());
+            Assert.Equal("mpro:", ssh.GetPrompt());
+            ssh.Disconnect();
+
+            var telnet = new WelvaLia(F.NoSsh, F.ShellUser, F.Password);
+            telnet.Connect();
+            Assert.Equal(ConnectionType.CONNECTION_TYPE_TELNET, telnet.GetState());
+            Assert.Equal("mpro:", telnet.GetPrompt());
+            telnet.Disconnect();
+
+            var none = new WelvaLia(F.Nobody, F.ShellUser, F.Password);
+            string text = none.Connect();
+            Assert.StartsWith("Telnet Error: ", text);
+            Assert.Contains(Environment.NewLine + "SSH Error: ", text);
+            Assert.Equal(ConnectionType.CONNECTION_TYPE_NOT_CONNECT, none.GetState());
+        }
+
+        /// <summary>The commands frmMain sends for the controller info; the report validates against the shipped schema.</summary>
+        [Theory]
+        [InlineData(F.Ssh)]
+        [InlineData(F.NoSsh)]
+        public void ReportCommands_GiveTheirLastReturnValues(string address)
+        {
+            var shell = new WelvaLia(address, F.ShellUser, F.Password);
+            shell.Connect();
+            shell.SendCommand("mdir |grep SwUpdate", 0);
+            Assert.Equal("", shell.GetLastReturnValue());
+            shell.SendCommand("load -d /h0/MPRO/SwUpdate", 5);
+            shell.SendCommand("mdir |grep swUpdateGenerateReport", 0);
+            Assert.Equal("swUpdateGenerateReport", shell.GetLastReturnValue());
+            shell.SendCommand("swUpdateGenerateReport -c", 0);
+            var report = new XmlDocument();
+            report.LoadXml(shell.GetLastReturnValue());
+            report.Schemas.Add(null, F.RepoFile("004_ZALLENIXmProRemote/src/ZallenixAssemblyData-1.0.xsd"));
+            report.Validate(null);
+            Assert.Equal("MB2002", report.SelectSingleNode("//Record[2]/BaseComponent/UniqueSerialNumber").InnerText);
+            shell.Disconnect();
+        }
+
+        [Theory]
+        [InlineData(F.Ssh)]
+        [InlineData(F.NoSsh)]
+        public void ErrorMarkers_RaiseExceptForDelListAndReport_AndASlowAnswerTimesOut(string address)
+        {
+            File.WriteAllText(f.Disk(address) + "/h0/temp/old.xml", "<old/>");
+            var shell = new WelvaLia(address, F.ShellUser, F.Password);
+            shell.Connect();
+            shell.SendCommand("dir /h0/temp/*.xml", 0);
+            Assert.Equal("old.xml", shell.GetLastReturnValue());
+            shell.SendCommand("list /h0/temp/old.xml", 0);
+            Assert.Equal("<old/>", shell.GetLastReturnValue());
+            shell.SendCommand("del /h0/temp/old.xml", 4);
+            Assert.False(File.Exists(f.Disk(address) + "/h0/temp/old.xml"));
+
+            foreach (var allowed in new[] { "del /h0/temp/old.xml", "list /h0/temp/old.xml", "swUpdateGenerateReport -c" })
+                Assert.Contains("(E_PNNF)", shell.SendCommand(allowed, 4));
+            var e = Assert.Throws<Exception>(() => shell.SendCommand("dir /h0/missing", 4));
+            Assert.Contains("(E_PNNF)", e.Message);
+
+            Assert.Throws<TimeoutException>(() => shell.SendCommand("sleep 3", 1));
+            shell.Disconnect();
+        }
+    }
+}
