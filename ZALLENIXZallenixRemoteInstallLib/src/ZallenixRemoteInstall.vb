@@ -42,6 +42,8 @@ Public Class ZallenixRemoteInstall
         Dim PackageVersion As String
         Dim InstalledVersion As String
         Dim Report As String
+        ' Commands are sent outside RaiseEvent: without a handler its arguments are not evaluated.
+        Dim Message As String
 
         Try
             If String.IsNullOrEmpty(tempFolder) Then tempFolder = DefaultTempFolder
@@ -68,7 +70,8 @@ Public Class ZallenixRemoteInstall
 
             If createBackup Then
                 If Not NextState(45, EnumRemoteUpdateState.CreateBackup) Then Return False
-                RaiseEvent OnMessage(Command("swUpdateBackup " & SoftwareFolder))
+                Message = Command("swUpdateBackup " & SoftwareFolder)
+                RaiseEvent OnMessage(Message)
             End If
 
             ' The controller unpacks the package and answers with the version it contains.
@@ -87,8 +90,9 @@ Public Class ZallenixRemoteInstall
             If Report = String.Empty Then Throw New Exception("No install report generated on " & hostAddress)
             RaiseEvent OnMessage(Report)
 
-            If Not NextState(70, EnumRemoteUpdateState.InstallPackage) Then Return False
-            RaiseEvent OnMessage(Command("swUpdateInstall " & If(paramUpload, "-p ", "") & RemoteFile & " " & SoftwareFolder))
+            NextState(70, EnumRemoteUpdateState.InstallPackage)
+            Message = Command("swUpdateInstall " & If(paramUpload, "-p ", "") & RemoteFile & " " & SoftwareFolder)
+            RaiseEvent OnMessage(Message)
 
             NextState(90, EnumRemoteUpdateState.VerifyingInstallationProcess)
             InstalledVersion = Command("swUpdateVersion " & SoftwareFolder)

@@ -1,5 +1,5 @@
 // Stand-in for the commercial Infragistics WinForms controls, written from the project's calls:
-// Infragistics.Win.UltraWinExplorerBar, shown as a grouped ListView.
+// Infragistics.Win.UltraWinExplorerBar, shown as a ListView.
 using System;
 using System.ComponentModel;
 using System.Drawing;
@@ -92,19 +92,18 @@ namespace Infragistics.Win.UltraWinExplorerBar
         public UltraExplorerBarStyle Style { get; set; }
         public DefaultableBoolean UseOsThemes { get; set; }
 
+        // Each group is a bold header line followed by its items.
         private void Rebuild()
         {
             BeginUpdate();
             base.Items.Clear();
-            base.Groups.Clear();
             SmallImageList.Images.Clear();
             foreach (UltraExplorerBarGroup g in groups)
             {
-                ListViewGroup lvg = new ListViewGroup(g.Key, g.Text);
-                base.Groups.Add(lvg);
+                base.Items.Add(new ListViewItem(g.Text) { Font = new Font(Font, FontStyle.Bold) });
                 foreach (UltraExplorerBarItem item in g.Items)
                 {
-                    ListViewItem lvi = new ListViewItem(item.Text ?? item.Key, lvg) { Tag = item };
+                    ListViewItem lvi = new ListViewItem(item.Text ?? item.Key) { Tag = item };
                     Image image = item.Settings.AppearancesSmall.Appearance.Image as Image;
                     if (image != null)
                     {
@@ -122,7 +121,7 @@ namespace Infragistics.Win.UltraWinExplorerBar
         {
             base.OnMouseClick(e);
             ListViewItem lvi = GetItemAt(e.X, e.Y);
-            if (lvi != null && ItemClick != null) ItemClick(this, new ItemEventArgs((UltraExplorerBarItem)lvi.Tag));
+            if (lvi != null && lvi.Tag != null && ItemClick != null) ItemClick(this, new ItemEventArgs((UltraExplorerBarItem)lvi.Tag));
         }
 
         protected override void OnResize(EventArgs e)

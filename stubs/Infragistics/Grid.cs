@@ -227,11 +227,7 @@ namespace Infragistics.Win.UltraWinGrid
             {
                 if (!string.Equals(c.DataPropertyName, column.Key, StringComparison.OrdinalIgnoreCase)) continue;
                 if (!string.IsNullOrEmpty(column.Header.Caption)) c.HeaderText = column.Header.Caption;
-                if (column.Width > 0)
-                {
-                    if (DisplayLayout.AutoFitStyle == AutoFitStyle.ResizeAllColumns) c.FillWeight = column.Width;
-                    else c.Width = column.Width;
-                }
+                if (column.Width > 0) c.Width = column.Width;
             }
         }
 
@@ -249,7 +245,6 @@ namespace Infragistics.Win.UltraWinGrid
             AllowUserToDeleteRows = o.AllowDelete != DefaultableBoolean.False;
             ReadOnly = o.AllowUpdate == DefaultableBoolean.False;
             RowHeadersVisible = o.RowSelectors != DefaultableBoolean.False;
-            if (DisplayLayout.AutoFitStyle == AutoFitStyle.ResizeAllColumns) AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.Fill;
             ColumnsCollection band = DisplayLayout.Bands[0].Columns;
             foreach (DataGridViewColumn c in Columns)
             {

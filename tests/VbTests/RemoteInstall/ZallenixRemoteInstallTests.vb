@@ -36,10 +36,6 @@ Public Class ZallenixRemoteInstallTests
         m_States.Add(state)
     End Sub
 
-    Private m_Msg As String = ""
-    Private Sub Msg(message As String) Handles m_Install.OnMessage
-        m_Msg &= message & "|"
-    End Sub
     Private Sub ErrorMessage(message As String) Handles m_Install.OnError
         m_Errors.Add(message)
     End Sub
@@ -47,7 +43,7 @@ Public Class ZallenixRemoteInstallTests
     <Fact>
     Public Sub UpdateRunsThroughTheStatesToInstallCompleted()
         Using New Controller.StandIn("127.0.0.20", m_Disk)
-            Assert.True(m_Install.Start("127.0.0.20", "user", "pw", m_Package, "", False, True), m_Install.GetLastErrorMessage & m_Msg)
+            Assert.True(m_Install.Start("127.0.0.20", "user", "pw", m_Package, "", False, True), m_Install.GetLastErrorMessage)
         End Using
 
         Assert.Equal({EnumRemoteUpdateState.WaitForStart, EnumRemoteUpdateState.ConnectToController,
