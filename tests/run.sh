@@ -4,7 +4,7 @@
 cd "$(dirname "$0")/.."
 export MONO_IOMAP=all
 runner="${NUGET_PACKAGES:-$HOME/.nuget/packages}/xunit.runner.console/2.9.3/tools/net48/xunit.console.exe"
-if ! dotnet build mProRemote.sln -p:NoMain=true -nologo -v q -clp:ErrorsOnly; then echo "0 passed, 1 failed"; exit 1; fi
+if ! dotnet build mProRemote.sln -nologo -v q -clp:ErrorsOnly; then echo "0 passed, 1 failed"; exit 1; fi
 passed=0; failed=0
 for t in tests/CSharpTests/bin/Debug/net48/CSharpTests.dll tests/VbTests/bin/Debug/net48/VbTests.dll; do
   [ -f "$t" ] || continue

@@ -235,7 +235,7 @@ Public Class CPTOPC
                 m_Log.Log(ex.ToString, LogLevelEnum.Error, "")
             End Try
         Finally
-            Success = False
+            Success = OpcConnected
         End Try
 
         Connect = Success

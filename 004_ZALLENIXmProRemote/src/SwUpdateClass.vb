@@ -261,7 +261,7 @@ Public Class SwUpdateClass
                                               "",
                                               boParamUpload_m,
                                               boCreateBackup_m)) Then
-                Dim ErrorMsg As String = ZallenixRemoteInstall_m.GetLastErrorMessage
+                ErrorMsg_m = ZallenixRemoteInstall_m.GetLastErrorMessage
             End If
 
         Catch ex As Exception
@@ -297,7 +297,7 @@ Public Class SwUpdateClass
     End Function
 
     Private Function CheckStartSoftwareUpdate(ByVal strMppccVersion As String) As Boolean
-        Dim retVal As Boolean = True
+        Dim retVal As Boolean = RequiredSwUpdateVersionAvailable(strMppccVersion)
 
 
         'Mppcc dükt Softwareupdate unterstützen

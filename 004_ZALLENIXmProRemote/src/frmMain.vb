@@ -772,7 +772,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub CollectStations(ByVal Node As UltraTreeNode, ByVal Stations As List(Of UltraTreeNode))
-        If Node.Key.StartsWith("STATION;") Then Stations.Add(Node)
+        If Node.Key?.StartsWith("STATION;") Then Stations.Add(Node)
         For Each Child As UltraTreeNode In Node.Nodes
             CollectStations(Child, Stations)
         Next

@@ -8,3 +8,4 @@ Imports System.Reflection
 <Assembly: AssemblyCopyright("Copyright © ZALLENIX")>
 <Assembly: AssemblyVersion("1.0.0.0")>
 <Assembly: AssemblyFileVersion("1.0.0.0")>
+<Assembly: Runtime.CompilerServices.InternalsVisibleTo("VbTests")>
