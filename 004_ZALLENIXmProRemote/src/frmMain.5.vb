@@ -573,6 +573,16 @@ Partial Public Class frmMain
             End Try
         End If
     End Sub
+
+    ''' <summary>
+    ''' The "start next run" panel: the last run counts as a full interval ago, so TreeUpdateThread
+    ''' starts the next run at its next check.
+    ''' </summary>
+    Private Sub TreeStatusBar_ButtonClick(sender As Object, e As Infragistics.Win.UltraWinStatusBar.PanelEventArgs) Handles TreeStatusBar.ButtonClick
+        SyncLock m_SyncLockLastRunEndTime
+            m_LastRunEndTime = Now.AddMinutes(-My.Settings.SwInfoRefreshTime)
+        End SyncLock
+    End Sub
 #End Region
 
 #Region "ComputerTree Methoden"

@@ -109,7 +109,20 @@ namespace Infragistics.Win.UltraWinStatusBar
                 }
                 base.OnPaint(e);
             }
+
+            protected override void OnClick(EventArgs e)
+            {
+                base.OnClick(e);
+                UltraStatusBar bar = Owner as UltraStatusBar;
+                if (bar != null && panel.style == PanelStyle.Button) bar.OnButtonClick(panel);
+            }
         }
+    }
+
+    public class PanelEventArgs : EventArgs
+    {
+        public PanelEventArgs(UltraStatusPanel panel) { Panel = panel; }
+        public UltraStatusPanel Panel { get; }
     }
 
     // Status bar whose Panels are found by key or index; with no panels it shows its Text.
@@ -128,6 +141,9 @@ namespace Infragistics.Win.UltraWinStatusBar
             panels.Changed += (s, e) => Rebuild();
             Rebuild();
         }
+
+        // Raised when a panel of style Button is clicked.
+        public event EventHandler<PanelEventArgs> ButtonClick;
 
         public KeyedItems<UltraStatusPanel> Panels { get { return panels; } }
         public Appearance Appearance { get { return appearance.Get(); } set { appearance.Set(value); } }
@@ -179,6 +195,11 @@ namespace Infragistics.Win.UltraWinStatusBar
         {
             if (disposing && clock != null) clock.Dispose();
             base.Dispose(disposing);
+        }
+
+        internal void OnButtonClick(UltraStatusPanel panel)
+        {
+            if (ButtonClick != null) ButtonClick(this, new PanelEventArgs(panel));
         }
 
         void ISupportInitialize.BeginInit() { }

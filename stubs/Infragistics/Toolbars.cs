@@ -664,6 +664,8 @@ namespace Infragistics.Win.UltraWinToolbars
             {
                 ToolStripLabel caption = new ToolStripLabel();
                 ToolStripTextBox box = new ToolStripTextBox();
+                // Mono sizes an empty text box to almost nothing; it gets the width of a ribbon edit tool.
+                box.TextBox.MinimumSize = new Size(120, 0);
                 box.Text = textBox.Text;
                 box.TextChanged += (s, e) => textBox.Text = box.Text;
                 textBox.TextChanged += (s, e) => Ui(() => { if (box.Text != textBox.Text) box.Text = textBox.Text; });

@@ -1,9 +1,18 @@
-Imports System.Windows.Forms
+Imports System.Drawing
+Imports System.Globalization
 Imports System.Reflection
+Imports System.Windows.Forms
+Imports Infragistics.Win.UltraWinToolbars
 Imports Infragistics.Win.UltraWinTree
-Imports Infragistics.Win.UltraWinStatusBar
+Imports ZALLENIX.AutoBackupClass
 Imports ZALLENIX.mProRemote
+Imports ZALLENIX.ZallenixLib
 
+''' <summary>
+''' The main window's controller info (software report and last backup per station), the export of
+''' a controller's exception log and the parameter backup, against controller stand-ins on
+''' 127.0.0.52-59. The tree is the user's mProTree.xml under a temporary AppData folder.
+''' </summary>
 <Collection("MainWindow")>
 Public Class ControllerInfoTests
     Implements IDisposable
@@ -11,64 +20,220 @@ Public Class ControllerInfoTests
     Private ReadOnly m_Folder As String = Path.Combine(Path.GetTempPath(), "ControllerInfoTests_" & Guid.NewGuid().ToString("N"))
     Private ReadOnly m_StandIns As New List(Of Controller.StandIn)
     Private ReadOnly m_XdgConfig As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+    ' Where the program reads the backup record (CommonDocuments is empty under Mono, MONO_IOMAP maps the rest).
+    Private ReadOnly m_BackupStatus As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonDocuments) & "\ZALLENIX\mProRemote Professional\AutoBackupStatus.xml"
+    Private ReadOnly m_BackupStatusBefore As Byte()
+    Private ReadOnly m_Xsd As String = Path.Combine(Application.StartupPath, "ZallenixAssemblyData-1.0.xsd")
+    Private ReadOnly m_XsdAdded As Boolean
+    Private m_Main As frmMain
 
     Public Sub New()
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(m_Folder, "config"))
         Dim settings As Object = Type.GetType("CssLicensing.My.MySettings, CssLicensing").GetProperty("Default").GetValue(Nothing)
         settings("LicenseStorageLocation") = Path.Combine(m_Folder, "licence")
-        Dim xsd As String = Path.Combine(Application.StartupPath, "ZallenixAssemblyData-1.0.xsd")
-        If Not File.Exists(xsd) Then File.Copy(Path.Combine(ZALLENIX.ZallenixLib.Allgemein.AppPath(), "ZallenixAssemblyData-1.0.xsd"), xsd)
+        If File.Exists(m_BackupStatus) Then m_BackupStatusBefore = File.ReadAllBytes(m_BackupStatus)
+        ' The report is checked against the schema in Application.StartupPath, here the test runner's folder.
+        m_XsdAdded = Not File.Exists(m_Xsd)
+        If m_XsdAdded Then File.Copy(Path.Combine(Allgemein.AppPath(), "ZallenixAssemblyData-1.0.xsd"), m_Xsd)
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
+        If m_Main IsNot Nothing Then
+            m_Main.Close()
+            m_Main.Dispose()
+        End If
         For Each standIn As Controller.StandIn In m_StandIns
             standIn.Dispose()
         Next
+        If m_BackupStatusBefore IsNot Nothing Then File.WriteAllBytes(m_BackupStatus, m_BackupStatusBefore) Else File.Delete(m_BackupStatus)
+        If m_XsdAdded Then File.Delete(m_Xsd)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", m_XdgConfig)
         If Directory.Exists(m_Folder) Then Directory.Delete(m_Folder, True)
     End Sub
 
     <Fact>
-    Public Sub Explore()
-        Dim tree As New UltraTree
-        Dim hall As UltraTreeNode = tree.Nodes.Add("mn_Werk", "Werk").Nodes.Add("mn_Werk_n_Halle", "Halle")
-        hall.Nodes.Add("STATION;Host:127.0.0.52", "Station 52")
-        tree.SaveAsXml(Path.Combine(ZALLENIX.ZallenixLib.Allgemein.AppDataPathCurrentUser(), "mProTree.xml"))
-        m_StandIns.Add(New Controller.StandIn("127.0.0.52", Disk("127.0.0.52")))
-        Console.WriteLine("StartupPath=" & Application.StartupPath & " appdata=" & ZALLENIX.ZallenixLib.Allgemein.AppDataPathCurrentUser())
-        Dim form As New frmMain
-        form.Show()
-        Dim watch = Stopwatch.StartNew()
-        While watch.ElapsedMilliseconds < 15000
-            Application.DoEvents()
-            Threading.Thread.Sleep(50)
-        End While
-        Dim t As UltraTree = Member(Of UltraTree)(form, "TreeAuswahl")
-        Dim st As UltraStatusBar = Member(Of UltraStatusBar)(form, "TreeStatusBar")
-        For Each p As UltraStatusPanel In st.Panels
-            Console.WriteLine("panel " & p.Key & " visible=" & p.Visible & " text=" & p.Text)
-        Next
-        Dim s As UltraTreeNode = t.GetNodeByKey("STATION;Host:127.0.0.52")
-        For Each c As UltraTreeNodeCell In s.Cells
-            Console.WriteLine("cell " & c.Column.Key & "=" & CStr(c.Value))
-        Next
-        form.Close()
-        form.Dispose()
+    Public Sub PeriodicRefreshFillsTheStationCellsAndStartNextRunRunsItAgain()
+        Dim backupTime As Date = Now.AddHours(-2)
+        Call New FileInfo(m_BackupStatus).Directory.Create()
+        File.Delete(m_BackupStatus)
+        Dim record As New BackupResultClass(m_BackupStatus)
+        record.AddBackupRunToDatabase(New stAutoBackupData With {.PlanName = "Nacht", .PlanInterval = 1}, backupTime)
+        record.AddControllerBackupInfo("127.0.0.52", "Station 52", backupTime, enParameterBackupState.NokTcpError, 1)
+        record.SaveResultXmlFile()
+
+        Dim station As UltraTreeNode = OpenMain("127.0.0.52", "127.0.0.53")(0)
+
+        Assert.Equal({"SN1001", "4500200", "2.4", "1.2", "Sysdisk 2.4"},
+                     {"sControllerSeriellNumber", "sControllerSapNumber", "sControllerSysdiskVersion", "sControllerMppccVersion", "sControllerSoftwareInfo"}.Select(Function(c) CStr(station.Cells(c).Value)))
+        Assert.Equal(backupTime.ToString(CultureInfo.GetCultureInfo("de-DE")), station.Cells("dtControllerParaBackupInfo").Value)
+        Assert.Equal(Color.OrangeRed, station.Cells("dtControllerParaBackupInfo").Appearance.BackColor)
+        Assert.Equal("---", Tree().GetNodeByKey("STATION;Host:127.0.0.53").Cells("dtControllerParaBackupInfo").Value)
+        Assert.StartsWith("Nächster Lauf in 14:", m_Main.TreeStatusBar.Panels("ProgressBarInfo").Text)
+
+        RenameSerial("127.0.0.52", "SN1002")
+        Dim panels As List(Of Object) = m_Main.TreeStatusBar.Panels.Cast(Of Object).ToList()
+        m_Main.TreeStatusBar.Items(panels.IndexOf(m_Main.TreeStatusBar.Panels("btnStartNextRun"))).PerformClick()
+        Assert.True(WaitFor(Function() CStr(station.Cells("sControllerSeriellNumber").Value) = "SN1002"))
     End Sub
 
-    Private Function Disk(address As String) As String
+    <Fact>
+    Public Sub ExpandingAFolderRefreshesItsStations()
+        Dim station As UltraTreeNode = OpenMain("127.0.0.54")(0)
+        RenameSerial("127.0.0.54", "SN1004")
+
+        station.Parent.Expanded = False
+        station.Parent.Expanded = True
+
+        Assert.True(WaitFor(Function() CStr(station.Cells("sControllerSeriellNumber").Value) = "SN1004"))
+    End Sub
+
+    <Fact>
+    Public Sub ExportExceptionLogSavesTheControllersLogWhereTheUserChooses()
+        Dim station As UltraTreeNode = OpenMain("127.0.0.55")(0)
+        Dim target As String = Path.Combine(m_Folder, "exception.log")
+        station.Selected = True
+
+        Answer(Sub() ClickTool("Export_Exception_Log_Tree"),
+               Function(dialog)
+                   Dim owner As Object = Field(dialog, "owner")
+                   If TypeOf owner IsNot SaveFileDialog Then Return False
+                   CType(Field(owner, "fileNameComboBox"), ComboBox).Text = target
+                   CType(Field(owner, "openSaveButton"), Button).PerformClick()
+                   Return True
+               End Function)
+
+        Assert.Equal("Exception at 127.0.0.55" & vbLf, File.ReadAllText(target))
+    End Sub
+
+    <Fact>
+    Public Sub ParameterBackupEndsAtTheLicenceRefusal()
+        OpenMain("127.0.0.56")(0).Parent.Selected = True
+        Dim caption As String = Nothing
+
+        Answer(Sub() ClickTool("Parameter_Backup_mn"),
+               Function(dialog)
+                   caption = dialog.Text
+                   dialog.Close()
+                   Return True
+               End Function)
+
+        Assert.Equal("No license found", caption)
+        Assert.Empty(Application.OpenForms.OfType(Of frmLoadParameterBackup))
+    End Sub
+
+    <Fact>
+    Public Sub ParameterBackupCopiesEachStationShowsItsRowAbortsARowAndCloses()
+        Dim log As New LogBuch("ControllerInfoTests", m_Folder, "", LogLevelEnum.Debug, 30, 30, False)
+        Dim translate As New ZallenixTranslate(log, "ZALLENIX.mProRemote.Strings", "de-DE", GetType(frmMain).Assembly.GetName().Version.ToString())
+        Dim hall As UltraTreeNode = New UltraTree().Nodes.Add("mn_Werk", "Werk").Nodes.Add("mn_Werk_n_Halle", "Halle")
+        StartStandIn("127.0.0.57")
+        For Each host As String In {"127.0.0.57", "127.0.0.59", "198.51.100.1"}
+            hall.Nodes.Add("STATION;Host:" & host, "Station " & host)
+        Next
+        Dim target As String = Path.Combine(m_Folder, "Parameter")
+        Directory.CreateDirectory(target)
+
+        Using form As New frmLoadParameterBackup(hall, target, frmMain.mPro400User, frmMain.mPro400Password, log, translate)
+            form.Show()
+            Dim grid As DataGridView = form.dgParameterBackupState
+            Assert.True(WaitFor(Function() grid.RowCount = 3 AndAlso CStr(grid.Item("Message", 2).Value) = translate.TranslateText("ZallenixRemoteBackupStateRunning_Connecting")))
+            Assert.False(form.btnClose.Enabled)
+            Dim abortClick As MethodInfo = GetType(frmLoadParameterBackup).GetMethod("dgParameterBackupState_Click", BindingFlags.Instance Or BindingFlags.NonPublic)
+            abortClick.Invoke(form, {grid, New DataGridViewCellEventArgs(grid.Columns("Abort").Index, 2)})
+            Assert.True(WaitFor(Function() form.btnClose.Enabled))
+
+            Assert.Equal({translate.TranslateText("ZallenixRemoteBackupStateReady"), translate.TranslateText("ZallenixRemoteBackupStateAbort")},
+                         {grid.Item("Message", 0).Value, grid.Item("Message", 2).Value})
+            Assert.StartsWith(translate.TranslateText("Error_DP"), CStr(grid.Item("Message", 1).Value))
+            Assert.Equal({Color.LimeGreen, Color.OrangeRed, Color.OrangeRed}, grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.DefaultCellStyle.BackColor))
+            Assert.Equal("charlie", File.ReadAllText(Directory.GetFiles(target, "c.cfg", SearchOption.AllDirectories).Single()))
+            form.btnClose.PerformClick()
+            Assert.False(form.Visible)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Starts the main window as the program does, on a tree Werk / Halle / one station per address
+    ''' (each with a stand-in), and waits for the first refresh run. Returns the station nodes.
+    ''' </summary>
+    Private Function OpenMain(ParamArray hosts() As String) As List(Of UltraTreeNode)
+        Dim file As New UltraTree
+        Dim hall As UltraTreeNode = file.Nodes.Add("mn_Werk", "Werk").Nodes.Add("mn_Werk_n_Halle", "Halle")
+        For Each host As String In hosts
+            hall.Nodes.Add("STATION;Host:" & host, "Station " & host.Substring(host.LastIndexOf("."c) + 1))
+            StartStandIn(host)
+        Next
+        file.SaveAsXml(Path.Combine(Allgemein.AppDataPathCurrentUser(), "mProTree.xml"))
+
+        m_Main = New frmMain
+        m_Main.Show()
+        Assert.True(WaitFor(Function() m_Main.TreeStatusBar.Panels("LastRunTime").Visible))
+        Return hosts.Select(Function(host) Tree().GetNodeByKey("STATION;Host:" & host)).ToList()
+    End Function
+
+    ''' <summary>A stand-in controller whose disk holds an assembly tree, the SwUpdate modules, parameters and an exception log.</summary>
+    Private Sub StartStandIn(address As String)
         Dim h0 As String = Path.Combine(m_Folder, address, "h0")
         Directory.CreateDirectory(Path.Combine(h0, "MPRO", "SwUpdate"))
         File.WriteAllText(Path.Combine(h0, "MPRO", "SwUpdate", "SwUpdate"), "module")
         File.WriteAllText(Path.Combine(h0, "MPRO", "SwUpdate", "swUpdateGenerateReport"), "module")
         Directory.CreateDirectory(Path.Combine(h0, "temp"))
         Directory.CreateDirectory(Path.Combine(h0, "SYS", "Assembly", "ControllerComplete,4500100,SN1001", "ControllerMainboard,4500200,MB2002", "Software,Sysdisk 2.4,", "Software,MPPCC 1.2,"))
-        Return Path.Combine(m_Folder, address)
+        Directory.CreateDirectory(Path.Combine(h0, "mypara", "sub"))
+        File.WriteAllText(Path.Combine(h0, "mypara", "sub", "c.cfg"), "charlie")
+        Directory.CreateDirectory(Path.Combine(h0, "LOG"))
+        File.WriteAllText(Path.Combine(h0, "LOG", "exception.log"), "Exception at " & address & vbLf)
+        m_StandIns.Add(New Controller.StandIn(address, Path.Combine(m_Folder, address)))
+    End Sub
+
+    Private Sub RenameSerial(address As String, serial As String)
+        Dim assembly As String = Path.Combine(m_Folder, address, "h0", "SYS", "Assembly")
+        Directory.Move(Path.Combine(assembly, "ControllerComplete,4500100,SN1001"), Path.Combine(assembly, "ControllerComplete,4500100," & serial))
+    End Sub
+
+    Private Function Tree() As UltraTree
+        Return CType(Field(m_Main, "_TreeAuswahl"), UltraTree)
     End Function
 
-    Private Shared Function Member(Of T)(target As Object, name As String) As T
-        Dim flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
-        Dim field As FieldInfo = If(target.GetType().GetField("_" & name, flags), target.GetType().GetField(name, flags))
-        Return CType(field.GetValue(target), T)
+    Private Sub ClickTool(key As String)
+        Dim toolbars As UltraToolbarsManager = CType(Field(m_Main, "_ToolbarsManager"), UltraToolbarsManager)
+        GetType(frmMain).GetMethod("ToolbarsManager_ToolClick", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(m_Main, {toolbars, New ToolClickEventArgs(toolbars.Tools(key))})
+    End Sub
+
+    ''' <summary>Runs action; the first modal window it opens is handed to answer, which closes it and returns True.</summary>
+    Private Shared Sub Answer(action As Action, answer As Func(Of Form, Boolean))
+        Using timer As New Timer With {.Interval = 200}
+            AddHandler timer.Tick, Sub()
+                                       For Each open As Form In Application.OpenForms.Cast(Of Form).ToList()
+                                           If open.Modal AndAlso answer(open) Then
+                                               timer.Stop()
+                                               Exit For
+                                           End If
+                                       Next
+                                   End Sub
+            timer.Start()
+            action()
+        End Using
+    End Sub
+
+    ''' <summary>Lets the window work (its threads report through Invoke) until condition holds, for at most 30 s.</summary>
+    Private Shared Function WaitFor(condition As Func(Of Boolean)) As Boolean
+        Dim watch As Stopwatch = Stopwatch.StartNew()
+        While Not condition()
+            If watch.ElapsedMilliseconds > 30000 Then Return False
+            Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        End While
+        Return True
+    End Function
+
+    Private Shared Function Field(target As Object, name As String) As Object
+        Dim type As Type = target.GetType()
+        While type IsNot Nothing
+            Dim info As FieldInfo = type.GetField(name, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public)
+            If info IsNot Nothing Then Return info.GetValue(target)
+            type = type.BaseType
+        End While
+        Return Nothing
     End Function
 End Class

@@ -10,6 +10,7 @@ Imports ZALLENIX.ZallenixRemoteInstallLib
 ''' 127.0.0.6x. SwUpdate_Tree ends at the licence refusal, so the update is started where the
 ''' code behind the check starts it: EditTree with TreeCommands.SwUpdate, then tmrCheckSwUpdate.
 ''' </summary>
+<Collection("MainWindow")>
 Public Class SwUpdateTests
     Implements IDisposable
 
@@ -24,6 +25,7 @@ Public Class SwUpdateTests
     ' The licence store of the licensing stand-in (Friend settings of CssLicensing).
     Private ReadOnly m_LicenceSettings As Object = Type.GetType("CssLicensing.My.MySettings, CssLicensing").GetProperty("Default").GetValue(Nothing)
     Private ReadOnly m_LicenceStore As Object = m_LicenceSettings("LicenseStorageLocation")
+    Private ReadOnly m_XdgConfig As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
 
     Public Sub New()
         ' Controller with software 1.0.0 and the SwUpdate modules; a package with software 2.0.1.
@@ -36,6 +38,8 @@ Public Class SwUpdateTests
         File.WriteAllText(Path.Combine(Content, "version"), "2.0.1")
         System.IO.Compression.ZipFile.CreateFromDirectory(Content, m_Package)
 
+        ' AppData (logs, tree layout) and the licence store in the test's folder.
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(m_Folder, "config"))
         m_LicenceSettings("LicenseStorageLocation") = Path.Combine(m_Folder, "licences")
         m_Form = New frmMain
         ' The window handle lets the update threads hand their reports to this thread.
@@ -47,12 +51,13 @@ Public Class SwUpdateTests
         m_Answer.Dispose()
         m_Form.Dispose()
         m_LicenceSettings("LicenseStorageLocation") = m_LicenceStore
+        Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", m_XdgConfig)
         If Directory.Exists(m_Folder) Then Directory.Delete(m_Folder, True)
     End Sub
 
     Private Sub m_Answer_Tick(sender As Object, e As EventArgs) Handles m_Answer.Tick
         For Each Shown As Form In Application.OpenForms.Cast(Of Form).ToArray()
-            If Shown.Modal AndAlso Shown.DialogResult = DialogResult.None Then
+            If Shown.Modal AndAlso Not Shown.InvokeRequired AndAlso Shown.DialogResult = DialogResult.None Then
                 m_Shown.Add(Shown.GetType().Name & ":" & Shown.Text)
                 Shown.DialogResult = DialogResult.Yes
             End If
@@ -156,12 +161,12 @@ Public Class SwUpdateTests
             Update = CType(Member(m_Form, "m_SwUpdate"), SwUpdateClass()).Single()
             Dim Tile As ucSwUpdate = Tiles().Single()
             Bar = Tile.Controls.Find("progBarUpdate", True).Single()
+            ' The click on Stop (the hidden window's button takes no PerformClick).
+            GetType(ucSwUpdate).GetMethod("btnStop_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Tile, {Tile.Controls.Find("btnStop", True).Single(), EventArgs.Empty})
             ' Closing the window is refused while the update runs.
             m_Form.Close()
             Assert.False(m_Form.IsDisposed)
             Assert.Equal(2, m_Shown.Count)
-            ' The click on Stop (the hidden window's button takes no PerformClick).
-            GetType(ucSwUpdate).GetMethod("btnStop_Click", BindingFlags.Instance Or BindingFlags.NonPublic).Invoke(Tile, {Tile.Controls.Find("btnStop", True).Single(), EventArgs.Empty})
             WaitForUpdatesFinished()
         End Using
 
