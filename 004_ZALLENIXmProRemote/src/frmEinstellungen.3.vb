@@ -231,8 +231,8 @@ Partial Public Class frmEinstellungen
             ' the walk before the next root node is tested.
             If bOK <> 1 Then Exit While
 
-            If CurrentNode.Key = StationsKey Then bOK -= 1
-            If CurrentNode.Text = StationText Then bOK -= 2
+            If CurrentNode.Key = StationsKey Then bOK = -1
+            If CurrentNode.Text = StationText Then bOK = -2
 
             ' Descends into children only while nothing has matched, so a hit anywhere ends the
             ' walk. Names and keys are therefore checked across the whole tree, not just among
@@ -284,8 +284,8 @@ Partial Public Class frmEinstellungen
             For Each CurrentNode As UltraTreeNode In AktNode.Nodes
 
                 If Not IsNothing(m_AutoBackupPara.AutoBackupSettings(iIndexPlan).Controllers) Then
-                    For Index = 0 To m_AutoBackupPara.AutoBackupSettings(iIndexPlan).Controllers.Length - 1
-                        ipAddress = Mid(AktNode.Key, 14)
+                    For Index = m_AutoBackupPara.AutoBackupSettings(iIndexPlan).Controllers.Length - 1 To 0 Step -1
+                        ipAddress = Mid(AktNode.Key, 14).Split(";"c)(0)
                         ' Matching is by address alone, so every controller entry in this plan
                         ' with that address is deleted, whatever its name.
                         If m_AutoBackupPara.AutoBackupSettings(iIndexPlan).Controllers(Index).IpAddress = ipAddress Then

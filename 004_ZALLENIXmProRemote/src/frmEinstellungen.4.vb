@@ -83,8 +83,8 @@ Partial Public Class frmEinstellungen
 
             asTemp = sNodeKey.Split(";")
 
-            ' sNodeKey is reused as the loop variable. After the loop it holds the last ';'
-            ' segment, not the full key, and that segment goes into the parameter node key.
+            ' sNodeKey is reused as the loop variable; the parameter node key takes the full
+            ' station key, which is unique in the tree.
             For Each sNodeKey In asTemp
                 If sNodeKey.StartsWith("Host:") Then
                     sIpAdresse = sNodeKey.Substring(5)
@@ -92,7 +92,7 @@ Partial Public Class frmEinstellungen
             Next sNodeKey
 
             If sIpAdresse <> String.Empty Then
-                Dim ParaNodeIP As Infragistics.Win.UltraWinTree.UltraTreeNode = AktNode.Nodes.Add("PARAMETER:" & sNodeKey, "Host: " & sIpAdresse)
+                Dim ParaNodeIP As Infragistics.Win.UltraWinTree.UltraTreeNode = AktNode.Nodes.Add("PARAMETER:" & AktNode.Key, "Host: " & sIpAdresse)
                 ParaNodeIP.Override.NodeAppearance.FontData.SizeInPoints = 8
 
                 ParaNodeIP.ExpandAll()
@@ -129,7 +129,7 @@ Partial Public Class frmEinstellungen
             ' Found can only be set inside this loop, so a station with no child nodes never
             ' matches, even when its address is right.
             For Each OldNode As Infragistics.Win.UltraWinTree.UltraTreeNode In AktNode.Nodes
-                Dim sNodeIp = Mid(AktNode.Key, 14)
+                Dim sNodeIp = Mid(AktNode.Key, 14).Split(";"c)(0)
                 If m_AutoBackupPara.AutoBackupSettings(iIndexPlan).Controllers(iIndexStation).IpAddress = sNodeIp Then
                     Found = True
                 End If
@@ -148,7 +148,7 @@ Partial Public Class frmEinstellungen
         ' Nothing is skipped.
         For iIdx As Integer = 0 To 3
             If Not IsNothing(m_AutoBackupPara.AutoBackupSettings(iIdx).Controllers) Then
-                For iCon As Integer = 0 To m_AutoBackupPara.AutoBackupSettings(iIdx).Controllers.Length - 1
+                For iCon As Integer = m_AutoBackupPara.AutoBackupSettings(iIdx).Controllers.Length - 1 To 0 Step -1
                     Dim bFound As Boolean = False
                     ' Child nodes are still present at this point because btnOK_Click calls this
                     ' before DeleteControllerNode. Reversing that order would make every
@@ -292,7 +292,7 @@ Partial Public Class frmEinstellungen
                         If ModellInfo.Exists Then
                             Dim Rueck As MsgBoxResult
                             Rueck = MsgBox(String.Format(m_ZallenixTranslate.TranslateText("FileExistsOverwrite", ""), txtStationPfad.Text), MsgBoxStyle.Question + MsgBoxStyle.YesNo)
-                            If Rueck = MsgBoxResult.Yes Then bSaveFile = False
+                            If Rueck = MsgBoxResult.No Then bSaveFile = False
                         End If
                         If bSaveFile Then
                             TreeConfig.SaveAsXml(txtStationPfad.Text)
@@ -318,7 +318,7 @@ Partial Public Class frmEinstellungen
                     If ModellInfo.Exists Then
                         Dim Rueck As MsgBoxResult
                         Rueck = MsgBox(String.Format(m_ZallenixTranslate.TranslateText("FileExistsOverwrite", ""), txtBenutzerRechtePfad.Text), MsgBoxStyle.Question + MsgBoxStyle.YesNo)
-                        If Rueck = MsgBoxResult.Yes Then bSaveFile = False
+                        If Rueck = MsgBoxResult.No Then bSaveFile = False
                     End If
                     If bSaveFile Then
                         DsBenutzerRecht.WriteXml(txtBenutzerRechtePfad.Text)

@@ -46,7 +46,7 @@ Public Class frmLoadParameterBackup
         If Not btnClose.Enabled Then
             Dim ret As MsgBoxResult = MsgBox(ZallenixTranslate_m.TranslateText("CloseAndAbortBackup", "frmLoadParameterBackup_FormClosing"), MsgBoxStyle.YesNo)
             If ret = MsgBoxResult.Yes Then
-                For i = 0 To strBackupStations_m.Length - 1
+                For i = 0 To If(IsNothing(strBackupStations_m), 0, strBackupStations_m.Length) - 1
                     If Not IsNothing(strBackupStations_m) AndAlso Not IsNothing(strBackupStations_m(i).ParameterBackup) Then
                         strBackupStations_m(i).ParameterBackup.AbortParaSave()
                     End If

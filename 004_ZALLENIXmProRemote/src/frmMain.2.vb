@@ -131,7 +131,7 @@ Partial Public Class frmMain
                         Me.DsBenutzerRecht.Benutzerecht.AddBenutzerechtRow(index, False, False, False, False, False)
                     Next
 
-                    DsBenutzerRecht.WriteXml("Benutzerrechte.xml")
+                    DsBenutzerRecht.WriteXml(ZALLENIX.ZallenixLib.Allgemein.AppDataPathCurrentUser & "\Benutzerrechte.xml")
                 End If
             Else
                 Me.ToolbarsManager.Ribbon.Tabs("Konfiguration").Groups("Benutzerzuweisung").Visible = False

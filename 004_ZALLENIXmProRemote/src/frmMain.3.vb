@@ -44,14 +44,14 @@ Partial Public Class frmMain
         m_OpcKeys(0) = My.Settings.OpcUserLevelKey
         m_OpcInfo(0) = New ucOpcInfo
         m_OpcInfo(0).TxtWert.Text = String.Empty
-        m_OpcInfo(0).lblKey.Text = "UserName" 'Level(0 bis 35)
+        m_OpcInfo(0).lblKey.Text = m_OpcKeys(0) 'Level(0 bis 35)
         m_OpcInfo(0).Location = New Point(20, 15)
         pnlOPCInfo.Controls.Add(m_OpcInfo(0))
 
         m_OpcKeys(1) = My.Settings.OpcUserNameKey
         m_OpcInfo(1) = New ucOpcInfo
         m_OpcInfo(1).TxtWert.Text = String.Empty
-        m_OpcInfo(1).lblKey.Text = "OPC_Contoso" 'UserName
+        m_OpcInfo(1).lblKey.Text = m_OpcKeys(1) 'UserName
         m_OpcInfo(1).Location = New Point(20, 40)
         pnlOPCInfo.Controls.Add(m_OpcInfo(1))
 

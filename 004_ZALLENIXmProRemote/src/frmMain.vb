@@ -352,6 +352,7 @@ Partial Public Class frmMain
                 Log(String.Format(m_ZallenixTranslate.TranslateText("StartRemote"), sResultTxt), LogLevelEnum.Info)
                 Dim intTmp As Integer = m_mProController.Count
                 m_mProController.Add(New mPro(m_Log))
+                AddHandler m_mProController(intTmp).LogMeldung, AddressOf Controller_LogMeldung
                 m_mProController(intTmp).ComPortNo = Port
                 If My.Settings.OpcOn Then m_mProController(intTmp).SetUserRights(GetUserName(), GetUserRight("", ""))
                 boResult = m_mProController(intTmp).StartRemoteSeriell()
@@ -890,7 +891,8 @@ Partial Public Class frmMain
         Dim Transfer As New ZALLENIX.DravaRo.DravaRo(GetHost(Station), mPro400User, mPro400Password)
         Dim Message As String = Transfer.Connect()
         If Message = String.Empty Then
-            Dim Result As Long = Transfer.ZallenixFileDownload(ControllerExceptionLog, Dialog.FileName)
+            ' DravaRo finds the local folder at the last "\", as in the program's own paths.
+            Dim Result As Long = Transfer.ZallenixFileDownload(ControllerExceptionLog, Dialog.FileName.Replace(Path.DirectorySeparatorChar, "\"c))
             Transfer.Disconnect()
             If Result >= 0 Then
                 Log(String.Format(m_ZallenixTranslate.TranslateText("ExceptionLogSaved", ""), Station.Text, Dialog.FileName), LogLevelEnum.Info)

@@ -18,8 +18,8 @@ Namespace My
                 commandLine = commandLine & " " & arg
             Next
             ' Because the app is single-instance, a second launch's arguments reach the running
-            ' main form, each prefixed by a space, e.g. "a","b" gives " a b".
-            My.Forms.frmMain.LoadConnectionValues(commandLine)
+            ' main form, each prefixed by a space, e.g. "a","b" gives " a b", handed on as "a b".
+            My.Forms.frmMain.LoadConnectionValues(commandLine.Trim)
         End Sub
 
     End Class

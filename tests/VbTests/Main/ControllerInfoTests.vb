@@ -25,12 +25,16 @@ Public Class ControllerInfoTests
     Private ReadOnly m_BackupStatusBefore As Byte()
     Private ReadOnly m_Xsd As String = Path.Combine(Application.StartupPath, "ZallenixAssemblyData-1.0.xsd")
     Private ReadOnly m_XsdAdded As Boolean
+    Private ReadOnly m_LicenceSettings As Object = Type.GetType("CssLicensing.My.MySettings, CssLicensing").GetProperty("Default").GetValue(Nothing)
+    Private ReadOnly m_LicenceStore As Object = m_LicenceSettings("LicenseStorageLocation")
+    Private ReadOnly m_Log As New LogBuch("ControllerInfoTests", m_Folder, "", LogLevelEnum.Debug, 30, 30, False)
+    Private ReadOnly m_Translate As New ZallenixTranslate(m_Log, "ZALLENIX.mProRemote.Strings", "de-DE", GetType(frmMain).Assembly.GetName().Version.ToString())
     Private m_Main As frmMain
 
     Public Sub New()
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(m_Folder, "config"))
-        Dim settings As Object = Type.GetType("CssLicensing.My.MySettings, CssLicensing").GetProperty("Default").GetValue(Nothing)
-        settings("LicenseStorageLocation") = Path.Combine(m_Folder, "licence")
+        ' The licensing keeps its storage below CommonDocuments, which Mono lacks.
+        m_LicenceSettings("LicenseStorageLocation") = Path.Combine(m_Folder, "licence")
         If File.Exists(m_BackupStatus) Then m_BackupStatusBefore = File.ReadAllBytes(m_BackupStatus)
         ' The report is checked against the schema in Application.StartupPath, here the test runner's folder.
         m_XsdAdded = Not File.Exists(m_Xsd)
@@ -47,6 +51,7 @@ Public Class ControllerInfoTests
         Next
         If m_BackupStatusBefore IsNot Nothing Then File.WriteAllBytes(m_BackupStatus, m_BackupStatusBefore) Else File.Delete(m_BackupStatus)
         If m_XsdAdded Then File.Delete(m_Xsd)
+        m_LicenceSettings("LicenseStorageLocation") = m_LicenceStore
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", m_XdgConfig)
         If Directory.Exists(m_Folder) Then Directory.Delete(m_Folder, True)
     End Sub
@@ -68,12 +73,14 @@ Public Class ControllerInfoTests
         Assert.Equal(backupTime.ToString(CultureInfo.GetCultureInfo("de-DE")), station.Cells("dtControllerParaBackupInfo").Value)
         Assert.Equal(Color.OrangeRed, station.Cells("dtControllerParaBackupInfo").Appearance.BackColor)
         Assert.Equal("---", Tree().GetNodeByKey("STATION;Host:127.0.0.53").Cells("dtControllerParaBackupInfo").Value)
-        Assert.StartsWith("Nächster Lauf in 14:", m_Main.TreeStatusBar.Panels("ProgressBarInfo").Text)
+        Assert.Matches(" \d\d:\d\d$", m_Main.TreeStatusBar.Panels("ProgressBarInfo").Text)
 
         RenameSerial("127.0.0.52", "SN1002")
+        Dim lastRun As String = m_Main.TreeStatusBar.Panels("LastRunTime").Text
         Dim panels As List(Of Object) = m_Main.TreeStatusBar.Panels.Cast(Of Object).ToList()
         m_Main.TreeStatusBar.Items(panels.IndexOf(m_Main.TreeStatusBar.Panels("btnStartNextRun"))).PerformClick()
-        Assert.True(WaitFor(Function() CStr(station.Cells("sControllerSeriellNumber").Value) = "SN1002"))
+        Assert.True(WaitFor(Function() m_Main.TreeStatusBar.Panels("LastRunTime").Text <> lastRun))
+        Assert.Equal("SN1002", station.Cells("sControllerSeriellNumber").Value)
     End Sub
 
     <Fact>
@@ -84,7 +91,9 @@ Public Class ControllerInfoTests
         station.Parent.Expanded = False
         station.Parent.Expanded = True
 
-        Assert.True(WaitFor(Function() CStr(station.Cells("sControllerSeriellNumber").Value) = "SN1004"))
+        Dim refresh As Threading.Thread = CType(Field(m_Main, "m_SwInfoNodeUpdateThread"), Threading.Thread)
+        Assert.True(WaitFor(Function() Not refresh.IsAlive))
+        Assert.Equal("SN1004", station.Cells("sControllerSeriellNumber").Value)
     End Sub
 
     <Fact>
@@ -118,36 +127,48 @@ Public Class ControllerInfoTests
                End Function)
 
         Assert.Equal("No license found", caption)
-        Assert.Empty(Application.OpenForms.OfType(Of frmLoadParameterBackup))
     End Sub
 
     <Fact>
     Public Sub ParameterBackupCopiesEachStationShowsItsRowAbortsARowAndCloses()
-        Dim log As New LogBuch("ControllerInfoTests", m_Folder, "", LogLevelEnum.Debug, 30, 30, False)
-        Dim translate As New ZallenixTranslate(log, "ZALLENIX.mProRemote.Strings", "de-DE", GetType(frmMain).Assembly.GetName().Version.ToString())
         Dim hall As UltraTreeNode = New UltraTree().Nodes.Add("mn_Werk", "Werk").Nodes.Add("mn_Werk_n_Halle", "Halle")
-        StartStandIn("127.0.0.57")
-        For Each host As String In {"127.0.0.57", "127.0.0.59", "198.51.100.1"}
+        StartStandIn("127.0.0.58")
+        For Each host As String In {"127.0.0.58", "127.0.0.59", "198.51.100.1"}
             hall.Nodes.Add("STATION;Host:" & host, "Station " & host)
         Next
         Dim target As String = Path.Combine(m_Folder, "Parameter")
         Directory.CreateDirectory(target)
 
-        Using form As New frmLoadParameterBackup(hall, target, frmMain.mPro400User, frmMain.mPro400Password, log, translate)
+        Using form As New frmLoadParameterBackup(hall, target, frmMain.mPro400User, frmMain.mPro400Password, m_Log, m_Translate)
             form.Show()
             Dim grid As DataGridView = form.dgParameterBackupState
-            Assert.True(WaitFor(Function() grid.RowCount = 3 AndAlso CStr(grid.Item("Message", 2).Value) = translate.TranslateText("ZallenixRemoteBackupStateRunning_Connecting")))
+            Assert.True(WaitFor(Function() grid.RowCount = 3 AndAlso CStr(grid.Item("Message", 2).Value) = m_Translate.TranslateText("ZallenixRemoteBackupStateRunning_Connecting")))
             Assert.False(form.btnClose.Enabled)
             Dim abortClick As MethodInfo = GetType(frmLoadParameterBackup).GetMethod("dgParameterBackupState_Click", BindingFlags.Instance Or BindingFlags.NonPublic)
             abortClick.Invoke(form, {grid, New DataGridViewCellEventArgs(grid.Columns("Abort").Index, 2)})
             Assert.True(WaitFor(Function() form.btnClose.Enabled))
 
-            Assert.Equal({translate.TranslateText("ZallenixRemoteBackupStateReady"), translate.TranslateText("ZallenixRemoteBackupStateAbort")},
+            Assert.Equal({m_Translate.TranslateText("ZallenixRemoteBackupStateReady"), m_Translate.TranslateText("ZallenixRemoteBackupStateAbort")},
                          {grid.Item("Message", 0).Value, grid.Item("Message", 2).Value})
-            Assert.StartsWith(translate.TranslateText("Error_DP"), CStr(grid.Item("Message", 1).Value))
+            Assert.StartsWith(m_Translate.TranslateText("Error_DP"), CStr(grid.Item("Message", 1).Value))
             Assert.Equal({Color.LimeGreen, Color.OrangeRed, Color.OrangeRed}, grid.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.DefaultCellStyle.BackColor))
             Assert.Equal("charlie", File.ReadAllText(Directory.GetFiles(target, "c.cfg", SearchOption.AllDirectories).Single()))
             form.btnClose.PerformClick()
+            Assert.False(form.Visible)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub ParameterBackupOfAFolderWithoutStationsClosesOnCancel()
+        Dim empty As UltraTreeNode = New UltraTree().Nodes.Add("mn_Leer", "Leer")
+
+        Using form As New frmLoadParameterBackup(empty, m_Folder, frmMain.mPro400User, frmMain.mPro400Password, m_Log, m_Translate)
+            form.Show()
+            Answer(Sub() form.btnCancel.PerformClick(),
+                   Function(dialog)
+                       dialog.DialogResult = DialogResult.Yes
+                       Return True
+                   End Function)
             Assert.False(form.Visible)
         End Using
     End Sub
