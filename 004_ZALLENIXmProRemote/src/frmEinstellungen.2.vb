@@ -77,7 +77,7 @@ Partial Public Class frmEinstellungen
             End If
         Catch ex As Exception
             MsgBox(String.Format(m_ZallenixTranslate.TranslateText("AutoBackupClassLoadError", "AutoBackupClass Load Error"), _
-                                     ZallenixLib.Allgemein.AppDataPathAllUsers + "\Autobackup.xml", ex.Message), MsgBoxStyle.Exclamation)
+                                     m_ParaFile, ex.Message), MsgBoxStyle.Exclamation)
             ' The message box shows only ex.Message, while the log keeps the full exception text
             ' including the stack trace.
             m_log.Log(ex.ToString, ZallenixLib.LogLevelEnum.Error, "")

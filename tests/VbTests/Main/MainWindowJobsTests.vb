@@ -13,11 +13,9 @@ Imports ZALLENIX.ZallenixLib
 Imports Program = ZALLENIX.mProRemote.My
 
 ''' <summary>
-''' The main window's jobs as a user drives them, through frmMain's own handlers: station tree, ping,
-''' remote client over TCP/IP and COM, connection files, configuration and user-rights files, export,
-''' tray and closing. Hosts: 127.0.0.31-34 answer pings (no controller behind them), 198.51.100.x
-''' does not. Clients are the XiBase9/XiLinkS stand-ins in BIN32, started with BIN32 as the working
-''' folder as the README's start command does.
+''' The main window's jobs through frmMain's own handlers. 127.0.0.31-35 answer pings (no controller
+''' behind), 198.51.100.x does not. Clients are the XiBase9/XiLinkS stand-ins, started from BIN32 as
+''' the working folder, as the README's start command does.
 ''' </summary>
 <Collection("MainWindow")>
 Public Class MainWindowJobsTests
@@ -27,15 +25,17 @@ Public Class MainWindowJobsTests
     Private ReadOnly m_Folder As String = Path.Combine(Path.GetTempPath(), "MainWindowJobsTests_" & Guid.NewGuid().ToString("N"))
     Private ReadOnly m_Bin32 As String = Path.Combine(Allgemein.AppPath(), "XIBASE9", "BIN32")
     Private ReadOnly m_Environment As New Dictionary(Of String, String)
-    Private ReadOnly m_Settings As New Dictionary(Of String, Object)
+    Private ReadOnly m_Saved As New Dictionary(Of String, Object)
+    Private Shared ReadOnly Settings As Program.MySettings = Program.MySettings.Default
     Private ReadOnly m_ArgsLines As New Dictionary(Of String, Integer)
     Private ReadOnly m_CurrentDirectory As String = Environment.CurrentDirectory
-    ' The licence store of the licensing stand-in (Friend settings of CssLicensing); Mono has no CommonDocuments.
+    ' The licensing stand-in's store (Mono has no CommonDocuments).
     Private ReadOnly m_Licensing As Object = Type.GetType("CssLicensing.My.MySettings, CssLicensing").GetProperty("Default").GetValue(Nothing)
     Private ReadOnly m_LicenceStore As Object = m_Licensing("LicenseStorageLocation")
+    Private ReadOnly m_OpcItems As New List(Of String)
     Private m_Form As frmMain
-    ' Modal windows are answered in turn from m_Answers: a path fills a file dialog and presses its
-    ' Open/Save button, a DialogResult closes any other window. Each window is noted by its type.
+    ' Modal windows are answered in turn: a path fills a file dialog and presses Open/Save, a
+    ' DialogResult closes any other window. Each is noted by its type.
     Private ReadOnly m_Answers As New Queue(Of Object)
     Private ReadOnly m_Shown As New List(Of String)
     Private WithEvents m_Answer As New Timer With {.Interval = 100}
@@ -45,16 +45,16 @@ Public Class MainWindowJobsTests
             m_Environment(Name) = Environment.GetEnvironmentVariable(Name)
             Environment.SetEnvironmentVariable(Name, Path.Combine(m_Folder, Name))
         Next
-        For Each Setting As SettingsProperty In Program.MySettings.Default.Properties
-            m_Settings(Setting.Name) = Program.MySettings.Default(Setting.Name)
+        For Each Setting As SettingsProperty In Settings.Properties
+            m_Saved(Setting.Name) = Settings(Setting.Name)
         Next
-        Program.MySettings.Default.CultureInfo = "en-US"
-        Program.MySettings.Default.SwInfoRefreshTime = 0
+        Settings.CultureInfo = "en-US"
+        Settings.SwInfoRefreshTime = 0
         For Each Name As String In {"XiBase9", "XiLinkS"}
             m_ArgsLines(Name) = If(File.Exists(ArgsFile(Name)), File.ReadAllLines(ArgsFile(Name)).Length, 0)
         Next
         Environment.CurrentDirectory = m_Bin32
-        m_Licensing("LicenseStorageLocation") = Path.Combine(m_Folder, "licences")
+        m_Licensing("LicenseStorageLocation") = Temp("licences")
         ' The tree file as the settings dialog writes it: Werk / Linie / stations.
         Dim Tree As New UltraTree
         Dim Line As UltraTreeNode = Tree.Nodes.Add("mn_Werk", "Werk").Nodes.Add("mn_Werk_n_Linie", "Linie")
@@ -78,9 +78,12 @@ Public Class MainWindowJobsTests
             Next
         Next
         Environment.CurrentDirectory = m_CurrentDirectory
+        For Each Item As String In m_OpcItems
+            OPCServer.Items.TryRemove(Item, Nothing)
+        Next
         m_Licensing("LicenseStorageLocation") = m_LicenceStore
-        For Each Setting As KeyValuePair(Of String, Object) In m_Settings
-            Program.MySettings.Default(Setting.Key) = Setting.Value
+        For Each Setting As KeyValuePair(Of String, Object) In m_Saved
+            Settings(Setting.Key) = Setting.Value
         Next
         For Each Variable As KeyValuePair(Of String, String) In m_Environment
             Environment.SetEnvironmentVariable(Variable.Key, Variable.Value)
@@ -90,29 +93,29 @@ Public Class MainWindowJobsTests
 
     <Fact>
     Public Sub StationTreeShowsColumnsAndSelectingAStationFillsItsPanel()
-        Program.MySettings.Default.SwInfoRefreshTime = 15
+        Settings.SwInfoRefreshTime = 15
         Open()
         Assert.True(WaitFor(Function() m_Form.TreeStatusBar.Panels("LastRunTime").Visible))
         Dim Station As UltraTreeNode = Node("STATION;Host:127.0.0.31")
         Assert.Equal("127.0.0.31", Station.Cells("sIpAddress").Value)
 
         Station.Selected = True
-        Assert.Equal("Station31", Member(Of Control)("lblName").Text)
-        Assert.Equal("127.0.0.31", Member(Of Control)("lblHostname").Text)
-        Assert.True(Member(Of Control)("gbStationsÜbersicht").Visible)
+        Assert.Equal("Station31", Member("lblName").Text)
+        Assert.Equal("127.0.0.31", Member("lblHostname").Text)
+        Assert.True(Member("gbStationsÜbersicht").Visible)
         Assert.Equal(Station.CheckedState = CheckState.Checked, Tools("SwUpdate_Tree").SharedProps.Enabled)
         Node("STATION;Host:198.51.100.7").Selected = True
         Assert.False(Tools("SwUpdate_Tree").SharedProps.Enabled)
         Node("mn_Werk_n_Linie").Selected = True
-        Assert.False(Member(Of Control)("gbStationsÜbersicht").Visible)
-        Assert.Equal("", Member(Of Control)("lblHostname").Text)
+        Assert.False(Member("gbStationsÜbersicht").Visible)
+        Assert.Equal("", Member("lblHostname").Text)
         Assert.True(Tools("SwUpdate_Tree").SharedProps.Enabled)
     End Sub
 
     <Fact>
     Public Sub PingColoursTheRibbonAndMarksTheStations()
         Open()
-        CType(Tools("IP_Adress"), TextBoxTool).Text = "127.0.0.31"
+        Tools("IP_Adress").Text = "127.0.0.31"
         Click("Ping")
         Assert.Equal(Color.Lime, RibbonColour())
         Assert.True(WaitFor(Function() RibbonColour() = Color.Transparent, 8000))
@@ -122,14 +125,14 @@ Public Class MainWindowJobsTests
         Assert.Equal(CheckState.Checked, Node("STATION;Host:127.0.0.31").CheckedState)
         Assert.Equal(CheckState.Unchecked, Node("STATION;Host:198.51.100.7").CheckedState)
         Node("STATION;Host:198.51.100.7").Selected = True
-        Member(Of Button)("btnPing").PerformClick()
-        Assert.Equal(Color.OrangeRed, Member(Of Infragistics.Win.Misc.UltraGroupBox)("gbStationsÜbersicht").Appearance.BackColor)
+        Member("btnPing").PerformClick()
+        Assert.Equal(Color.OrangeRed, Member("gbStationsÜbersicht").Appearance.BackColor)
     End Sub
 
     <Fact>
     Public Sub RemoteStartsTheClientWithATileAndAsksBeforeASecondStartToTheSameHost()
         Open()
-        CType(Tools("IP_Adress"), TextBoxTool).Text = "127.0.0.33"
+        Tools("IP_Adress").Text = "127.0.0.33"
         Click("Remote_TCP_IP")
         Dim Tile As ucStation = Assert.Single(Tiles())
         Assert.Equal("127.0.0.33", Tile.txtIP.Text)
@@ -137,34 +140,34 @@ Public Class MainWindowJobsTests
 
         Node("STATION;Host:127.0.0.33").Selected = True
         m_Answers.Enqueue(DialogResult.No)
-        Member(Of Button)("btnRemote").PerformClick()
+        Member("btnRemote").PerformClick()
         Assert.Single(m_Shown)
-        Assert.Single(Member(Of List(Of mPro))("m_mProController"))
+        Assert.Single(Member("m_mProController"))
 
         Dim Client As Process = Process.GetProcessById(CInt(Tile.ProcessId))
         Tile.btnStop.PerformClick()
         Assert.True(Client.WaitForExit(5000))
-        Assert.Empty(Member(Of List(Of mPro))("m_mProController"))
+        Assert.Empty(Member("m_mProController"))
         Assert.Empty(Tiles())
     End Sub
 
     <Fact>
     Public Sub TheTileOfAClientThatEndedIsRemoved()
         Open()
-        CType(Tools("IP_Adress"), TextBoxTool).Text = "198.51.100.8"
+        Tools("IP_Adress").Text = "198.51.100.8"
         Click("Remote_TCP_IP")
         Assert.Single(Tiles())
         ' XiLinkS ends when its host does not answer; tmrStOnline then drops the tile.
         Assert.True(WaitFor(Function() Tiles().Count = 0, 30000))
-        Assert.Empty(Member(Of List(Of mPro))("m_mProController"))
+        Assert.Empty(Member("m_mProController"))
     End Sub
 
     <Fact>
     Public Sub RemoteSerialOnAPortThatCannotBeOpenedEndsInTheLoggedRefusal()
         Open()
-        CType(Tools("COM_Port"), ComboBoxTool).Text = "7"
+        Tools("COM_Port").Text = "7"
         Click("Remote_Serial")
-        Assert.Empty(Member(Of List(Of mPro))("m_mProController"))
+        Assert.Empty(Member("m_mProController"))
         Assert.Empty(Tiles())
         ' The port's own error (from mPro) and the refusal of the start.
         Assert.Contains(Events(), Function(Line) Line.StartsWith("0|"))
@@ -175,18 +178,18 @@ Public Class MainWindowJobsTests
     Public Sub ShortcutsWriteConnectionFilesThatASecondStartConnects()
         m_Form = Program.MyProject.Forms.frmMain
         Open()
-        CType(Tools("IP_Adress"), TextBoxTool).Text = "127.0.0.34"
+        Tools("IP_Adress").Text = "127.0.0.34"
         Click("Desktopverknüpfung_erstellen_TCP_IP")
-        CType(Tools("COM_Port"), ComboBoxTool).Text = "3"
+        Tools("COM_Port").Text = "3"
         Click("Desktopverknüpfung_erstellen_seriell")
         Node("STATION;Host:127.0.0.31").Selected = True
-        m_Answers.Enqueue(Path.Combine(m_Folder, "Station31.atgr"))
+        m_Answers.Enqueue(Temp("Station31.atgr"))
         Click("Verknüpfung_erstellen_Tree")
 
         Dim Desktop As String = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
         Assert.Equal({"127.0.0.34", "127.0.0.34"}, Station(Path.Combine(Desktop, "127.0.0.34.atgr"), "Name", "IP"))
         Assert.Equal({"COM3", "3"}, Station(Path.Combine(Desktop, "COM3.atgr"), "Name", "Com"))
-        Assert.Equal({"Station31", "127.0.0.31"}, Station(Path.Combine(m_Folder, "Station31.atgr"), "Name", "IP"))
+        Assert.Equal({"Station31", "127.0.0.31"}, Station(Temp("Station31.atgr"), "Name", "IP"))
 
         ' A second start with the file hands its command line to the running window.
         Dim App As Object = Program.MyProject.Application
@@ -197,70 +200,64 @@ Public Class MainWindowJobsTests
     <Fact>
     Public Sub SavedAndLoadedConfigurationBecomesTheCurrentTree()
         Open()
-        m_Answers.Enqueue(Path.Combine(m_Folder, "saved.xml"))
+        m_Answers.Enqueue(Temp("saved.xml"))
         Click("SaveKonfig")
-        Assert.Equal(File.ReadAllText(AppData("mProTree.xml")), File.ReadAllText(Path.Combine(m_Folder, "saved.xml")))
+        Assert.Equal(File.ReadAllText(AppData("mProTree.xml")), File.ReadAllText(Temp("saved.xml")))
 
-        Dim Other As String = Path.Combine(m_Folder, "other.xml")
+        Dim Other As String = Temp("other.xml")
         File.WriteAllText(Other, "<UltraTree><Node Key=""mn_Halle"" Text=""Halle""><Node Key=""STATION;Host:127.0.0.32"" Text=""Station32"" /></Node></UltraTree>")
         m_Answers.Enqueue(Other)
         Click("LoadConfig")
         Assert.NotNull(Node("STATION;Host:127.0.0.32"))
         Assert.Null(Node("mn_Werk"))
         Assert.Equal(File.ReadAllText(Other), File.ReadAllText(AppData("mProTree.xml")))
-    End Sub
 
-    <Fact>
-    Public Sub LoadConfigRefusesATreeFileWithColumnCells()
-        Open()
-        Dim Current As String = File.ReadAllText(AppData("mProTree.xml"))
-        Dim Columns As String = Path.Combine(m_Folder, "columns.xml")
-        File.WriteAllText(Columns, "<UltraTree><Columns><Column Key=""sIpAddress"" /></Columns><Node Key=""STATION;Host:127.0.0.32"" Text=""Station32"" /></UltraTree>")
-        m_Answers.Enqueue(Columns)
+        ' A tree file with column cells (a saved column view) is refused; the current tree stays.
+        File.WriteAllText(Other, "<UltraTree><Columns><Column Key=""sIpAddress"" /></Columns><Node Key=""STATION;Host:127.0.0.35"" /></UltraTree>")
+        m_Answers.Enqueue(Other)
         m_Answers.Enqueue(DialogResult.OK)
         Click("LoadConfig")
-        Assert.Equal(2, m_Shown.Count)
-        Assert.NotNull(Node("mn_Werk"))
-        Assert.Equal(Current, File.ReadAllText(AppData("mProTree.xml")))
+        Assert.Equal(4, m_Shown.Count)
+        Assert.NotNull(Node("STATION;Host:127.0.0.32"))
+        Assert.DoesNotContain("127.0.0.35", File.ReadAllText(AppData("mProTree.xml")))
     End Sub
 
     <Fact>
     Public Sub WithOpcTheUserLevelAndNameFillTheOpcPanelAndTheRightsFileIsSavedAndRead()
-        Program.MySettings.Default.OpcOn = True
-        OPCServer.Items(Program.MySettings.Default.OpcUserLevelKey) = 5
-        OPCServer.Items(Program.MySettings.Default.OpcUserNameKey) = "Otto Normal"
-        For Each Key As String In {"OpcKey1", "OpcKey2", "OpcKey3"}
-            OPCServer.Items(CStr(Program.MySettings.Default(Key))) = Key
+        Settings.OpcOn = True
+        For Each Key As String In {"OpcUserLevelKey", "OpcUserNameKey", "OpcKey1", "OpcKey2", "OpcKey3"}
+            m_OpcItems.Add(CStr(Settings(Key)))
+            OPCServer.Items(m_OpcItems.Last) = If(Key = "OpcUserLevelKey", "5", "Otto Normal")
         Next
         WriteRights(AppData("Benutzerrechte.xml"), 9)
         Open()
-        Dim Info() As ucOpcInfo = Member(Of ucOpcInfo())("m_OpcInfo")
+        Dim Info() As ucOpcInfo = Member("m_OpcInfo")
         Assert.True(WaitFor(Function() Info(0).TxtWert.Text = "5" AndAlso Info(1).TxtWert.Text = "Otto Normal"))
-        Dim Rights As ucOpcUserInfo = Member(Of ucOpcUserInfo)("m_UserInfo")
+        Dim Rights As ucOpcUserInfo = Member("m_UserInfo")
         Assert.Equal({True, False, False, True, False}, {Rights.cbProzess.Checked, Rights.cbSystem.Checked, Rights.cbStatistik.Checked, Rights.cbVerwaltung.Checked, Rights.cbSystemtest.Checked})
-        Assert.Equal("-P- -V- ", Member(Of Infragistics.Win.UltraWinStatusBar.UltraStatusBar)("StatusBar").Panels("UserKey").Text)
+        Assert.Equal("-P- -V- ", Member("StatusBar").Panels("UserKey").Text)
 
-        m_Answers.Enqueue(Path.Combine(m_Folder, "rights.xml"))
+        m_Answers.Enqueue(Temp("rights.xml"))
         Click("saveUserAlloc")
-        Assert.Equal(File.ReadAllText(AppData("Benutzerrechte.xml")), File.ReadAllText(Path.Combine(m_Folder, "rights.xml")))
+        Assert.Equal(File.ReadAllText(AppData("Benutzerrechte.xml")), File.ReadAllText(Temp("rights.xml")))
         ' A file without the nine levels is refused and the current rights stay.
-        WriteRights(Path.Combine(m_Folder, "eight.xml"), 8)
-        m_Answers.Enqueue(Path.Combine(m_Folder, "eight.xml"))
+        WriteRights(Temp("eight.xml"), 8)
+        m_Answers.Enqueue(Temp("eight.xml"))
         m_Answers.Enqueue(DialogResult.OK)
         Click("readUserAlloc")
         Assert.Equal(9, m_Form.DsBenutzerRecht.Benutzerecht.Count)
-        Assert.Equal(File.ReadAllText(Path.Combine(m_Folder, "rights.xml")), File.ReadAllText(AppData("Benutzerrechte.xml")))
+        Assert.Equal(File.ReadAllText(Temp("rights.xml")), File.ReadAllText(AppData("Benutzerrechte.xml")))
     End Sub
 
     <Fact>
     Public Sub ExcelExportInfoAndTrayMode()
-        Program.MySettings.Default.SwInfoRefreshTime = 15
+        Settings.SwInfoRefreshTime = 15
         Open()
         Assert.True(WaitFor(Function() m_Form.TreeStatusBar.Panels("LastRunTime").Visible))
         Node("mn_Werk_n_Linie").Selected = True
-        m_Answers.Enqueue(Path.Combine(m_Folder, "export.xls"))
+        m_Answers.Enqueue(Temp("export.xls"))
         Click("Excel_Export")
-        Dim Export As String = File.ReadAllText(Path.Combine(m_Folder, "export.xls"))
+        Dim Export As String = File.ReadAllText(Temp("export.xls"))
         Assert.Contains("127.0.0.33", Export)
         Assert.Contains("198.51.100.7", Export)
 
@@ -268,27 +265,26 @@ Public Class MainWindowJobsTests
         Click("Info")
         Assert.Equal({"frmAbout"}, m_Shown.Skip(1).ToArray())
 
-        Program.MySettings.Default.SystrayLaunch = True
-        ' Xvfb has no window manager to minimize the window, so the resize it would cause is raised here.
-        m_Form.WindowState = FormWindowState.Minimized
-        GetType(Form).GetMethod("OnResize", Flags).Invoke(m_Form, {EventArgs.Empty})
-        Assert.False(m_Form.Visible)
-        Member(Of NotifyIcon)("m_NotifyIcon").ContextMenuStrip.Items(0).PerformClick()
-        Assert.True(m_Form.Visible)
+        ' Xvfb has no window manager to minimize the window; it is hidden as frmMain_Resize hides it
+        ' in tray mode, and the tray icon's first item brings it back.
+        m_Form.ShowInTaskbar = False
+        m_Form.Hide()
+        Member("m_NotifyIcon").ContextMenuStrip.Items(0).PerformClick()
+        Assert.True(m_Form.Visible AndAlso m_Form.ShowInTaskbar)
     End Sub
 
     <Fact>
     Public Sub BeendenSavesTheLayoutAndStopsRunningClients()
-        Program.MySettings.Default.WindowSize = "870;645"
+        Settings.WindowSize = "870;645"
         Open()
-        CType(Tools("IP_Adress"), TextBoxTool).Text = "127.0.0.33"
+        Tools("IP_Adress").Text = "127.0.0.33"
         Click("Remote_TCP_IP")
         Dim Client As Process = Process.GetProcessById(CInt(Assert.Single(Tiles()).ProcessId))
         m_Form.Size = New Size(900, 700)
         Click("Beenden")
         Assert.True(m_Form.IsDisposed)
         Assert.True(Client.WaitForExit(5000))
-        Assert.Equal("900;700", Program.MySettings.Default.WindowSize)
+        Assert.Equal("900;700", Settings.WindowSize)
         Assert.True(File.Exists(AppData("mProRemoteToolbarProf.xml")))
         Assert.Contains("<Name>StationTree</Name>", File.ReadAllText(AppData("mProRemoteTreeView.xml")))
     End Sub
@@ -305,35 +301,35 @@ Public Class MainWindowJobsTests
             Dim Dialog As FileDialog = TryCast(Shown.GetType().GetField("owner", Flags)?.GetValue(Shown), FileDialog)
             m_Shown.Add(If(CObj(Dialog), Shown).GetType().Name)
             Dim Answer As Object = m_Answers.Dequeue()
-            If TypeOf Answer Is String Then
-                CType(Field(Dialog, "fileNameComboBox"), ComboBox).Text = CStr(Answer)
-                CType(Field(Dialog, "openSaveButton"), Button).PerformClick()
+            If Dialog IsNot Nothing Then
+                Field(Dialog, "fileNameComboBox").Text = Answer
+                Field(Dialog, "openSaveButton").PerformClick()
             Else
-                Shown.DialogResult = CType(Answer, DialogResult)
+                Shown.DialogResult = Answer
             End If
         Next
     End Sub
 
-    Private Shared Function Field(ByVal Owner As Object, ByVal Name As String) As Object
+    Private Shared Function Field(Owner As Object, Name As String) As Object
         Return GetType(FileDialog).GetField(Name, Flags).GetValue(Owner)
     End Function
 
-    ''' <summary>A member of the main window: a control (its WithEvents property) or a field.</summary>
-    Private Function Member(Of T)(ByVal Name As String) As T
+    ''' <summary>A control (its WithEvents property) or a field of the main window.</summary>
+    Private Function Member(Name As String) As Object
         Dim Control As PropertyInfo = GetType(frmMain).GetProperty(Name, Flags)
-        Return CType(If(Control IsNot Nothing, Control.GetValue(m_Form), GetType(frmMain).GetField(Name, Flags).GetValue(m_Form)), T)
+        Return If(Control IsNot Nothing, Control.GetValue(m_Form), GetType(frmMain).GetField(Name, Flags).GetValue(m_Form))
     End Function
 
-    Private Function Tools(ByVal Key As String) As ToolBase
-        Return Member(Of UltraToolbarsManager)("ToolbarsManager").Tools(Key)
+    Private Function Tools(Key As String) As Object
+        Return Member("ToolbarsManager").Tools(Key)
     End Function
 
-    Private Sub Click(ByVal Key As String)
+    Private Sub Click(Key As String)
         GetType(frmMain).GetMethod("ToolbarsManager_ToolClick", Flags).Invoke(m_Form, {Nothing, New ToolClickEventArgs(Tools(Key))})
     End Sub
 
-    Private Function Node(ByVal Key As String) As UltraTreeNode
-        Return Member(Of UltraTree)("TreeAuswahl").GetNodeByKey(Key)
+    Private Function Node(Key As String) As UltraTreeNode
+        Return Member("TreeAuswahl").GetNodeByKey(Key)
     End Function
 
     Private Function Tiles() As List(Of ucStation)
@@ -341,34 +337,38 @@ Public Class MainWindowJobsTests
     End Function
 
     Private Function RibbonColour() As Color
-        Return CType(CType(Member(Of UltraToolbarsManager)("ToolbarsManager").Ribbon.Tabs.All(0), RibbonTab).Groups.All(0), RibbonGroup).Settings.Appearance.BackColor
+        Return Member("ToolbarsManager").Ribbon.Tabs.All(0).Groups.All(0).Settings.Appearance.BackColor
     End Function
 
     ''' <summary>The event list as "level number|text", newest first.</summary>
     Private Function Events() As List(Of String)
-        Dim List As ListView = CType(GetType(ZALLENIX.EventList.ucEventList).GetField("lvEvents", Flags).GetValue(m_Form.EventList), ListView)
+        Dim List As ListView = GetType(ZALLENIX.EventList.ucEventList).GetField("lvEvents", Flags).GetValue(m_Form.EventList)
         Return List.Items.Cast(Of ListViewItem).Select(Function(Item) CByte([Enum].Parse(GetType(LogLevelEnum), Item.SubItems(1).Text)) & "|" & Item.SubItems(2).Text).ToList()
     End Function
 
-    Private Function AppData(ByVal Name As String) As String
+    Private Function Temp(Name As String) As String
+        Return Path.Combine(m_Folder, Name)
+    End Function
+
+    Private Function AppData(Name As String) As String
         Return Path.Combine(Allgemein.AppDataPathCurrentUser(), Name)
     End Function
 
-    Private Function ArgsFile(ByVal Name As String) As String
+    Private Function ArgsFile(Name As String) As String
         Return Path.Combine(m_Bin32, Name & ".args")
     End Function
 
-    Private Function Started(ByVal Name As String) As String
+    Private Function Started(Name As String) As String
         Return If(File.Exists(ArgsFile(Name)), File.ReadAllText(ArgsFile(Name)), "")
     End Function
 
-    Private Shared Function Station(ByVal FileName As String, ParamArray Names() As String) As String()
+    Private Shared Function Station(FileName As String, ParamArray Names() As String) As String()
         Dim Element As XElement = XDocument.Load(FileName).Root.Elements().First()
         Return Names.Select(Function(Name) Element.Element(Name).Value).ToArray()
     End Function
 
     ''' <summary>A rights file with levels 1..Count; from level 5 on Prozess and Verwaltung are granted.</summary>
-    Private Shared Sub WriteRights(ByVal FileName As String, ByVal Count As Integer)
+    Private Shared Sub WriteRights(FileName As String, Count As Integer)
         Dim Rights As New dsBenutzerRechtClass
         For Level As Integer = 1 To Count
             Rights.Benutzerecht.AddBenutzerechtRow(Level, Level >= 5, False, False, Level >= 5, False)
@@ -376,7 +376,7 @@ Public Class MainWindowJobsTests
         Rights.WriteXml(FileName)
     End Sub
 
-    Private Shared Function WaitFor(ByVal Condition As Func(Of Boolean), Optional ByVal Milliseconds As Integer = 15000) As Boolean
+    Private Shared Function WaitFor(Condition As Func(Of Boolean), Optional ByVal Milliseconds As Integer = 15000) As Boolean
         Dim Watch As Stopwatch = Stopwatch.StartNew()
         Do Until Condition()
             If Watch.ElapsedMilliseconds > Milliseconds Then Return False

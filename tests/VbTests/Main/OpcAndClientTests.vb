@@ -6,6 +6,7 @@ Imports ZALLENIX.ZallenixLib
 ''' CPTOPC against the OPC stand-in, and mPro starting the remote client stand-ins XiBase9.exe and
 ''' XiLinkS.exe that the build puts into &lt;program folder&gt;/XIBASE9/BIN32.
 ''' </summary>
+<Collection("MainWindow")>
 Public Class OpcAndClientTests
     Implements IDisposable
 

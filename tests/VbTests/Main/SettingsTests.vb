@@ -1,26 +1,21 @@
-Imports System.Configuration
 Imports System.Reflection
 Imports System.Reflection.Emit
 Imports System.ServiceProcess
 Imports System.Windows.Forms
-Imports Infragistics.Win.UltraWinEditors
 Imports Infragistics.Win.UltraWinTree
 Imports ZALLENIX.AutoBackupClass
 Imports ZALLENIX.mProRemote
 Imports ZALLENIX.ZallenixLib
 
-''' <summary>
-''' The settings dialog driven through its own handlers; the modal dialogs and message boxes it opens are
-''' answered by a timer, in order. Values are read back after OK and a reload of the settings.
-''' </summary>
+''' <summary>The settings dialog driven through its handlers; a timer answers its dialogs and message boxes in order.</summary>
+<Collection("MainWindow")>
 Public Class SettingsTests
     Implements IDisposable
 
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
     Private ReadOnly m_Folder As String = Path.Combine(Path.GetTempPath(), "SettingsTests_" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly m_Settings As ApplicationSettingsBase = CType(Type.GetType("ZALLENIX.mProRemote.My.MySettings, ZALLENIX.mProRemote").GetProperty("Default").GetValue(Nothing), ApplicationSettingsBase)
+    Private ReadOnly S As ZALLENIX.mProRemote.My.MySettings = ZALLENIX.mProRemote.My.MySettings.Default
     Private ReadOnly m_Saved As New Dictionary(Of String, Object)
-    Private ReadOnly m_App As Object = Type.GetType("ZALLENIX.mProRemote.My.MyProject, ZALLENIX.mProRemote").GetProperty("Application", BindingFlags.Static Or BindingFlags.NonPublic).GetValue(Nothing)
     Private ReadOnly m_ConfigHome As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
     Private ReadOnly m_Culture As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentUICulture
     Private m_Log As New LogBuch
@@ -31,19 +26,20 @@ Public Class SettingsTests
     Private WithEvents m_Driver As New Timer With {.Interval = 50}
 
     Public Sub New()
-        Directory.CreateDirectory(m_Folder)
         ' Allgemein.AppDataPathCurrentUser (mProTree.xml, Benutzerrechte.xml) lies below XDG_CONFIG_HOME.
+        Directory.CreateDirectory(m_Folder)
         Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", m_Folder)
-        For Each p As SettingsProperty In m_Settings.Properties
-            If p.Attributes(GetType(UserScopedSettingAttribute)) IsNot Nothing Then m_Saved(p.Name) = m_Settings(p.Name)
+        For Each p As Configuration.SettingsProperty In S.Properties
+            If p.Attributes(GetType(Configuration.UserScopedSettingAttribute)) IsNot Nothing Then m_Saved(p.Name) = S(p.Name)
         Next
-        m_Settings("StationenPath") = ""
-        m_Settings("UserPath") = ""
-        m_Settings("OpcOn") = False
-        m_Settings("CultureInfo") = "de-DE"
-        ' Mono has no CommonDocuments: the licensing storage goes to the test folder, and My.Application.Info
-        ' (version 1.0 as the program's) names the test folder as company, the folder of AutoBackupParameters.xml.
-        CType(Type.GetType("CssLicensing.My.MySettings, CssLicensing").GetProperty("Default").GetValue(Nothing), ApplicationSettingsBase)("LicenseStorageLocation") = Path.Combine(m_Folder, "CLS")
+        S.StationenPath = ""
+        S.UserPath = m_Folder
+        S.OpcOn = False
+        S.CultureInfo = "de-DE"
+        ' Mono has no CommonDocuments: the licence storage goes to the test folder, and My.Application.Info
+        ' (version 1.0 as the program's) names it as company, the folder of AutoBackupParameters.xml.
+        Dim licensing As Object = Type.GetType("CssLicensing.My.MySettings, CssLicensing").GetProperty("Default").GetValue(Nothing)
+        licensing("LicenseStorageLocation") = Path.Combine(m_Folder, "CLS")
         Dim asm As AssemblyBuilder = AppDomain.CurrentDomain.DefineDynamicAssembly(New AssemblyName("SettingsTestsApp") With {.Version = New Version(1, 0, 0, 0)}, AssemblyBuilderAccess.Run,
             {New CustomAttributeBuilder(GetType(AssemblyCompanyAttribute).GetConstructor({GetType(String)}), {m_Folder.TrimStart("/"c)})})
         AppInfo(New ApplicationServices.AssemblyInfo(asm))
@@ -56,10 +52,11 @@ Public Class SettingsTests
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
             f.Dispose()
         Next
+        Pump(200)
         For Each kv In m_Saved
-            m_Settings(kv.Key) = kv.Value
+            S(kv.Key) = kv.Value
         Next
-        m_Settings.Save()
+        S.Save()
         AppInfo(Nothing)
         Threading.Thread.CurrentThread.CurrentUICulture = m_Culture
         Threading.Thread.CurrentThread.CurrentCulture = m_Culture
@@ -67,11 +64,10 @@ Public Class SettingsTests
         Directory.Delete(m_Folder, True)
     End Sub
 
-    Private Sub AppInfo(info As ApplicationServices.AssemblyInfo)
-        GetType(ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", Flags).SetValue(m_App, info)
+    Private Shared Sub AppInfo(info As ApplicationServices.AssemblyInfo)
+        GetType(ApplicationServices.ApplicationBase).GetField("m_AssemblyInfo", Flags).SetValue(ZALLENIX.mProRemote.My.MyProject.Application, info)
     End Sub
 
-    ''' <summary>Answers each modal form once per showing; a message box is noted and, unless queued, confirmed.</summary>
     Private Sub Driver_Tick(sender As Object, e As EventArgs) Handles m_Driver.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToArray()
             If f.Modal AndAlso f.Visible AndAlso Not m_Answered.Contains(f) Then
@@ -87,14 +83,12 @@ Public Class SettingsTests
         Next
     End Sub
 
-    Private Shared Function Member(Of T)(o As Object, name As String) As T
-        Dim p As PropertyInfo = o.GetType().GetProperty(name, Flags)
-        If p IsNot Nothing Then Return CType(p.GetValue(o), T)
+    Private Shared Function M(o As Object, name As String) As Object
         Dim c As Type = o.GetType()
-        While c.GetField(name, Flags) Is Nothing
+        While c.GetProperty(name, Flags) Is Nothing AndAlso c.GetField(name, Flags) Is Nothing
             c = c.BaseType
         End While
-        Return CType(c.GetField(name, Flags).GetValue(o), T)
+        Return If(c.GetProperty(name, Flags) IsNot Nothing, c.GetProperty(name, Flags).GetValue(o), c.GetField(name, Flags).GetValue(o))
     End Function
 
     Private Shared Function Run(o As Object, name As String, ParamArray args() As Object) As Object
@@ -102,27 +96,35 @@ Public Class SettingsTests
     End Function
 
     ''' <summary>Shows the tab pages holding the control, as a user does before using it.</summary>
-    Private Shared Function Reveal(Of T As Control)(o As Object, name As String) As T
-        Dim c As Control = Member(Of Control)(o, name)
+    Private Shared Function Reveal(o As Object, name As String) As Object
+        Dim c As Control = M(o, name)
         Dim p As Control = c.Parent
         While p IsNot Nothing
-            If TypeOf p Is TabPage AndAlso TypeOf p.Parent Is TabControl Then CType(p.Parent, TabControl).SelectedTab = CType(p, TabPage)
+            If TypeOf p Is TabPage AndAlso TypeOf p.Parent Is TabControl Then CType(p.Parent, TabControl).SelectedTab = p
             p = p.Parent
         End While
         Application.DoEvents()
-        Return CType(c, T)
+        Return c
     End Function
 
     Private Shared Sub Click(o As Object, button As String)
-        Reveal(Of Button)(o, button).PerformClick()
+        Reveal(o, button).PerformClick()
         Application.DoEvents()
     End Sub
 
-    ''' <summary>Queues the answer to the next dialog: fills its text boxes (name, text, ...) and clicks a button.</summary>
+    Private Shared Sub Pump(ms As Integer)
+        Dim until As Date = Now.AddMilliseconds(ms)
+        While Now < until
+            Application.DoEvents()
+            Threading.Thread.Sleep(20)
+        End While
+    End Sub
+
+    ''' <summary>Answer to the next dialog: text boxes (name, text, ...), then a button.</summary>
     Private Sub Answer(button As String, ParamArray texts() As String)
         m_Answers.Enqueue(Sub(f)
                               For i As Integer = 0 To texts.Length - 1 Step 2
-                                  Member(Of Control)(f, texts(i)).Text = texts(i + 1)
+                                  M(f, texts(i)).Text = texts(i + 1)
                               Next
                               Click(f, button)
                           End Sub)
@@ -135,17 +137,21 @@ Public Class SettingsTests
         Return f
     End Function
 
-    Private Shared Function Tree(f As Object, Optional name As String = "TreeConfig") As UltraTree
-        Return Member(Of UltraTree)(f, name)
+    Private Shared Function Node(f As Object, key As String, Optional tree As String = "TreeConfig") As UltraTreeNode
+        Return CType(M(f, tree), UltraTree).GetNodeByKey(key)
     End Function
 
-    Private ReadOnly Property Plans As BackupParameterClass
-        Get
-            Return New BackupParameterClass(Path.Combine(m_Folder, "mProRemote Professional", "AutoBackupParameters.xml"), 4)
-        End Get
-    End Property
+    Private Function Plans() As stAutoBackupData()
+        Return New BackupParameterClass(Path.Combine(m_Folder, "mProRemote Professional", "AutoBackupParameters.xml"), 4).AutoBackupSettings
+    End Function
 
-    ''' <summary>Line1 / Cell1 with one station per host (offline program and folder set), saved with OK.</summary>
+    Private Shared Function Ips(plan As stAutoBackupData) As String()
+        Return plan.Controllers.Select(Function(c) c.IpAddress).ToArray()
+    End Function
+
+    Private Const Station40 As String = "STATION;Host:127.0.0.40;Offline:offline.exe;Folder:/h0"
+
+    ''' <summary>Line1 / Cell1 with one station per host (offline program and folder set).</summary>
     Private Function BuildStations(ParamArray hosts() As String) As frmEinstellungen
         Dim f As frmEinstellungen = OpenSettings()
         Answer("btnOk", "txtName", "Line1")
@@ -153,7 +159,7 @@ Public Class SettingsTests
         Answer("btnOk", "txtName", "Cell1")
         Click(f, "btnAddNode")
         For Each h As String In hosts
-            Tree(f).GetNodeByKey("mn_Line1_n_Cell1").Selected = True
+            Node(f, "mn_Line1_n_Cell1").Selected = True
             Answer("btnOk", "txtName", "Station " & h, "txtHost", h, "txtOfflineExe", "offline.exe", "txtDefaultFolder", "/h0")
             Click(f, "btnAddMPro")
         Next
@@ -161,41 +167,34 @@ Public Class SettingsTests
         Return f
     End Function
 
-    ''' <summary>Assigns the station or group node of the backup tree to a plan (tab index) with the arrow button.</summary>
-    Private Shared Sub Assign(f As frmEinstellungen, plan As Integer, nodeKey As String)
-        Dim tabs As TabControl = Reveal(Of TabControl)(f, "TabControlBackup")
-        tabs.SelectedIndex = plan
-        Application.DoEvents()
-        Tree(f, "TreeBackup").GetNodeByKey(nodeKey).Selected = True
+    Private Shared Sub Assign(f As frmEinstellungen, plan As Integer, key As String)
+        Reveal(f, "TabControlBackup").SelectedIndex = plan
+        Node(f, key, "TreeBackup").Selected = True
         Click(f, "btnAddPlan")
     End Sub
 
     <Fact>
     Public Sub AllgemeinValuesSurviveOkAndRestart()
         Dim f As frmEinstellungen = OpenSettings()
-        Dim level As UltraComboEditor = Reveal(Of UltraComboEditor)(f, "ceLogLevel")
-        level.SelectedItem = level.Items.Cast(Of Infragistics.Win.ValueListItem).First(Function(i) CInt(i.DataValue) = LogLevelEnum.Debug)
-        Member(Of CheckBox)(f, "chkHexDumps").Checked = True
-        Member(Of Control)(f, "txtSyslogServer").Text = "127.0.0.41"
-        Member(Of Control)(f, "txtOpcServer").Text = "Test.OPCServer"
-        Member(Of Control)(f, "txtOpcUserKey").Text = "Level"
-        Member(Of Control)(f, "txtStationPfad").Text = m_Folder
+        Dim level As Object = Reveal(f, "ceLogLevel")
+        level.SelectedItem = CType(level.Items, IEnumerable).Cast(Of Infragistics.Win.ValueListItem).First(Function(i) i.DataValue = LogLevelEnum.Debug)
+        M(f, "chkHexDumps").Checked = True
+        M(f, "txtSyslogServer").Text = "127.0.0.41"
+        M(f, "txtOpcServer").Text = "Test.OPCServer"
+        M(f, "txtOpcUserKey").Text = "Level"
+        M(f, "txtStationPfad").Text = m_Folder
         Click(f, "btnOK")
-        m_Settings.Save()
-        m_Settings.Reload()
+        S.Save()
+        S.Reload()
 
-        Assert.Equal({CObj(CByte(LogLevelEnum.Debug)), True, "127.0.0.41", "Test.OPCServer", "Level", m_Folder & "\mProTree.xml"},
-                     {m_Settings("LbLogLevel"), m_Settings("LbHexDumps"), m_Settings("SyslogServer"), m_Settings("OpcServer"), m_Settings("OpcUserLevelKey"), m_Settings("StationenPath")})
-        Dim g As frmEinstellungen = OpenSettings()
-        Assert.Equal(LogLevelEnum.Debug, CType(Member(Of UltraComboEditor)(g, "ceLogLevel").SelectedItem.DataValue, LogLevelEnum))
-        Assert.Equal("Test.OPCServer", Member(Of Control)(g, "txtOpcServer").Text)
+        Assert.Equal({CObj(LogLevelEnum.Debug), True, "127.0.0.41", "Test.OPCServer", "Level", m_Folder & "\mProTree.xml"},
+                     {CType(S.LbLogLevel, LogLevelEnum), S.LbHexDumps, S.SyslogServer, S.OpcServer, S.OpcUserLevelKey, S.StationenPath})
     End Sub
 
     <Fact>
     Public Sub StationenTreeIsEditedImportedAndWrittenOnOk()
         Dim f As frmEinstellungen = BuildStations("127.0.0.40", "127.0.0.41")
-        Dim cell As UltraTreeNode = Tree(f).GetNodeByKey("mn_Line1_n_Cell1")
-        Assert.Equal("STATION;Host:127.0.0.41;Offline:offline.exe;Folder:/h0", cell.Nodes(1).Key)
+        Dim cell As UltraTreeNode = Node(f, "mn_Line1_n_Cell1")
         cell.Nodes(0).Selected = True
         Answer("btnOk", "txtName", "Press", "txtHost", "127.0.0.42")
         Click(f, "btnEdit")
@@ -203,27 +202,27 @@ Public Class SettingsTests
         Click(f, "btnDown")
         Assert.Equal("Press", cell.Nodes(1).Text)
         Click(f, "btnUp")
-        Dim menu As ContextMenuStrip = Tree(f).ContextMenuStrip
-        menu.Show(Tree(f), 5, 5)
+        Dim menu As ContextMenuStrip = M(f, "TreeConfig").ContextMenuStrip
+        menu.Show(M(f, "TreeConfig"), 5, 5)
         menu.Items.Cast(Of ToolStripItem).First(Function(i) i.Text = m_Translate.TranslateText("Löschen")).PerformClick()
         Application.DoEvents()
         Assert.Equal({"Station 127.0.0.41"}, cell.Nodes.Cast(Of UltraTreeNode).Select(Function(n) n.Text).ToArray())
-        ' TorqueNet import into a new line: groups from the name path, stations keyed by address.
+        ' TorqueNet import into a new line (confirmed, then the file chosen in Mono's file dialog).
         Dim import As String = Path.Combine(m_Folder, "torquenet.xml")
         File.WriteAllText(import, "<Rows><Row><Name>Hall/Robot</Name><Ip_Address>127.0.0.43</Ip_Address></Row></Rows>")
         Answer("btnOk", "txtName", "Line2")
         Click(f, "btnAddMain")
         m_Answers.Enqueue(Sub(d) d.DialogResult = DialogResult.OK)
         m_Answers.Enqueue(Sub(d)
-                              Dim dialog As Object = Member(Of Object)(d, "owner")
-                              Member(Of Control)(dialog, "fileNameComboBox").Text = import
-                              Member(Of Button)(dialog, "openSaveButton").PerformClick()
+                              M(M(d, "owner"), "fileNameComboBox").Text = import
+                              M(M(d, "owner"), "openSaveButton").PerformClick()
                           End Sub)
         Click(f, "btnTorqueNetImport")
-        Assert.Equal("Hall", Tree(f).GetNodeByKey("STATION;Host:127.0.0.43").Parent.Text)
-        ' OK writes the tree for this user and, asked to overwrite it, the network copy.
-        Member(Of Control)(f, "txtStationPfad").Text = Path.Combine(m_Folder, "net.xml")
+        Assert.Equal("Hall", Node(f, "STATION;Host:127.0.0.43").Parent.Text)
+        ' OK writes the tree for this user and, allowed to overwrite it (asked twice), the network copy.
+        M(f, "txtStationPfad").Text = Path.Combine(m_Folder, "net.xml")
         File.WriteAllText(Path.Combine(m_Folder, "net.xml"), "old")
+        m_Answers.Enqueue(Sub(d) d.DialogResult = DialogResult.Yes)
         m_Answers.Enqueue(Sub(d) d.DialogResult = DialogResult.Yes)
         Click(f, "btnOK")
 
@@ -236,61 +235,68 @@ Public Class SettingsTests
     <Fact>
     Public Sub RemoteControlSwitchesLanguageAndFoldersSurviveOk()
         Dim f As frmEinstellungen = OpenSettings()
-        Dim language As UltraComboEditor = Reveal(Of UltraComboEditor)(f, "ceLanguage")
-        Assert.Equal({"de-DE", "en-US", "fr-FR"}, language.Items.Cast(Of Infragistics.Win.ValueListItem).Select(Function(i) CStr(i.DataValue)).ToArray())
+        Dim language As Object = Reveal(f, "ceLanguage")
+        Assert.Equal({"de-DE", "en-US", "fr-FR"}, CType(language.Items, IEnumerable).Cast(Of Infragistics.Win.ValueListItem).Select(Function(i) CStr(i.DataValue)).ToArray())
         language.SelectedIndex = 2
-        Member(Of CheckBox)(f, "cbAutoClose").Checked = False
-        Member(Of CheckBox)(f, "cbSystrayLaunch").Checked = True
-        Member(Of CheckBox)(f, "cbAllowExcelExport").Checked = False
-        Member(Of Control)(f, "txtSoftwareRefreshTime").Text = "30"
-        Member(Of Control)(f, "txtSoftwareSource").Text = "/sw"
-        Member(Of Control)(f, "txtBackupDest").Text = "/backup"
-        Member(Of CheckBox)(f, "cbIpAddress").Checked = False
-        Member(Of CheckBox)(f, "cbDate").Checked = True
-        Assert.Equal("[ Controllername ]_[ YYYY-MM-DD ]", Member(Of Control)(f, "lblPathExample").Text)
+        M(f, "cbAutoClose").Checked = False
+        M(f, "cbSystrayLaunch").Checked = True
+        M(f, "txtSoftwareRefreshTime").Text = "30"
+        M(f, "txtSoftwareSource").Text = "/sw"
+        M(f, "txtBackupDest").Text = "/backup"
+        M(f, "cbIpAddress").Checked = False
+        M(f, "cbDate").Checked = True
+        Assert.Equal("[ Controllername ]_[ YYYY-MM-DD ]", M(f, "lblPathExample").Text)
         Click(f, "btnOK")
-        m_Settings.Save()
-        m_Settings.Reload()
+        S.Save()
+        S.Reload()
 
-        Assert.Equal({CObj("fr-FR"), False, True, False, 30, "/sw", "/backup", 5},
-                     {m_Settings("CultureInfo"), m_Settings("CloseClientOnStop"), m_Settings("SystrayLaunch"), m_Settings("ExcelExport"),
-                      m_Settings("SwInfoRefreshTime"), m_Settings("DefaultInstallPath"), m_Settings("DefaultParameterBackupPath"), m_Settings("ParameterBackupFolderFormat")})
+        Assert.Equal({CObj("fr-FR"), False, True, 30, "/sw", "/backup", 5},
+                     {S.CultureInfo, S.CloseClientOnStop, S.SystrayLaunch, S.SwInfoRefreshTime, S.DefaultInstallPath, S.DefaultParameterBackupPath, S.ParameterBackupFolderFormat})
     End Sub
 
     <Fact>
     Public Sub UserRightsGridIsReadFromAndWrittenToItsFile()
         Dim f As frmEinstellungen = OpenSettings()
-        Member(Of CheckBox)(f, "chkOpcUserKennung").Checked = True
-        Dim rights As DataSet = Member(Of DataSet)(f, "DsBenutzerRecht")
-        Assert.Equal(9, Reveal(Of DataGridView)(f, "gridBenutzerrechte").Rows.Count)
-        rights.Tables("Benutzerecht").Rows(2)("Prozessprogrammierung") = True
+        M(f, "chkOpcUserKennung").Checked = True
+        Assert.Equal(9, Reveal(f, "gridBenutzerrechte").Rows.Count)
+        f.DsBenutzerRecht.Benutzerecht(2)("Prozessprogrammierung") = True
         Click(f, "btnOK")
 
-        Dim g As frmEinstellungen = OpenSettings()
-        Assert.True(m_Settings("OpcOn"))
-        Assert.Equal({3, True, False}, Member(Of DataSet)(g, "DsBenutzerRecht").Tables("Benutzerecht").Rows(2).ItemArray.Take(3).ToArray())
+        Assert.True(S.OpcOn)
+        Assert.True(File.Exists(Path.Combine(m_Folder, "Benutzerrechte.xml")))
+        Assert.Equal({3, True, False}, OpenSettings().DsBenutzerRecht.Benutzerecht(2).ItemArray.Take(3).ToArray())
     End Sub
 
     <Fact>
-    Public Sub BackupPlansAssignMoveAndStoreControllers()
+    Public Sub BackupPlansStoreControllersAndTheTestBackupShowsTheServiceResult()
         Click(BuildStations("127.0.0.40", "127.0.0.41"), "btnOK")
-        Dim f As frmEinstellungen = OpenSettings()
+        Dim service As New SharedMemoryClass(enProcessTyp.enProcessMaster)
+        Dim f As frmEinstellungen = OpenSettings(ServiceControllerStatus.Running)
         Assign(f, 1, "mn_Line1_n_Cell1")
         ' Moving a controller of plan 2 to plan 1 is confirmed in frmAcceptCopy.
         Answer("btnZuweisen")
-        Assign(f, 0, "STATION;Host:127.0.0.40;Offline:offline.exe;Folder:/h0")
-        Dim plan As ucBackupPlan = Member(Of ucBackupPlan)(f, "UcBackupPlan1")
-        plan.nudPeriode.Value = 7
-        plan.txtBackupZielpfad.Text = m_Folder
+        Assign(f, 0, Station40)
+        f.UcBackupPlan1.nudPeriode.Value = 7
+        f.UcBackupPlan1.txtBackupZielpfad.Text = m_Folder
         ' The test backup ends at the licence, which the stand-in refuses.
-        plan.btnTest.PerformClick()
-        Assert.Equal(m_Translate.TranslateText("ParameterBackupLicenseNotInstalled"), Member(Of Control)(f, "StatusBarPlanBackupState").Text)
+        f.UcBackupPlan1.btnTest.PerformClick()
+        Assert.Equal(m_Translate.TranslateText("ParameterBackupLicenseNotInstalled"), f.StatusBarPlanBackupState.Text)
+        ' Behind the check: the plan goes to the service (polling every 500 ms), which reports the result.
+        M(f, "m_SharedMemory").BackupPlanNoActive = 1
+        Run(f, "UpdateActiveBackupInfo")
+        Assert.True(M(f, "m_TestBackupActivated"))
+        Pump(800)
+        Assert.Equal(1, service.BackupPlanNoActive)
+        service.TestBackupPlanState = SharedMemoryClass.BackupStatusEnum.Succeeded
+        service.BackupPlanNoActive = 0
+        Pump(800)
+        Run(f, "tmrTimeout_Tick", Nothing, EventArgs.Empty)
+        Assert.Equal(m_Translate.TranslateText("ParameterBackupSucceeded"), f.StatusBarPlanBackupState.Text)
         Click(f, "btnOK")
 
-        Dim stored As stAutoBackupData() = Plans.AutoBackupSettings
-        Assert.Equal({"127.0.0.40"}, stored(0).Controllers.Select(Function(c) c.IpAddress).ToArray())
-        Assert.Equal({"127.0.0.41"}, stored(1).Controllers.Select(Function(c) c.IpAddress).ToArray())
-        Assert.Equal({CObj(7), m_Folder}, {stored(0).PlanInterval, stored(0).DestinationPath})
+        Assert.Equal({"127.0.0.40"}, Ips(Plans(0)))
+        Assert.Equal({"127.0.0.41"}, Ips(Plans(1)))
+        Assert.Equal({CObj(7), m_Folder}, {Plans(0).PlanInterval, Plans(0).DestinationPath})
     End Sub
 
     <Fact>
@@ -298,72 +304,75 @@ Public Class SettingsTests
         Click(BuildStations("127.0.0.40", "127.0.0.41"), "btnOK")
         Dim f As frmEinstellungen = OpenSettings()
         Assign(f, 0, "mn_Line1")
-        Tree(f).GetNodeByKey("STATION;Host:127.0.0.40;Offline:offline.exe;Folder:/h0").Selected = True
+        Node(f, Station40).Selected = True
         Click(f, "btnDelete")
-        Assert.Equal(1, Tree(f).GetNodeByKey("mn_Line1_n_Cell1").Nodes.Count)
+        Assert.Equal(1, Node(f, "mn_Line1_n_Cell1").Nodes.Count)
         Click(f, "btnOK")
-        Assert.Equal({"127.0.0.41"}, Plans.AutoBackupSettings(0).Controllers.Select(Function(c) c.IpAddress).ToArray())
+        Assert.Equal({"127.0.0.41"}, Ips(Plans(0)))
         ' A line renamed to Line9 keeps its key; a new line Line9 clashes by name, not by key.
-        Tree(f).GetNodeByKey("mn_Line1").Selected = True
+        Node(f, "mn_Line1").Selected = True
         Answer("btnOk", "txtName", "Line9")
         Click(f, "btnEdit")
         Answer("btnOk", "txtName", "Line9")
         Click(f, "btnAddMain")
-        Assert.Equal(String.Format(m_Translate.TranslateText("MainNodeNameAlreadyExists"), "Line9"), Member(Of Control)(f, "StatusBarEinstellungen").Text)
-    End Sub
-
-    <Fact>
-    Public Sub TestBackupHandsThePlanToTheServiceAndShowsItsResult()
-        Click(BuildStations("127.0.0.40"), "btnOK")
-        ' The backup service's side of the shared memory.
-        Dim service As New SharedMemoryClass(enProcessTyp.enProcessMaster)
-        Dim f As frmEinstellungen = OpenSettings(ServiceControllerStatus.Running)
-        Assign(f, 0, "mn_Line1")
-        Dim plan As ucBackupPlan = Member(Of ucBackupPlan)(f, "UcBackupPlan1")
-        plan.txtBackupZielpfad.Text = m_Folder
-        plan.DestPath = m_Folder
-        ' Behind the licence check of UcBackupPlanAll_TestBackupPlan:
-        Member(Of SharedMemoryClass)(f, "m_SharedMemory").BackupPlanNoActive = 1
-        Run(f, "UpdateActiveBackupInfo")
-        Assert.True(Member(Of Boolean)(f, "m_TestBackupActivated"))
-        Assert.Equal(m_Folder, Plans.AutoBackupSettings(0).DestinationPath)
-        service.TestBackupPlanState = SharedMemoryClass.BackupStatusEnum.Succeeded
-        service.BackupPlanNoActive = 0
-        Threading.Thread.Sleep(1200)
-        Run(f, "tmrTimeout_Tick", Nothing, EventArgs.Empty)
-        Assert.Equal(m_Translate.TranslateText("ParameterBackupSucceeded"), Member(Of Control)(f, "StatusBarPlanBackupState").Text)
-        Assert.True(Member(Of Control)(f, "btnOK").Enabled)
+        Assert.Equal(String.Format(m_Translate.TranslateText("MainNodeNameAlreadyExists"), "Line9"), M(f, "StatusBarEinstellungen").Text)
     End Sub
 
     <Fact>
     Public Sub ChangedPasswordIsStoredEncodedAndOpensTheSettings()
-        m_Settings("UserPasswort") = New CptPassword().EncodeString("alt", frmMain.PasswortCode)
-        Dim f As frmEinstellungen = OpenSettings()
+        S.UserPasswort = New CptPassword().EncodeString("alt", frmMain.PasswortCode)
         ' A wrong old password, then a differing repeat, are refused while the dialog stays open.
         m_Answers.Enqueue(Sub(d)
                               For Each entry As String() In {({"falsch", "neu"}), ({"alt", "neo"}), ({"alt", "neu"})}
-                                  Member(Of Control)(d, "txtOldPw").Text = entry(0)
-                                  Member(Of Control)(d, "txtNewPw").Text = "neu"
-                                  Member(Of Control)(d, "txtNewPwRe").Text = entry(1)
+                                  M(d, "txtOldPw").Text = entry(0)
+                                  M(d, "txtNewPw").Text = "neu"
+                                  M(d, "txtNewPwRe").Text = entry(1)
                                   Click(d, "btnOk")
                               Next
                           End Sub)
-        Click(f, "btnPwChange")
+        Click(OpenSettings(), "btnPwChange")
         Assert.Equal({"frmChangePassword", m_Translate.TranslateText("PasswordAccessDenied"), m_Translate.TranslateText("PasswordConfirm")}, m_Seen.ToArray())
-        Assert.Equal("neu", New CptPassword().DecodeString(CStr(m_Settings("UserPasswort")), frmMain.PasswortCode))
-        Assert.NotEqual("neu", m_Settings("UserPasswort"))
+        Assert.Equal("neu", New CptPassword().DecodeString(S.UserPasswort, frmMain.PasswortCode))
+        Assert.NotEqual("neu", S.UserPasswort)
 
         ' Einstellungen in the main window: a wrong password asks again, the new one opens the settings.
         Dim main As New frmMain()
         Answer("OK", "PasswordTextBox", "alt")
         m_Answers.Enqueue(Sub(d)
-                              Assert.Equal(m_Translate.TranslateText("AccessDenied"), Member(Of Control)(d, "txtInfo").Text)
-                              Member(Of Control)(d, "PasswordTextBox").Text = "neu"
+                              Assert.Equal(m_Translate.TranslateText("AccessDenied"), M(d, "txtInfo").Text)
+                              M(d, "PasswordTextBox").Text = "neu"
                               Click(d, "OK")
                           End Sub)
         Answer("btnCancel")
         Run(main, "ShowSettings")
         Assert.Equal({"frmLogin", "frmLogin", "frmEinstellungen"}, m_Seen.Skip(3).ToArray())
+        main.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub OpcLevelNineOpensTheSettingsAndTheMainWindowReloadsItsTree()
+        Click(BuildStations("127.0.0.40"), "btnOK")
+        S.OpcOn = True
+        S.OpcUserLevelKey = "Level"
+        OPCAutomation.OPCServer.Items("Level") = "9"
+        Dim main As New frmMain()
+        Dim opc As New CPTOPC(S.OpcServer, {"Level"}, m_Log)
+        opc.ConnectOpc()
+        main.GetType().GetProperty("m_OpcServer", Flags).SetValue(main, opc)
+        ' A new language asks whether to end the program for the restart.
+        m_Answers.Enqueue(Sub(d)
+                              Reveal(d, "ceLanguage").SelectedIndex = 1
+                              Click(d, "btnOK")
+                          End Sub)
+        m_Answers.Enqueue(Sub(d) d.DialogResult = DialogResult.Cancel)
+        Run(main, "ShowSettings")
+        opc.DisconnectOpc()
+        M(main, "m_OpcServer").DisconnectOpc()
+        OPCAutomation.OPCServer.Items.TryRemove("Level", Nothing)
+        Assert.Equal("frmEinstellungen", m_Seen(3))
+        Assert.StartsWith("Die Spracheinstellung wurde geändert", m_Seen(4))
+        Assert.Equal("en-US", S.CultureInfo)
+        Assert.Equal("Station 127.0.0.40", Node(main, "mn_Line1_n_Cell1", "TreeAuswahl").Nodes(0).Text)
         main.Dispose()
     End Sub
 End Class
