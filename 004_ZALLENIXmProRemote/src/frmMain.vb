@@ -198,6 +198,8 @@ Partial Public Class frmMain
                 ' Prüfen ob Anzeige schon aufgeräumt wurde
                 If Me.InvokeRequired Then
                     Me.Invoke(Sub() StatusBar.Panels.Item(0).Text = String.Concat(Date.Now, " ", msg))
+                Else
+                    StatusBar.Panels.Item(0).Text = String.Concat(Date.Now, " ", msg)
                 End If
                 If Not IsNothing(tmrStatusBar) Then
                     ' Each message re-enables the status bar timer.

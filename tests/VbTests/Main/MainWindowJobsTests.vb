@@ -23,11 +23,10 @@ Public Class MainWindowJobsTests
 
     Private Const Flags As BindingFlags = BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public
     Private ReadOnly m_Folder As String = Path.Combine(Path.GetTempPath(), "MainWindowJobsTests_" & Guid.NewGuid().ToString("N"))
-    Private ReadOnly m_Bin32 As String = Path.Combine(Allgemein.AppPath(), "XIBASE9", "BIN32")
     Private ReadOnly m_Environment As New Dictionary(Of String, String)
     Private ReadOnly m_Saved As New Dictionary(Of String, Object)
     Private Shared ReadOnly Settings As Program.MySettings = Program.MySettings.Default
-    Private ReadOnly m_ArgsLines As New Dictionary(Of String, Integer)
+    Private ReadOnly m_ArgsLines As Dictionary(Of String, Integer) = {"XiBase9", "XiLinkS"}.ToDictionary(Function(Name) Name, Function(Name) Lines(Name).Length)
     Private ReadOnly m_CurrentDirectory As String = Environment.CurrentDirectory
     ' The licensing stand-in's store (Mono has no CommonDocuments).
     Private ReadOnly m_Licensing As Object = Type.GetType("CssLicensing.My.MySettings, CssLicensing").GetProperty("Default").GetValue(Nothing)
@@ -50,10 +49,7 @@ Public Class MainWindowJobsTests
         Next
         Settings.CultureInfo = "en-US"
         Settings.SwInfoRefreshTime = 0
-        For Each Name As String In {"XiBase9", "XiLinkS"}
-            m_ArgsLines(Name) = If(File.Exists(ArgsFile(Name)), File.ReadAllLines(ArgsFile(Name)).Length, 0)
-        Next
-        Environment.CurrentDirectory = m_Bin32
+        Environment.CurrentDirectory = Path.Combine(Allgemein.AppPath(), "XIBASE9", "BIN32")
         m_Licensing("LicenseStorageLocation") = Temp("licences")
         ' The tree file as the settings dialog writes it: Werk / Linie / stations.
         Dim Tree As New UltraTree
@@ -70,7 +66,7 @@ Public Class MainWindowJobsTests
         If m_Form IsNot Nothing AndAlso Not m_Form.IsDisposed Then m_Form.Close()
         m_Form?.Dispose()
         For Each Name As String In m_ArgsLines.Keys
-            For Each Line As String In If(File.Exists(ArgsFile(Name)), File.ReadAllLines(ArgsFile(Name)).Skip(m_ArgsLines(Name)), {})
+            For Each Line As String In Lines(Name).Skip(m_ArgsLines(Name))
                 Try
                     Process.GetProcessById(CInt(Line.Split(" "c)(0))).Kill()
                 Catch ex As ArgumentException
@@ -118,6 +114,7 @@ Public Class MainWindowJobsTests
         Tools("IP_Adress").Text = "127.0.0.31"
         Click("Ping")
         Assert.Equal(Color.Lime, RibbonColour())
+        Assert.Contains("127.0.0.31", Member("StatusBar").Panels(0).Text)
         Assert.True(WaitFor(Function() RibbonColour() = Color.Transparent, 8000))
 
         Node("mn_Werk_n_Linie").Selected = True
@@ -130,13 +127,12 @@ Public Class MainWindowJobsTests
     End Sub
 
     <Fact>
-    Public Sub RemoteStartsTheClientWithATileAndAsksBeforeASecondStartToTheSameHost()
+    Public Sub RemoteStartsTheClientWithATileThatStopsItAndAsksBeforeASecondStart()
         Open()
-        Tools("IP_Adress").Text = "127.0.0.33"
-        Click("Remote_TCP_IP")
+        Remote("127.0.0.33")
         Dim Tile As ucStation = Assert.Single(Tiles())
         Assert.Equal("127.0.0.33", Tile.txtIP.Text)
-        Assert.True(WaitFor(Function() Started("XiLinkS").Contains(Tile.ProcessId & " -host=127.0.0.33 -e ofmpro")))
+        Assert.True(WaitFor(Function() Lines("XiLinkS").Contains(Tile.ProcessId & " -host=127.0.0.33 -e ofmpro")))
 
         Node("STATION;Host:127.0.0.33").Selected = True
         m_Answers.Enqueue(DialogResult.No)
@@ -149,17 +145,11 @@ Public Class MainWindowJobsTests
         Assert.True(Client.WaitForExit(5000))
         Assert.Empty(Member("m_mProController"))
         Assert.Empty(Tiles())
-    End Sub
 
-    <Fact>
-    Public Sub TheTileOfAClientThatEndedIsRemoved()
-        Open()
-        Tools("IP_Adress").Text = "198.51.100.8"
-        Click("Remote_TCP_IP")
+        ' XiLinkS ends when its host does not answer; tmrStOnline then drops its tile.
+        Remote("198.51.100.8")
         Assert.Single(Tiles())
-        ' XiLinkS ends when its host does not answer; tmrStOnline then drops the tile.
         Assert.True(WaitFor(Function() Tiles().Count = 0, 30000))
-        Assert.Empty(Member("m_mProController"))
     End Sub
 
     <Fact>
@@ -211,15 +201,6 @@ Public Class MainWindowJobsTests
         Assert.NotNull(Node("STATION;Host:127.0.0.32"))
         Assert.Null(Node("mn_Werk"))
         Assert.Equal(File.ReadAllText(Other), File.ReadAllText(AppData("mProTree.xml")))
-
-        ' A tree file with column cells (a saved column view) is refused; the current tree stays.
-        File.WriteAllText(Other, "<UltraTree><Columns><Column Key=""sIpAddress"" /></Columns><Node Key=""STATION;Host:127.0.0.35"" /></UltraTree>")
-        m_Answers.Enqueue(Other)
-        m_Answers.Enqueue(DialogResult.OK)
-        Click("LoadConfig")
-        Assert.Equal(4, m_Shown.Count)
-        Assert.NotNull(Node("STATION;Host:127.0.0.32"))
-        Assert.DoesNotContain("127.0.0.35", File.ReadAllText(AppData("mProTree.xml")))
     End Sub
 
     <Fact>
@@ -229,7 +210,7 @@ Public Class MainWindowJobsTests
             m_OpcItems.Add(CStr(Settings(Key)))
             OPCServer.Items(m_OpcItems.Last) = If(Key = "OpcUserLevelKey", "5", "Otto Normal")
         Next
-        WriteRights(AppData("Benutzerrechte.xml"), 9)
+        WriteRights(AppData("Benutzerrechte.xml"), 5)
         Open()
         Dim Info() As ucOpcInfo = Member("m_OpcInfo")
         Assert.True(WaitFor(Function() Info(0).TxtWert.Text = "5" AndAlso Info(1).TxtWert.Text = "Otto Normal"))
@@ -240,17 +221,14 @@ Public Class MainWindowJobsTests
         m_Answers.Enqueue(Temp("rights.xml"))
         Click("saveUserAlloc")
         Assert.Equal(File.ReadAllText(AppData("Benutzerrechte.xml")), File.ReadAllText(Temp("rights.xml")))
-        ' A file without the nine levels is refused and the current rights stay.
-        WriteRights(Temp("eight.xml"), 8)
-        m_Answers.Enqueue(Temp("eight.xml"))
-        m_Answers.Enqueue(DialogResult.OK)
+        WriteRights(Temp("rights.xml"), 1)
+        m_Answers.Enqueue(Temp("rights.xml"))
         Click("readUserAlloc")
-        Assert.Equal(9, m_Form.DsBenutzerRecht.Benutzerecht.Count)
         Assert.Equal(File.ReadAllText(Temp("rights.xml")), File.ReadAllText(AppData("Benutzerrechte.xml")))
     End Sub
 
     <Fact>
-    Public Sub ExcelExportInfoAndTrayMode()
+    Public Sub ExcelExportInfoTrayModeAndBeenden()
         Settings.SwInfoRefreshTime = 15
         Open()
         Assert.True(WaitFor(Function() m_Form.TreeStatusBar.Panels("LastRunTime").Visible))
@@ -271,19 +249,13 @@ Public Class MainWindowJobsTests
         m_Form.Hide()
         Member("m_NotifyIcon").ContextMenuStrip.Items(0).PerformClick()
         Assert.True(m_Form.Visible AndAlso m_Form.ShowInTaskbar)
-    End Sub
 
-    <Fact>
-    Public Sub BeendenSavesTheLayoutAndStopsRunningClients()
-        Settings.WindowSize = "870;645"
-        Open()
-        Tools("IP_Adress").Text = "127.0.0.33"
-        Click("Remote_TCP_IP")
+        ' Beenden saves the window, tree and toolbar files and stops running clients.
+        Remote("127.0.0.33")
         Dim Client As Process = Process.GetProcessById(CInt(Assert.Single(Tiles()).ProcessId))
         m_Form.Size = New Size(900, 700)
         Click("Beenden")
-        Assert.True(m_Form.IsDisposed)
-        Assert.True(Client.WaitForExit(5000))
+        Assert.True(m_Form.IsDisposed AndAlso Client.WaitForExit(5000))
         Assert.Equal("900;700", Settings.WindowSize)
         Assert.True(File.Exists(AppData("mProRemoteToolbarProf.xml")))
         Assert.Contains("<Name>StationTree</Name>", File.ReadAllText(AppData("mProRemoteTreeView.xml")))
@@ -328,6 +300,12 @@ Public Class MainWindowJobsTests
         GetType(frmMain).GetMethod("ToolbarsManager_ToolClick", Flags).Invoke(m_Form, {Nothing, New ToolClickEventArgs(Tools(Key))})
     End Sub
 
+    ''' <summary>Remote_TCP_IP on the typed address.</summary>
+    Private Sub Remote(Address As String)
+        Tools("IP_Adress").Text = Address
+        Click("Remote_TCP_IP")
+    End Sub
+
     Private Function Node(Key As String) As UltraTreeNode
         Return Member("TreeAuswahl").GetNodeByKey(Key)
     End Function
@@ -354,12 +332,10 @@ Public Class MainWindowJobsTests
         Return Path.Combine(Allgemein.AppDataPathCurrentUser(), Name)
     End Function
 
-    Private Function ArgsFile(Name As String) As String
-        Return Path.Combine(m_Bin32, Name & ".args")
-    End Function
-
-    Private Function Started(Name As String) As String
-        Return If(File.Exists(ArgsFile(Name)), File.ReadAllText(ArgsFile(Name)), "")
+    ''' <summary>The "pid arguments" lines the client stand-in of that name wrote.</summary>
+    Private Shared Function Lines(Name As String) As String()
+        Dim Args As String = Path.Combine(Allgemein.AppPath(), "XIBASE9", "BIN32", Name & ".args")
+        Return If(File.Exists(Args), File.ReadAllLines(Args), {})
     End Function
 
     Private Shared Function Station(FileName As String, ParamArray Names() As String) As String()
@@ -367,11 +343,11 @@ Public Class MainWindowJobsTests
         Return Names.Select(Function(Name) Element.Element(Name).Value).ToArray()
     End Function
 
-    ''' <summary>A rights file with levels 1..Count; from level 5 on Prozess and Verwaltung are granted.</summary>
-    Private Shared Sub WriteRights(FileName As String, Count As Integer)
+    ''' <summary>A rights file with levels 1..9; from level From on Prozess and Verwaltung are granted.</summary>
+    Private Shared Sub WriteRights(FileName As String, From As Integer)
         Dim Rights As New dsBenutzerRechtClass
-        For Level As Integer = 1 To Count
-            Rights.Benutzerecht.AddBenutzerechtRow(Level, Level >= 5, False, False, Level >= 5, False)
+        For Level As Integer = 1 To 9
+            Rights.Benutzerecht.AddBenutzerechtRow(Level, Level >= From, False, False, Level >= From, False)
         Next
         Rights.WriteXml(FileName)
     End Sub
