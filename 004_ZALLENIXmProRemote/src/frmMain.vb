@@ -138,7 +138,9 @@ Partial Public Class frmMain
                 End If
 
                 m_BackupServiceState = sc.Status
-            Catch ex As InvalidOperationException
+                ' Mono has no service manager: its ServiceController throws NotImplementedException
+                ' where Windows reports a missing service with InvalidOperationException.
+            Catch ex As Exception When TypeOf ex Is InvalidOperationException OrElse TypeOf ex Is NotImplementedException
                 m_Log.Log(ex.Message, LogLevelEnum.Fehler)
             Catch ex As Exception
                 Throw

@@ -21,6 +21,8 @@ Public Class MainWindowTests
 
         Dim Language As String = ZALLENIX.mProRemote.My.MySettings.Default.CultureInfo
         ZALLENIX.mProRemote.My.MySettings.Default.CultureInfo = "en-US"
+        Dim AutoBackup As Boolean = ZALLENIX.mProRemote.My.MySettings.Default.AutoBackup
+        ZALLENIX.mProRemote.My.MySettings.Default.AutoBackup = False
         Dim Form As frmMain = ZALLENIX.mProRemote.My.MyProject.Forms.frmMain
         Try
             Form.Show()
@@ -31,6 +33,8 @@ Public Class MainWindowTests
             For Each Key As String In {"Ping", "Remote_TCP_IP", "Remote_Serial", "PingTree", "RemoteTree", "Einstellungen", "Info", "Beenden"}
                 Assert.True(Toolbars.Tools.Exists(Key), Key)
             Next
+            ' The parameter backup switch is off, with no backup service on this machine.
+            Assert.False(Toolbars.Tools("Parameter_Backup_mn").SharedProps.Visible)
             ' Captions come from the Strings resources of the chosen language (en-US here).
             Assert.Equal("Exit", Toolbars.Tools("Beenden").SharedProps.Caption)
             Assert.True(CType(Member(Form, "TreeAuswahl"), UltraTree).Visible)
@@ -39,6 +43,7 @@ Public Class MainWindowTests
         Finally
             Form.Close()
             ZALLENIX.mProRemote.My.MySettings.Default.CultureInfo = Language
+            ZALLENIX.mProRemote.My.MySettings.Default.AutoBackup = AutoBackup
             If Directory.Exists(Storage) Then Directory.Delete(Storage, True)
         End Try
     End Sub
