@@ -13,8 +13,21 @@ Public Class LogBuch
     Private ReadOnly m_Lock As New Object
     Private m_Name As String
     Private m_Folder As String
+    Private m_LastFile As String
 
-    Public Property MaxFiles As Integer = 30
+    Private m_MaxFiles As Integer = 30
+
+    ''' <summary>A new value is applied at the next message.</summary>
+    Public Property MaxFiles As Integer
+        Get
+            Return m_MaxFiles
+        End Get
+        Set(ByVal value As Integer)
+            m_MaxFiles = value
+            m_LastFile = Nothing
+        End Set
+    End Property
+
     Public Property MaxSizeInMB As Integer = 30
     Public Property LogLevel As LogLevelEnum = LogLevelEnum.Info
     Public Property LogHexDumps As Boolean
@@ -40,8 +53,11 @@ Public Class LogBuch
         Dim line As String = String.Format("{0:yyyy-MM-dd HH:mm:ss.fff} {1,-9} {2}{3}", Now, LevelName(level), If(String.IsNullOrEmpty(source), "", source & ": "), message)
         SyncLock m_Lock
             Directory.CreateDirectory(m_Folder)
-            File.AppendAllText(CurrentFile(), line & Environment.NewLine, Encoding.UTF8)
-            DeleteOldFiles()
+            Dim fileName As String = CurrentFile()
+            File.AppendAllText(fileName, line & Environment.NewLine, Encoding.UTF8)
+            ' Only a newly begun file can raise the count above MaxFiles.
+            If fileName <> m_LastFile Then DeleteOldFiles()
+            m_LastFile = fileName
         End SyncLock
         SendSysLog(level, message)
     End Sub
