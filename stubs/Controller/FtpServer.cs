@@ -7,7 +7,6 @@ using System.Linq;
 using System.Net;
 using System.Net.Sockets;
 using System.Text;
-using System.Threading;
 
 namespace Controller
 {
@@ -25,9 +24,7 @@ namespace Controller
 
         public void Start()
         {
-            listener = new TcpListener(address, 21);
-            listener.Start();
-            new Thread(() => { try { while (true) { var c = listener.AcceptTcpClient(); new Thread(() => Session(c)) { IsBackground = true }.Start(); } } catch (SocketException) { } catch (ObjectDisposedException) { } }) { IsBackground = true }.Start();
+            listener = StandIn.Listen(address, 21, Session);
         }
 
         public void Stop()

@@ -3,6 +3,7 @@
 //   mono Controller.exe --shell <diskFolder>        the controller shell on stdin/stdout (login shell under sshd, see start-sshd.sh)
 using System;
 using System.Net;
+using System.Net.Sockets;
 using System.Threading;
 
 namespace Controller
@@ -18,6 +19,15 @@ namespace Controller
             telnet = new TelnetServer(IPAddress.Parse(address), diskFolder);
             ftp.Start();
             telnet.Start();
+        }
+
+        // Starts a listener on the port; each client gets its session on a thread of its own.
+        internal static TcpListener Listen(IPAddress address, int port, Action<TcpClient> session)
+        {
+            var listener = new TcpListener(address, port);
+            listener.Start();
+            new Thread(() => { try { while (true) { var c = listener.AcceptTcpClient(); new Thread(() => session(c)) { IsBackground = true }.Start(); } } catch (SocketException) { } catch (ObjectDisposedException) { } }) { IsBackground = true }.Start();
+            return listener;
         }
 
         public void Dispose()

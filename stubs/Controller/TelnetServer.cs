@@ -5,7 +5,6 @@ using System.IO;
 using System.Net;
 using System.Net.Sockets;
 using System.Text;
-using System.Threading;
 
 namespace Controller
 {
@@ -23,9 +22,7 @@ namespace Controller
 
         public void Start()
         {
-            listener = new TcpListener(address, 23);
-            listener.Start();
-            new Thread(() => { try { while (true) { var c = listener.AcceptTcpClient(); new Thread(() => Session(c)) { IsBackground = true }.Start(); } } catch (SocketException) { } catch (ObjectDisposedException) { } }) { IsBackground = true }.Start();
+            listener = StandIn.Listen(address, 23, Session);
         }
 
         public void Stop()
