@@ -11,7 +11,7 @@ Imports ZALLENIX.ZallenixLib
 ''' <summary>
 ''' The main window's controller info (software report and last backup per station), the export of
 ''' a controller's exception log and the parameter backup, against controller stand-ins on
-''' 127.0.0.52-59. The tree is the user's mProTree.xml under a temporary AppData folder.
+''' 127.0.0.52-60. The tree is the user's mProTree.xml under a temporary AppData folder.
 ''' </summary>
 <Collection("MainWindow")>
 Public Class ControllerInfoTests
@@ -133,7 +133,10 @@ Public Class ControllerInfoTests
     Public Sub ParameterBackupCopiesEachStationShowsItsRowAbortsARowAndCloses()
         Dim hall As UltraTreeNode = New UltraTree().Nodes.Add("mn_Werk", "Werk").Nodes.Add("mn_Werk_n_Halle", "Halle")
         StartStandIn("127.0.0.58")
-        For Each host As String In {"127.0.0.58", "127.0.0.59", "198.51.100.1"}
+        ' A controller that takes the connection and never answers keeps its row connecting.
+        Dim silent As New Net.Sockets.TcpListener(Net.IPAddress.Parse("127.0.0.60"), 22)
+        silent.Start()
+        For Each host As String In {"127.0.0.58", "127.0.0.59", "127.0.0.60"}
             hall.Nodes.Add("STATION;Host:" & host, "Station " & host)
         Next
         Dim target As String = Path.Combine(m_Folder, "Parameter")
@@ -156,6 +159,7 @@ Public Class ControllerInfoTests
             form.btnClose.PerformClick()
             Assert.False(form.Visible)
         End Using
+        silent.Stop()
     End Sub
 
     <Fact>
