@@ -114,7 +114,7 @@ namespace ZALLENIX.WelvaLia
                         string[] endStrings = { ":", " ", "{reboot}" };
                         foreach (string s in endStrings)
                         {
-                            if(ReceiveBuffer.ToString().EndsWith(s))bReady = true;
+                            if(ReceiveBuffer.ToString().EndsWith(s) && !m_NetworkStream.DataAvailable)bReady = true;
                         }
                     }
                 }

@@ -432,10 +432,12 @@ Partial Public Class frmEinstellungen
 
             End If
             txtBenutzerRechtePfad.Enabled = chkOpcUserKennung.Checked
-            ' Only a folder setting is expanded into the box. A setting that already contains
-            ' ".xml" leaves the box unchanged here.
+            ' A folder setting is expanded into the box; a setting that already contains
+            ' ".xml" is shown as it is.
             If Not My.Settings.UserPath.Contains(".xml") Then
                 txtBenutzerRechtePfad.Text = My.Settings.UserPath & "\Benutzerrechte.xml"
+            Else
+                txtBenutzerRechtePfad.Text = My.Settings.UserPath
             End If
             txtStationPfad.Text = My.Settings.StationenPath
 

@@ -1,4 +1,4 @@
-Imports ZallenixRemoteInstallLib
+﻿Imports ZallenixRemoteInstallLib
 Imports Infragistics.Win
 Imports Infragistics.Win.UltraWinTree
 Imports Infragistics.Win.UltraWinToolbars
@@ -871,7 +871,12 @@ Partial Public Class frmMain
         Dim CurrentRights As String = Allgemein.AppDataPathCurrentUser() & "\Benutzerrechte.xml"
         If OpenFileDialog.ShowDialog <> DialogResult.OK Then Return
         DsBenutzerRecht.Clear()
-        DsBenutzerRecht.ReadXml(OpenFileDialog.FileName)
+        Try
+            DsBenutzerRecht.ReadXml(OpenFileDialog.FileName)
+        Catch ex As Exception
+            m_Log.Log(ex.ToString, LogLevelEnum.Exception, "")
+            DsBenutzerRecht.Clear()
+        End Try
         If DsBenutzerRecht.Benutzerecht.Count = 9 Then
             DsBenutzerRecht.WriteXml(CurrentRights)
             Log(String.Format(m_ZallenixTranslate.TranslateText("UserConfigLoaded", ""), OpenFileDialog.FileName), LogLevelEnum.allg)
@@ -896,7 +901,12 @@ Partial Public Class frmMain
         Dim Message As String = Transfer.Connect()
         If Message = String.Empty Then
             ' DravaRo finds the local folder at the last "\", as in the program's own paths.
-            Dim Result As Long = Transfer.ZallenixFileDownload(ControllerExceptionLog, Dialog.FileName.Replace(Path.DirectorySeparatorChar, "\"c))
+            Dim Result As Long = -1
+            Try
+                Result = Transfer.ZallenixFileDownload(ControllerExceptionLog, Dialog.FileName.Replace(Path.DirectorySeparatorChar, "\"c))
+            Catch ex As Exception
+                m_Log.Log(ex.ToString, LogLevelEnum.Exception, "")
+            End Try
             Transfer.Disconnect()
             If Result >= 0 Then
                 Log(String.Format(m_ZallenixTranslate.TranslateText("ExceptionLogSaved", ""), Station.Text, Dialog.FileName), LogLevelEnum.Info)

@@ -84,5 +84,20 @@ namespace CSharpTests.WelvaLiaTests
             Assert.Throws<TimeoutException>(() => shell.SendCommand("sleep 3", 1));
             shell.Disconnect();
         }
+
+        /// <summary>A 4.8 KB answer full of ": " is read whole over telnet, and the next command gets its own answer.</summary>
+        [Fact]
+        public void Telnet_LongAnswer_ComesBackWhole_AndTheNextCommandGetsItsOwn()
+        {
+            string text = string.Join("\n", System.Linq.Enumerable.Repeat(string.Concat(System.Linq.Enumerable.Repeat(": ", 39)) + ":", 60));
+            File.WriteAllText(f.Disk(F.NoSsh) + "/h0/temp/long.txt", text);
+            var shell = new WelvaLia(F.NoSsh, F.ShellUser, F.Password);
+            shell.Connect();
+            shell.SendCommand("list /h0/temp/long.txt", 0);
+            Assert.Equal(text, shell.GetLastReturnValue().Replace("\r\n", "\n"));
+            shell.SendCommand("dir /h0/temp/*.txt", 0);
+            Assert.Equal("long.txt", shell.GetLastReturnValue());
+            shell.Disconnect();
+        }
     }
 }

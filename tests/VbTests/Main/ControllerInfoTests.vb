@@ -112,6 +112,23 @@ Public Class ControllerInfoTests
                End Function)
 
         Assert.Equal("Exception at 127.0.0.55" & vbLf, File.ReadAllText(target))
+
+        ' Without the log on the controller the user gets the ExceptionLogError message.
+        File.Delete(Path.Combine(m_Folder, "127.0.0.55", "h0", "LOG", "exception.log"))
+        Dim message As String = Nothing
+        Answer(Sub() ClickTool("Export_Exception_Log_Tree"),
+               Function(dialog)
+                   Dim owner As Object = Field(dialog, "owner")
+                   If TypeOf owner Is SaveFileDialog Then
+                       CType(Field(owner, "fileNameComboBox"), ComboBox).Text = target & ".new"
+                       CType(Field(owner, "openSaveButton"), Button).PerformClick()
+                       Return False
+                   End If
+                   message = CStr(Field(dialog, "msgbox_text"))
+                   dialog.Close()
+                   Return True
+               End Function)
+        Assert.Equal(String.Format(m_Translate.TranslateText("ExceptionLogError", ""), "Station 55", "/h0/LOG/exception.log"), message)
     End Sub
 
     <Fact>

@@ -42,7 +42,7 @@ Public Class MainWindowJobsTests
     Public Sub New()
         For Each Name As String In {"XDG_CONFIG_HOME", "XDG_DESKTOP_DIR"}
             m_Environment(Name) = Environment.GetEnvironmentVariable(Name)
-            Environment.SetEnvironmentVariable(Name, Path.Combine(m_Folder, Name))
+            Environment.SetEnvironmentVariable(Name, Directory.CreateDirectory(Path.Combine(m_Folder, Name)).FullName)
         Next
         For Each Setting As SettingsProperty In Settings.Properties
             m_Saved(Setting.Name) = Settings(Setting.Name)
@@ -225,6 +225,14 @@ Public Class MainWindowJobsTests
         m_Answers.Enqueue(Temp("rights.xml"))
         Click("readUserAlloc")
         Assert.Equal(File.ReadAllText(Temp("rights.xml")), File.ReadAllText(AppData("Benutzerrechte.xml")))
+        ' A file that is not XML is refused like one without the nine levels; the current rights stay.
+        File.WriteAllText(Temp("broken.xml"), "no rights")
+        m_Answers.Enqueue(Temp("broken.xml"))
+        m_Answers.Enqueue(DialogResult.OK)
+        Click("readUserAlloc")
+        Assert.Equal("MessageBoxForm", m_Shown.Last)
+        Assert.Equal(9, Member("DsBenutzerRecht").Benutzerecht.Count)
+        Assert.Equal(File.ReadAllText(Temp("rights.xml")), File.ReadAllText(AppData("Benutzerrechte.xml")))
     End Sub
 
     <Fact>
@@ -269,8 +277,9 @@ Public Class MainWindowJobsTests
 
     Private Sub m_Answer_Tick(sender As Object, e As EventArgs) Handles m_Answer.Tick
         For Each Shown As Form In Application.OpenForms.Cast(Of Form).ToArray()
-            If Not Shown.Modal OrElse Shown.DialogResult <> DialogResult.None OrElse m_Answers.Count = 0 Then Continue For
             Dim Dialog As FileDialog = TryCast(Shown.GetType().GetField("owner", Flags)?.GetValue(Shown), FileDialog)
+            ' A file dialog's window is shown again with the DialogResult of its last use.
+            If Not Shown.Modal OrElse If(Dialog Is Nothing, Shown.DialogResult <> DialogResult.None, Not Shown.Visible) OrElse m_Answers.Count = 0 Then Continue For
             m_Shown.Add(If(CObj(Dialog), Shown).GetType().Name)
             Dim Answer As Object = m_Answers.Dequeue()
             If Dialog IsNot Nothing Then

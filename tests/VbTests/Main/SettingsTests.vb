@@ -264,7 +264,13 @@ Public Class SettingsTests
 
         Assert.True(S.OpcOn)
         Assert.True(File.Exists(Path.Combine(m_Folder, "Benutzerrechte.xml")))
-        Assert.Equal({3, True, False}, OpenSettings().DsBenutzerRecht.Benutzerecht(2).ItemArray.Take(3).ToArray())
+        ' The stored rights path shows as it is, and an OK without a change keeps it.
+        Dim again As frmEinstellungen = OpenSettings()
+        Assert.Equal({3, True, False}, again.DsBenutzerRecht.Benutzerecht(2).ItemArray.Take(3).ToArray())
+        Dim stored As String = S.UserPath
+        Assert.Equal(stored, M(again, "txtBenutzerRechtePfad").Text)
+        Click(again, "btnOK")
+        Assert.Equal(stored, S.UserPath)
     End Sub
 
     <Fact>
@@ -359,18 +365,21 @@ Public Class SettingsTests
         Dim opc As New CPTOPC(S.OpcServer, {"Level"}, m_Log)
         opc.ConnectOpc()
         main.GetType().GetProperty("m_OpcServer", Flags).SetValue(main, opc)
-        ' A new language asks whether to end the program for the restart.
+        ' OK asks before it overwrites the rights file the settings name; a new language asks
+        ' whether to end the program for the restart.
         m_Answers.Enqueue(Sub(d)
                               Reveal(d, "ceLanguage").SelectedIndex = 1
                               Click(d, "btnOK")
                           End Sub)
+        m_Answers.Enqueue(Sub(d) d.DialogResult = DialogResult.No)
         m_Answers.Enqueue(Sub(d) d.DialogResult = DialogResult.Cancel)
         Run(main, "ShowSettings")
         opc.DisconnectOpc()
         M(main, "m_OpcServer").DisconnectOpc()
         OPCAutomation.OPCServer.Items.TryRemove("Level", Nothing)
         Assert.Equal("frmEinstellungen", m_Seen(3))
-        Assert.StartsWith("Die Spracheinstellung wurde geändert", m_Seen(4))
+        Assert.Equal(String.Format(m_Translate.TranslateText("FileExistsOverwrite"), S.UserPath), m_Seen(4))
+        Assert.StartsWith("Die Spracheinstellung wurde geändert", m_Seen(5))
         Assert.Equal("en-US", S.CultureInfo)
         Assert.Equal("Station 127.0.0.40", Node(main, "mn_Line1_n_Cell1", "TreeAuswahl").Nodes(0).Text)
         main.Dispose()
