@@ -105,20 +105,29 @@ namespace Infragistics.Win.UltraWinTabControl
         public ViewStyle ViewStyle { get; set; }
 
         // Shows the pages of the visible tabs in tab order and keeps the selection where it can.
+        // Only pages that change place are taken off or put in: Mono paints a tab control that
+        // is emptied while on screen with tab rectangles it no longer has.
         internal void SyncPages()
         {
             UltraTab keep = selectedTab;
             syncing = true;
             try
             {
-                TabPages.Clear();
+                int index = 0;
                 foreach (UltraTab tab in tabs)
                 {
                     tab.Owner = this;
-                    if (!tab.Visible) continue;
+                    if (!tab.Visible)
+                    {
+                        if (tab.TabPage != null && TabPages.Contains(tab.TabPage)) TabPages.Remove(tab.TabPage);
+                        continue;
+                    }
                     if (tab.TabPage == null) tab.TabPage = new UltraTabPageControl();
-                    TabPages.Add(tab.TabPage);
+                    if (index < TabPages.Count && TabPages[index] == tab.TabPage) { index++; continue; }
+                    if (TabPages.Contains(tab.TabPage)) TabPages.Remove(tab.TabPage);
+                    TabPages.Insert(index++, tab.TabPage);
                 }
+                while (TabPages.Count > index) TabPages.RemoveAt(index);
                 if (keep == null || !keep.Visible || keep.Owner != this) keep = FirstVisible();
                 selectedTab = keep;
                 if (keep != null) base.SelectedTab = keep.TabPage;

@@ -257,7 +257,19 @@ Public Class SettingsTests
     <Fact>
     Public Sub UserRightsGridIsReadFromAndWrittenToItsFile()
         Dim f As frmEinstellungen = OpenSettings()
-        M(f, "chkOpcUserKennung").Checked = True
+        ' With the dialog open on Allgemein, the box shows and hides the Benutzerrecht tab.
+        Dim box As Object = Reveal(f, "chkOpcUserKennung")
+        Dim tabs As TabControl = M(f, "TabControlEinstellungen")
+        Dim allgemein As TabPage = tabs.SelectedTab
+        Dim rights As TabPage = M(f, "gridBenutzerrechte").Parent
+        For Each ticked As Boolean In {True, False, True}
+            box.Focus()
+            box.Checked = ticked
+            Pump(300)
+            Assert.Equal(ticked, tabs.TabPages.Contains(rights))
+            Assert.Same(allgemein, tabs.SelectedTab)
+        Next
+        Assert.Empty(m_Seen)
         Assert.Equal(9, Reveal(f, "gridBenutzerrechte").Rows.Count)
         f.DsBenutzerRecht.Benutzerecht(2)("Prozessprogrammierung") = True
         Click(f, "btnOK")
