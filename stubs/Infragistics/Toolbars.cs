@@ -1,7 +1,8 @@
 // Stand-in for the commercial Infragistics WinForms controls, written from the project's calls:
 // Infragistics.Win.UltraWinToolbars. The toolbars manager keeps its tools by key and in AddRange order and
 // shows the ribbon plainly in the top dock area: a "file" drop-down button, one tab page per ribbon tab
-// and a ToolStrip per tab with its groups; popup menus and context menus are ContextMenuStrips.
+// and a ToolStrip per tab with its groups; popup menus and context menus are ContextMenuStrips, and a
+// popup control container tool drops down the form's control of its ControlName.
 using System;
 using System.Collections;
 using System.Collections.Generic;
@@ -384,6 +385,7 @@ namespace Infragistics.Win.UltraWinToolbars
     public class UltraToolbarsManager : Component, ISupportInitialize
     {
         private readonly List<Action> updates = new List<Action>();
+        private readonly Dictionary<string, ToolStripDropDown> containers = new Dictionary<string, ToolStripDropDown>();
         private TabControl tabs;
 
         public UltraToolbarsManager()
@@ -518,6 +520,34 @@ namespace Infragistics.Win.UltraWinToolbars
             if (ToolClick != null) ToolClick(this, new ToolClickEventArgs(tool));
         }
 
+        // A container tool drops down the control that its ControlName names on the docked form
+        // (one drop-down per tool, kept here); any other tool reports its click.
+        private void Activate(ToolBase instance)
+        {
+            PopupControlContainerTool container = RootOf(instance) as PopupControlContainerTool;
+            if (container == null)
+            {
+                OnToolClick(instance);
+                return;
+            }
+            ToolStripDropDown dropDown;
+            if (!containers.TryGetValue(container.Key, out dropDown))
+            {
+                Control[] found = DockWithinContainer == null ? new Control[0] : DockWithinContainer.Controls.Find(container.ControlName, true);
+                if (found.Length == 0) return;
+                found[0].Visible = true;
+                dropDown = new ToolStripDropDown();
+                ToolStripControlHost host = new ToolStripControlHost(found[0]);
+                host.AutoSize = false;
+                dropDown.Items.Add(host);
+                // Mono scales the control to its font when the drop-down first shows; the host takes that size.
+                dropDown.Opened += (s, e) => host.Size = host.Control.Size;
+                containers[container.Key] = dropDown;
+            }
+            // Shown once the menu that was clicked has closed, which closes every open drop-down.
+            DockWithinContainer.BeginInvoke((Action)(() => dropDown.Show(Cursor.Position)));
+        }
+
         private void Ui(Action action)
         {
             Control area = TopArea;
@@ -553,7 +583,7 @@ namespace Infragistics.Win.UltraWinToolbars
                 else
                 {
                     ToolBase clicked = instance;
-                    item.Click += (s, e) => OnToolClick(clicked);
+                    item.Click += (s, e) => Activate(clicked);
                 }
                 items.Add(item);
             }
@@ -574,7 +604,12 @@ namespace Infragistics.Win.UltraWinToolbars
                 TabPage page = new TabPage(string.IsNullOrEmpty(tab.Caption) ? tab.Key : tab.Caption);
                 page.Tag = tab.Key;
                 ToolStrip strip = new ToolStrip();
+                // A strip too wide for the window scrolls in its page: Mono draws the items of an
+                // overflowing strip over other groups.
                 strip.Dock = DockStyle.Fill;
+                strip.CanOverflow = false;
+                page.AutoScroll = true;
+                strip.Layout += (s, e) => page.AutoScrollMinSize = new Size(strip.PreferredSize.Width, 0);
                 strip.GripStyle = ToolStripGripStyle.Hidden;
                 strip.ImageScalingSize = new Size(32, 32);
                 foreach (RibbonGroup group in tab.Groups) AddGroup(strip, group);
@@ -713,7 +748,7 @@ namespace Infragistics.Win.UltraWinToolbars
             else
             {
                 ToolStripButton button = new ToolStripButton();
-                button.Click += (s, e) => OnToolClick(instance);
+                button.Click += (s, e) => Activate(instance);
                 items.Add(button);
             }
 

@@ -269,6 +269,24 @@ Public Class MainWindowJobsTests
         Assert.Contains("<Name>StationTree</Name>", File.ReadAllText(AppData("mProRemoteTreeView.xml")))
     End Sub
 
+    <Fact>
+    Public Sub SoftwareInfoDropsDownTheProgramInfoWithItsDocumentation()
+        Dim Docs As String = Directory.CreateDirectory(Path.Combine(Environment.CurrentDirectory, "Dokumentation")).FullName
+        File.WriteAllText(Path.Combine(Docs, "Handbuch_de.pdf"), "%PDF-1.4")
+        Try
+            Open()
+            Dim Datei As ToolStripDropDownButton = CType(Member("_frmMain_Toolbars_Dock_Area_Top"), Control).Controls.OfType(Of ToolStrip).Single().Items(0)
+            Datei.ShowDropDown()
+            Datei.DropDownItems.Cast(Of ToolStripItem).Single(Function(Item) Item.Text = Tools("TestInfo").SharedProps.Caption).PerformClick()
+            Dim Help As ucSoftwareHelp = m_Form.ucSoftwareHelp
+            Assert.True(WaitFor(Function() Help.Visible AndAlso Help.LabelVersion.Text <> ""))
+            Assert.Equal("Version " & GetType(frmMain).Assembly.GetName().Version.ToString(), Help.LabelVersion.Text)
+            Assert.Equal("Handbuch_de.pdf", Help.DokuBar.Groups(0).Items(0).Text)
+        Finally
+            Directory.Delete(Docs, True)
+        End Try
+    End Sub
+
     Private Sub Open()
         If m_Form Is Nothing Then m_Form = New frmMain
         m_Form.Show()
