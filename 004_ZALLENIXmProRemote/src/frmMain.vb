@@ -1,4 +1,4 @@
-﻿Imports ZallenixRemoteInstallLib
+Imports ZallenixRemoteInstallLib
 Imports Infragistics.Win
 Imports Infragistics.Win.UltraWinTree
 Imports Infragistics.Win.UltraWinToolbars
