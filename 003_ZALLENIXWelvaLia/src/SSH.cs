@@ -129,9 +129,9 @@ namespace ZALLENIX.WelvaLia
             if (m_SshStream != null)
             {
                 m_SshStream.Close();
+                m_SshStream.DataReceived -= OnDataReceived;
             }
 
-            m_SshStream.DataReceived -= OnDataReceived;
             m_SshStream = null;
 
             if (m_SshClient != null)

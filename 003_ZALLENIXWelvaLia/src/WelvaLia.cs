@@ -218,7 +218,7 @@ namespace ZALLENIX.WelvaLia
             {
                 iLength = iLength - m_strPrompt.Length - 2;
             }
-            if (iLength > 0 && strReceive.Length > iStart + iLength)
+            if (iLength > 0 && strReceive.Length >= iStart + iLength)
             {
                 m_strLastReturnValue = strReceive.Substring(iStart, iLength);
             }

@@ -1,5 +1,9 @@
 using System;
 using System.IO;
+using System.Net;
+using System.Net.Sockets;
+using System.Text;
+using System.Threading.Tasks;
 using System.Xml;
 using Xunit;
 using ZALLENIX.WelvaLia;
@@ -98,6 +102,47 @@ namespace CSharpTests.WelvaLiaTests
             shell.SendCommand("dir /h0/temp/*.txt", 0);
             Assert.Equal("long.txt", shell.GetLastReturnValue());
             shell.Disconnect();
+        }
+
+        /// <summary>A controller over telnet (127.0.0.4) whose install answer ends with "{reboot}" instead of the prompt.</summary>
+        [Fact]
+        public void AnswerNotEndingWithThePrompt_IsTheLastReturnValue()
+        {
+            var listener = new TcpListener(IPAddress.Parse("127.0.0.4"), 23);
+            listener.Start();
+            var device = Task.Run(() =>
+            {
+                using (var client = listener.AcceptTcpClient())
+                {
+                    var stream = client.GetStream();
+                    var reader = new StreamReader(stream, Encoding.ASCII);
+                    Action<string> send = s => { var b = Encoding.ASCII.GetBytes(s); stream.Write(b, 0, b.Length); };
+                    send("User name?");
+                    send(reader.ReadLine() + "\r\nPassword: ");
+                    reader.ReadLine();
+                    send("\r\nmpro:");
+                    send(reader.ReadLine() + "\r\n3 files installed, restarting {reboot}");
+                    reader.ReadLine();
+                }
+            });
+            var shell = new WelvaLia("127.0.0.4", F.ShellUser, F.Password);
+            shell.Connect();
+            Assert.Equal("mpro:", shell.GetPrompt());
+            shell.SendCommand("swUpdateInstall /h0/temp/pkg.zip /h0/MPRO", 0);
+            Assert.Equal("3 files installed, restarting {reboot}", shell.GetLastReturnValue());
+            shell.Disconnect();
+            device.Wait();
+            listener.Stop();
+        }
+
+        [Fact]
+        public void Ssh_DisconnectedTwice_StaysDisconnected()
+        {
+            var ssh = new SSH();
+            Assert.True(ssh.Connect(F.Ssh, F.ShellUser, F.Password));
+            ssh.Disconnect();
+            ssh.Disconnect();
+            Assert.Equal("", ssh.SendCommand("mdir", 1));
         }
     }
 }
