@@ -168,9 +168,11 @@ namespace ZALLENIX.IxnoLor
             catch (Exception e)
             {
                 result = ZallenixRemoteBackupResult.ParaBackupNokException;
+                // Thrown while connecting or downloading, after the earlier backup was renamed:
+                // the partial download is removed and the "_TMP" copy moved back.
+                if (m_RemoteBackupState == ZallenixRemoteBackupState.Running_Connecting || m_RemoteBackupState == ZallenixRemoteBackupState.Running_Copying) { RevertTempFolder(); }
                 // The assignment inside the argument sets the state to Error before
-                // SendInfoMessage stores the same value again. On an exception the "_TMP" copy is
-                // left in place and not restored here.
+                // SendInfoMessage stores the same value again.
                 SendInfoMessage(e.ToString(), m_RemoteBackupState = ZallenixRemoteBackupState.Error);
                 // Can disconnect an instance left from an earlier call if the exception came
                 // before line 123 in this one.

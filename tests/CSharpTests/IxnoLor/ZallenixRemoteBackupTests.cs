@@ -75,6 +75,19 @@ namespace CSharpTests.IxnoLorTests
         }
 
         [Fact]
+        public void CopyParameters_WhenTheDownloadFails_RestoresTheEarlierBackup()
+        {
+            string full = EarlierBackup("Ctl");
+            var backup = new ZallenixRemoteBackup();
+
+            var result = backup.CopyParameters(F.Ssh, "Ctl", F.SftpUser, F.Password, Path.GetDirectoryName(full), "/h0/missing", ZallenixRemoteBackup.I_NAME);
+
+            Assert.Equal(ZallenixRemoteBackupResult.ParaBackupNokException, result);
+            Assert.Equal(new[] { full + "/old.cfg" }, Directory.GetFiles(full));
+            Assert.False(Directory.Exists(full + "_TMP"));
+        }
+
+        [Fact]
         public void CopyParameters_NamesTheFolderFromTheFormatBits_AndRefusesAFormatWithNoKnownBit()
         {
             string dest = f.NewFolder();
