@@ -368,7 +368,7 @@ Public Class BackupResultClass
         Dim iCon As Integer = -1
         Dim Criteria As String
         Dim rows() As DataRow
-        Criteria = String.Format("HostAddress = '{0}' AND HostName = '{1}'", ip, name)
+        Criteria = String.Format("HostAddress = '{0}' AND HostName = '{1}'", Replace(ip, "'", "''"), Replace(name, "'", "''"))
         If Not m_ResultData.Controllers.Rows.Count = 0 Then
             rows = m_ResultData.Controllers.Select(Criteria)
             If rows.Length > 1 Then 'more than one controller found
@@ -413,14 +413,15 @@ Public Class BackupResultClass
         Dim rows() As DataRow
 
         ' StartTime ({3}) is not part of the filter, so plans that differ only in start time all
-        ' match. The loop below picks among them by StartTime. PlanNo is stored one-based as Index
-        ' + 1.
-        Criteria = String.Format("PlanNo = '{0}' AND PlanName = '{1}' AND Interval = '{2}' AND BackupPath = '{4}' AND PathInfo = '{5}' ", plan.Index + 1, plan.PlanName, plan.PlanInterval, plan.StartTime, plan.DestinationPath, plan.Format)
+        ' match. The loop below picks among them by StartTime, else the first is kept. PlanNo is
+        ' stored one-based as Index + 1.
+        Criteria = String.Format("PlanNo = '{0}' AND PlanName = '{1}' AND Interval = '{2}' AND BackupPath = '{4}' AND PathInfo = '{5}' ", plan.Index + 1, Replace(plan.PlanName, "'", "''"), plan.PlanInterval, plan.StartTime, Replace(plan.DestinationPath, "'", "''"), plan.Format)
 
         If Not m_ResultData.BackupPlans.Rows.Count = 0 Then
             rows = m_ResultData.Tables("BackupPlans").Select(Criteria)
             If rows.Length > 1 Then 'more than one plan found (should never be the case)
                 'this weg extra check, because it can happen that a plan was added with an wrong startTimeSpan and shown twice in the Table
+                BPId = CInt(rows(0)("PlanId"))
                 For Each row In rows
                     Dim st As TimeSpan = CType(row("StartTime"), TimeSpan)
                     If st = plan.StartTime Then

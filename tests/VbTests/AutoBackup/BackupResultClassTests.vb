@@ -46,4 +46,22 @@ Public Class BackupResultClassTests
         Assert.Equal(Nothing, reloaded.GetLastHostBackupTime("127.0.0.3", "C3"))
     End Sub
 
+    <Fact>
+    Public Sub RecordsRunsOfPlanAndStationWithApostrophe()
+        Dim file As String = Path.Combine(m_Folder, "AutoBackupStatus.xml")
+        Dim plan As New stAutoBackupData With {.Index = 1, .PlanName = "Werner's Plan", .PlanInterval = 7, .DestinationPath = Path.Combine(m_Folder, "Halle 3's Sicherung"), .Format = 0}
+        plan.StartTime = New TimeSpan(22, 30, 0)
+        Dim result As New BackupResultClass(file)
+
+        Dim first As DateTime = Now.AddDays(-7)
+        result.AddBackupRunToDatabase(plan, first)
+        result.AddControllerBackupInfo("127.0.0.1", "Fraese 'Nord'", first, enParameterBackupState.Ok, 7)
+        Dim second As DateTime = Now
+        result.AddBackupRunToDatabase(plan, second)
+        result.AddControllerBackupInfo("127.0.0.1", "Fraese 'Nord'", second, enParameterBackupState.NokHdError, 7)
+
+        Assert.Equal(second, result.GetLastBackupTime(plan))
+        Assert.Equal(enParameterBackupState.NokHdError, result.GetLastControllerBackupState("127.0.0.1", "Fraese 'Nord'"))
+    End Sub
+
 End Class
