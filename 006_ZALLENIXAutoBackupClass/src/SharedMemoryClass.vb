@@ -40,7 +40,7 @@ Public Class SharedMemoryClass
     Private Shared ReadOnly m_MonoMappedFile As String = Path.Combine(Path.GetTempPath(), m_MappedFileName.Replace("\", "_"))
 
     Public Sub New(ByVal ProcessTyp As enProcessTyp)
-        If IsNothing(ProcessTyp) Or enProcessTyp.enProcessNotSet Then Throw New ArgumentException
+        If IsNothing(ProcessTyp) Or ProcessTyp = enProcessTyp.enProcessNotSet Then Throw New ArgumentException
         m_ProcessType = ProcessTyp
         If CreateSharedMemory() = True Then
             CheckSharedMemoryChanged()
@@ -57,6 +57,7 @@ Public Class SharedMemoryClass
             If m_SharedMemory.TestBackupState <> value Then
                 If Not IsNothing(m_MutexLock) Then
                     m_MutexLock.WaitOne()
+                    ReadSharedMemory()
                     m_SharedMemory.TestBackupState = value
                     SharedMemoryChanged()
                 End If
@@ -72,6 +73,7 @@ Public Class SharedMemoryClass
             If m_SharedMemory.ActiveBackupPlanNumber <> value Then
                 If Not IsNothing(m_MutexLock) Then
                     m_MutexLock.WaitOne()
+                    ReadSharedMemory()
                     m_SharedMemory.ActiveBackupPlanNumber = value
                     SharedMemoryChanged()
                 End If
@@ -87,6 +89,7 @@ Public Class SharedMemoryClass
             If m_SharedMemory.TestPlanNumber <> value Then
                 If Not IsNothing(m_MutexLock) Then
                     m_MutexLock.WaitOne()
+                    ReadSharedMemory()
                     m_SharedMemory.TestPlanNumber = value
                     SharedMemoryChanged()
                 End If
@@ -103,6 +106,7 @@ Public Class SharedMemoryClass
             If m_SharedMemory.ParameterEditMode <> value Then
                 If Not IsNothing(m_MutexLock) Then
                     m_MutexLock.WaitOne()
+                    ReadSharedMemory()
                     m_SharedMemory.ParameterEditMode = value
                     SharedMemoryChanged()
                 End If

@@ -26,4 +26,20 @@ Public Class SharedMemoryClassTests
         Assert.Equal(editMode, master.ParameterEditMode)
     End Sub
 
+    <Fact>
+    Public Sub SetterKeepsFieldTheOtherSideWroteSinceItsLastPoll()
+        Dim master As New SharedMemoryClass(enProcessTyp.enProcessMaster)
+        Dim client As New SharedMemoryClass(enProcessTyp.ProRemoteClient)
+        Dim plan As Integer = master.BackupPlanNoActive + 1
+        Dim testPlan As Integer = client.TestPlanNo + 1
+
+        ' The client writes before its next poll has read the master's change.
+        master.BackupPlanNoActive = plan
+        client.TestPlanNo = testPlan
+        Threading.Thread.Sleep(1500)
+        Assert.Equal(plan, master.BackupPlanNoActive)
+        Assert.Equal(plan, client.BackupPlanNoActive)
+        Assert.Equal(testPlan, master.TestPlanNo)
+    End Sub
+
 End Class
