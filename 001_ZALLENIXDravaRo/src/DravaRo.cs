@@ -162,7 +162,7 @@ namespace ZALLENIX.DravaRo
             {
                 nState = SFtp_m.UploadFileSFTP(LocalSourceFile, FullDestinationFile);
             }
-            else if (connection == ConnectionType.CONNECTION_TYPE_ERROR)
+            else
             {
                 throw new Exception("No FTP Connection available");
             }

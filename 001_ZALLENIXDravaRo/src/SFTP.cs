@@ -137,16 +137,26 @@ namespace ZALLENIX.DravaRo
                         }
                         catch (Renci.SshNet.Common.SftpPathNotFoundException)
                         {
-                            SFtpClient_m.CreateDirectory(GetFullFolderFromFullFileName(SFtpRemoteDestinationFile));
+                            // CreateDirectory makes only the last folder, so each missing level is created in turn:
+                            string strSFtpRemoteFolder = string.Empty;
+                            foreach (string strFolderPart in strSFtpRemoteDestinationDir.Split('/'))
+                            {
+                                strSFtpRemoteFolder += strFolderPart;
+                                if (strFolderPart.Length > 0 && !SFtpClient_m.Exists(strSFtpRemoteFolder))
+                                    SFtpClient_m.CreateDirectory(strSFtpRemoteFolder);
+                                strSFtpRemoteFolder += "/";
+                            }
                         }
                         // Test of the Directory
                         try
                         {
                             List<FileListInfo> file_list = GetFolderInfoList(strSFtpRemoteDestinationDir);
-                            FileStream fileStreamSource = localFile.OpenRead();
-                            SFtpClient_m.UploadFile(fileStreamSource, SFtpRemoteDestinationFile);
-                            fileSize = fileStreamSource.Length;
-                            fileStreamSource.Close();
+                            using (FileStream fileStreamSource = localFile.OpenRead())
+                            {
+                                SFtpClient_m.UploadFile(fileStreamSource, SFtpRemoteDestinationFile);
+                                fileSize = fileStreamSource.Length;
+                                fileStreamSource.Close();
+                            }
                         }
                         catch (Renci.SshNet.Common.SftpPathNotFoundException)
                         {
@@ -212,7 +222,8 @@ namespace ZALLENIX.DravaRo
         public long FileDownloadSFTP(string SFtpRemoteSourceFile, string LocalDestinationFile)
         {
             long fileSize = 0;
-            string strLocalDestinationFolder = string.Empty;
+            // A bare file name lies in the working directory
+            string strLocalDestinationFolder = ".";
 
             if (SFtpClient_m != null)
             {
@@ -266,6 +277,7 @@ namespace ZALLENIX.DravaRo
                         SftpFile file = (SftpFile)File_;
                         if (!IsPlainFileName(file.Name))
                             continue;
+                        nFolderSize = 0;
                         if (file.IsDirectory == true && file.Name.EndsWith(".") == false)
                         {
                             nFolderSize = FolderDownloadSFTP(file.FullName, LocalDestinationFolder + "\\" + file.Name);
@@ -343,7 +355,8 @@ namespace ZALLENIX.DravaRo
             if (!strFullFileName.EndsWith("/") && strFullFolderName.Length > 0)
             {
                 // Entferne den Dateinamen vom Ordner:
-                strFullFolderName = strFullFolderName.Substring(0, strFullFolderName.LastIndexOf('/'));
+                // (a name without "/" lies in the working directory, given as an empty folder)
+                strFullFolderName = strFullFolderName.Substring(0, Math.Max(strFullFolderName.LastIndexOf('/'), 0));
             }
             return strFullFolderName;
         }

@@ -75,6 +75,46 @@ namespace CSharpTests.DravaRoTests
             Assert.Equal(ConnectionType.CONNECTION_TYPE_NOT_CONNECTED, c.GetState());
             Assert.Throws<Exception>(() => c.GetFileList("/h0/mypara"));
         }
+
+        [Fact]
+        public void FileUpload_BeforeConnect_Throws()
+        {
+            string local = f.NewFolder();
+            File.WriteAllText(local + "/one.txt", "12345");
+            var c = new DravaRo(F.Ssh, F.SftpUser, F.Password);
+            Assert.Throws<Exception>(() => c.ZallenixFileUpload(local + "\\one.txt", "/h0/one.txt"));
+        }
+
+        [Fact]
+        public void SftpFileUpload_CreatesEachMissingFolderLevel()
+        {
+            string disk = f.Disk(F.Ssh), local = f.NewFolder();
+            File.WriteAllText(local + "/one.txt", "12345");
+            var c = new DravaRo(F.Ssh, F.SftpUser, F.Password);
+            c.Connect();
+            Assert.Equal(5, c.ZallenixFileUpload(local + "\\one.txt", "/h0/deep/er/one.txt"));
+            Assert.Equal("12345", File.ReadAllText(disk + "/h0/deep/er/one.txt"));
+            c.Disconnect();
+        }
+
+        [Fact]
+        public void SftpFileDownload_ToABareFileName_WritesIntoTheWorkingDirectory()
+        {
+            string local = f.NewFolder(), current = Environment.CurrentDirectory;
+            var c = new DravaRo(F.Ssh, F.SftpUser, F.Password);
+            c.Connect();
+            try
+            {
+                Environment.CurrentDirectory = local;
+                Assert.Equal(6, c.ZallenixFileDownload("/h0/mypara/b.cfg", "b.cfg"));
+            }
+            finally
+            {
+                Environment.CurrentDirectory = current;
+                c.Disconnect();
+            }
+            Assert.Equal("bravo!", File.ReadAllText(local + "/b.cfg"));
+        }
     }
 
     public class FileListInfoTests
