@@ -159,22 +159,24 @@ namespace ZALLENIX.DravaRo
                     ftpWebRequest_m.Method = WebRequestMethods.Ftp.UploadFile;
                     ftpWebRequest_m.Credentials = new NetworkCredential(strUser_m, strPassword_m);
 
-                    FileStream fileStreamSource = localFile.OpenRead();
-                    Stream FtpStreamDestination = ftpWebRequest_m.GetRequestStream();
-                    int Length = 1024;
-                    byte[] buffer = new byte[Length];
-                    int bytesRead = 0;
-
-                    do
+                    using (FileStream fileStreamSource = localFile.OpenRead())
+                    using (Stream FtpStreamDestination = ftpWebRequest_m.GetRequestStream())
                     {
-                        bytesRead = fileStreamSource.Read(buffer, 0, Length);
+                        int Length = 1024;
+                        byte[] buffer = new byte[Length];
+                        int bytesRead = 0;
 
-                        FtpStreamDestination.Write(buffer, 0, bytesRead);
-                        nState += bytesRead;
+                        do
+                        {
+                            bytesRead = fileStreamSource.Read(buffer, 0, Length);
+
+                            FtpStreamDestination.Write(buffer, 0, bytesRead);
+                            nState += bytesRead;
+                        }
+                        while (bytesRead != 0);
+                        fileStreamSource.Close();
+                        FtpStreamDestination.Close();
                     }
-                    while (bytesRead != 0);
-                    fileStreamSource.Close();
-                    FtpStreamDestination.Close();
                 }
                 else
                 {
@@ -213,7 +215,7 @@ namespace ZALLENIX.DravaRo
                 DirectoryInfo[] di = localFolder.GetDirectories();
                 for (int i = 0; di.Length > i; i++)
                 {
-                    nState_Folder = UploadFolderFtp(LocalSourceFolder + "\\" + di[i].Name, FtpDestinationFolder + "/" + di[i].Name); //recursion
+                    nState_Folder = UploadFolderFtp(LocalSourceFolder + "\\" + di[i].Name, FtpDestinationFolder + di[i].Name); //recursion
 
                     if (nState_Folder >= 0)
                         nState += nState_Folder;
@@ -223,6 +225,10 @@ namespace ZALLENIX.DravaRo
                         break;
                     }
                 }
+            }
+            else
+            {
+                nState = -2;
             }
 
             return nState;
@@ -234,7 +240,8 @@ namespace ZALLENIX.DravaRo
             FtpWebResponse response = null;
             Stream responseStream = null;
             FileStream writeStream = null;
-            string strLocalDestinationFolder = string.Empty;
+            // A bare file name lies in the working directory
+            string strLocalDestinationFolder = ".";
 
             FtpSourceFile = FormatFtpFileFormat(FtpSourceFile);
             // Find out PATH without FileName
@@ -257,29 +264,35 @@ namespace ZALLENIX.DravaRo
                 //Read the file from the server & write to destination
                 //using file stream
 
-                response = (FtpWebResponse)ftpWebRequest_m.GetResponse();
-
-                responseStream = response.GetResponseStream();
-                writeStream = new FileStream(LocalDestinationFile, FileMode.Create);
-
-                int Length = 2048;
-                byte[] buffer = new byte[Length];
-                int bytesRead = 0;
-
-                do
+                try
                 {
-                    bytesRead = responseStream.Read(buffer, 0, buffer.Length);
-                    writeStream.Write(buffer, 0, bytesRead);
-                    totalBytes = totalBytes + bytesRead;
-                }
-                while (bytesRead > 0);
-                writeStream.Close();
-                if (response != null)
-                    response.Close();
-                if (writeStream != null)
+                    response = (FtpWebResponse)ftpWebRequest_m.GetResponse();
+
+                    responseStream = response.GetResponseStream();
+                    writeStream = new FileStream(LocalDestinationFile, FileMode.Create);
+
+                    int Length = 2048;
+                    byte[] buffer = new byte[Length];
+                    int bytesRead = 0;
+
+                    do
+                    {
+                        bytesRead = responseStream.Read(buffer, 0, buffer.Length);
+                        writeStream.Write(buffer, 0, bytesRead);
+                        totalBytes = totalBytes + bytesRead;
+                    }
+                    while (bytesRead > 0);
                     writeStream.Close();
-                if (responseStream != null)
-                    responseStream.Close();
+                }
+                finally
+                {
+                    if (response != null)
+                        response.Close();
+                    if (writeStream != null)
+                        writeStream.Close();
+                    if (responseStream != null)
+                        responseStream.Close();
+                }
             }
             else
             {
