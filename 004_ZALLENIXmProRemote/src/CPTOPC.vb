@@ -121,7 +121,7 @@ Public Class CPTOPC
         Try
             If OpcConnected Then
                 Dim opcItem As OPCItem
-                For iCount As Integer = 0 To OPCMyGroup.OPCItems.Count - 1
+                For iCount As Integer = 1 To OPCMyGroup.OPCItems.Count
 
                     opcItem = OPCMyGroup.OPCItems(iCount)
                     opcItem.Read(2)
@@ -247,13 +247,13 @@ Public Class CPTOPC
         Try
 
             ' The timer is stopped while reading so a slow server cannot cause overlapping ticks.
-            ' It restarts after the loop.
+            ' It restarts in Finally, also after a failed read.
             tmrOpcRefresh.Stop()
 
             If OpcConnected Then
                 Dim opcItem As OPCItem
 
-                For iCount As Integer = 0 To OPCMyGroup.OPCItems.Count - 1
+                For iCount As Integer = 1 To OPCMyGroup.OPCItems.Count
 
                     opcItem = OPCMyGroup.OPCItems(iCount)
                     opcItem.Read(2)
@@ -271,12 +271,13 @@ Public Class CPTOPC
                 Next
 
             End If
-            tmrOpcRefresh.Start()
 
 
         Catch ex As Exception
             RaiseEvent ErrorMsg(m_ResMgr.GetString("OpcItemsReadError", ci) & ex.Message)
             m_Log.Log(ex.ToString, LogLevelEnum.Error, "")
+        Finally
+            tmrOpcRefresh.Start()
         End Try
     End Sub
 

@@ -3,7 +3,8 @@
 // and their values, set by a test, or at start through the environment variable
 // OPCAUTOMATION_ITEMS="ItemID=Value;ItemID=Value" (read at Connect). Reads answer with those values;
 // an item ID it does not hold is refused by AddItems with OPC_E_UNKNOWNITEMID, as a server does.
-// The AddItems arrays hold entries 1..numItems; OPCItems is indexed 0..Count-1, as CPTOPC reads it.
+// The AddItems arrays hold entries 1..numItems; OPCItems is indexed 1..Count, as the automation
+// wrapper's collections are.
 // Only the members CPTOPC calls.
 using System;
 using System.Collections.Concurrent;
@@ -74,7 +75,8 @@ namespace OPCAutomation
 
         public int Count => m_Items.Count;
 
-        public OPCItem this[int index] => m_Items[index];
+        // 1-based, as every collection of the automation wrapper.
+        public OPCItem this[int index] => m_Items[index - 1];
 
         // itemIDs and clientHandles hold entries 1..numItems; the results are filled the same way.
         public void AddItems(int numItems, Array itemIDs, Array clientHandles, out Array serverHandles, out Array errors)

@@ -64,6 +64,25 @@ Public Class OpcAndClientTests
     End Sub
 
     <Fact>
+    Public Sub CptOpcKeepsPollingAfterATickThatFailed()
+        OPCServer.Items("OpcAndClientTests.Polled") = 1
+        ' An item without a value makes each tick fail after the first item was read.
+        OPCServer.Items("OpcAndClientTests.Empty") = Nothing
+        Dim updates As New List(Of String)
+        Dim opc As New CPTOPC("OpcStandIn", {"OpcAndClientTests.Polled", "OpcAndClientTests.Empty"}, m_Log)
+        AddHandler opc.UpdateValues, Sub(key, value) updates.Add(key & "=" & value)
+
+        opc.ConnectOpc()
+        Dim first As Boolean = Polled(updates, "OpcAndClientTests.Polled=1")
+        OPCServer.Items("OpcAndClientTests.Polled") = 2
+        Dim second As Boolean = Polled(updates, "OpcAndClientTests.Polled=2")
+        opc.DisconnectOpc()
+
+        Assert.True(first)
+        Assert.True(second)
+    End Sub
+
+    <Fact>
     Public Sub StartRemoteTcpIpStartsServerAndClientWithUserRightsAndStopRemoteEndsTheClient()
         ZALLENIX.mProRemote.My.MySettings.Default.StartXiSeverWithDebug = True
         Dim controller As New mPro(m_Log) With {.HostName = "127.0.0.50"}
@@ -128,6 +147,17 @@ Public Class OpcAndClientTests
             Threading.Thread.Sleep(100)
         Loop While watch.ElapsedMilliseconds < 10000
         Return Nothing
+    End Function
+
+    ''' <summary>Lets the one-second polling timer tick (on this thread) until the update arrived, for at most 5 s.</summary>
+    Private Shared Function Polled(updates As List(Of String), update As String) As Boolean
+        Dim watch As Stopwatch = Stopwatch.StartNew()
+        While Not updates.Contains(update)
+            If watch.ElapsedMilliseconds > 5000 Then Return False
+            Windows.Forms.Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        End While
+        Return True
     End Function
 
     ''' <summary>The arguments the stand-in with that name and process id wrote.</summary>
