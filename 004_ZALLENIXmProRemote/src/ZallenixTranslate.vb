@@ -240,7 +240,7 @@ Public Class ZallenixTranslate
       If Control.Columns.Item(i).GetType.Equals(GetType(DataGridViewButtonColumn)) Then
         Dim btcColumn As DataGridViewButtonColumn = Control.Columns.Item(i)
         btcColumn.Text = TranslateText(btcColumn.Text)
-        btcColumn.HeaderText = TranslateText(btcColumn.Text)
+        btcColumn.HeaderText = TranslateText(btcColumn.HeaderText)
       ElseIf Control.Columns.Item(i).GetType.Equals(GetType(DataGridViewTextBoxColumn)) Then
         Dim tbcColumn As DataGridViewTextBoxColumn = Control.Columns.Item(i)
         tbcColumn.HeaderText = TranslateText(tbcColumn.HeaderText)

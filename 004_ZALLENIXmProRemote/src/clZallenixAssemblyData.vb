@@ -206,11 +206,14 @@ Public Class clZallenixAssemblyData
             BaseComponent.SapNumber = NewComponents.SapNumber And
             BaseComponent.UniqueSerialNumber = NewComponents.UniqueSerialNumber Then   'Treffer dann die Unterstrukturen anfügen
             ' ReDim without Preserve discards the matched node's children and leaves every slot
-            ' empty, so each recursive call takes the new child through the empty-node branch.
-            ReDim BaseComponent.t(NewComponents.t.Length - 1)
-            For i As Integer = 0 To NewComponents.t.Length - 1
-                AddNewComponent(BaseComponent.t(i), NewComponents.t(i))
-            Next
+            ' empty, so each recursive call takes the new child through the empty-node branch. A
+            ' component without assembled components keeps the children it has.
+            If Not IsNothing(NewComponents.t) Then
+                ReDim BaseComponent.t(NewComponents.t.Length - 1)
+                For i As Integer = 0 To NewComponents.t.Length - 1
+                    AddNewComponent(BaseComponent.t(i), NewComponents.t(i))
+                Next
+            End If
             Ok = True
         ElseIf BaseComponent.PartType = ZallenixAssemblyDataPartTyp.Unknown And
             BaseComponent.SapNumber = String.Empty And
@@ -235,6 +238,7 @@ Public Class clZallenixAssemblyData
     ''' The root gets an empty child array rather than Nothing.
     ''' </summary>
     Private Sub ResetData()
+        m_XmlDateStamp = Date.MinValue
         m_BaseComponent.PartType = ZallenixAssemblyDataPartTyp.Unknown
         m_BaseComponent.SapNumber = Nothing
         m_BaseComponent.UniqueSerialNumber = Nothing
@@ -348,7 +352,7 @@ Public Class clZallenixAssemblyData
         If component.PartType = ZallenixAssemblyDataPartTyp.Software AndAlso
             Not IsNothing(baseComponent) AndAlso
             (baseComponent.PartType = ZallenixAssemblyDataPartTyp.Software) Then
-            If component.SapNumber.StartsWith("MPPCC") Then
+            If component.SapNumber <> "" AndAlso component.SapNumber.StartsWith("MPPCC") Then
                 res = component.SapNumber.Substring("MPPCC".Length).Trim()
             End If
         Else
@@ -370,6 +374,7 @@ Public Class clZallenixAssemblyData
     ''' </summary>
     Private Sub ValidateXml(XmlDoc As Xml.XmlDocument)
         Dim eventHandler As Xml.Schema.ValidationEventHandler
+        m_ValidateError = False
         XmlDoc.Schemas.Add(Nothing, Application.StartupPath & "\ZallenixAssemblyData-1.0.xsd")
         eventHandler = AddressOf Me.verifyErrors
         XmlDoc.Validate(eventHandler)

@@ -97,7 +97,7 @@ Partial Public Class frmMain
 						End If
 
 						' This inner Try keeps a parse error local. It logs the raw data and
-						' still reaches Disconnect below.
+						' the node's cells are still refreshed below.
 						Try
 							If My.Settings.SaveControllerInfo Then
 								' The controller-info log is created once on first use and
@@ -117,8 +117,6 @@ Partial Public Class frmMain
 						Catch ex As Exception
 							m_Log.Log($"Controller: {NodeKey} IP: {strIp}: Error while parsing XML-File: {vbNewLine}{ex}{vbNewLine}Data: {Data}", LogLevelEnum.error)
 						End Try
-
-						RemoteShell.Disconnect()
 					Else
 						m_Log.Log($"Controller: {NodeKey} IP: {strIp}: Module swUpdateGenerateReport not loaded on Client! Generating SwUpdateReport is not possible.", LogLevelEnum.Warning)
 					End If
@@ -153,6 +151,8 @@ Partial Public Class frmMain
 		Catch ex As Exception
 			' Any failure is only logged for this controller. Nothing is shown to the user.
 			m_Log.Log($"Controller: {NodeKey} IP: {strIp}: {vbNewLine}{ex.ToString}", LogLevelEnum.error)
+		Finally
+			If Not IsNothing(RemoteShell) Then RemoteShell.Disconnect()
 		End Try
 	End Sub
 

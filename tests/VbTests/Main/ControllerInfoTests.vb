@@ -194,6 +194,88 @@ Public Class ControllerInfoTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub StationWithoutTheReportModuleIsDisconnectedAfterTheRefresh()
+        Dim station As UltraTreeNode = OpenMain("127.0.0.57")(0)
+        File.Delete(Path.Combine(m_Folder, "127.0.0.57", "h0", "MPRO", "SwUpdate", "swUpdateGenerateReport"))
+
+        Dim lastRun As String = m_Main.TreeStatusBar.Panels("LastRunTime").Text
+        Dim panels As List(Of Object) = m_Main.TreeStatusBar.Panels.Cast(Of Object).ToList()
+        m_Main.TreeStatusBar.Items(panels.IndexOf(m_Main.TreeStatusBar.Panels("btnStartNextRun"))).PerformClick()
+        Assert.True(WaitFor(Function() m_Main.TreeStatusBar.Panels("LastRunTime").Text <> lastRun))
+
+        ' No telnet session to the controller is left open.
+        Assert.DoesNotContain(Net.NetworkInformation.IPGlobalProperties.GetIPGlobalProperties().GetActiveTcpConnections(),
+                              Function(c) c.RemoteEndPoint.Equals(New Net.IPEndPoint(Net.IPAddress.Parse("127.0.0.57"), 23)) AndAlso c.State = Net.NetworkInformation.TcpState.Established)
+    End Sub
+
+    <Fact>
+    Public Sub ReportRecordOfAKnownComponentWithoutAssembledComponentsIsRead()
+        Dim data As New clZallenixAssemblyData
+        data.ReadXmlDataString(Report(Record("ControllerComplete,4500100,SN1001", "ControllerMainboard,4500200,MB2002"),
+                                      Record("ControllerMainboard,4500200,MB2002")))
+
+        Assert.Equal({"SN1001", "4500200"}, {data.getControllerSerialNumber, data.getControllerSapNumber})
+    End Sub
+
+    <Fact>
+    Public Sub ReportSoftwareWithoutSapNumberBelowSoftwareIsSkipped()
+        Dim data As New clZallenixAssemblyData
+        data.ReadXmlDataString(Report(Record("ControllerComplete,4500100,SN1001", "ControllerMainboard,4500200,MB2002"),
+                                      Record("ControllerMainboard,4500200,MB2002", "Software,Sysdisk 2.4,"),
+                                      Record("Software,Sysdisk 2.4,", "Software,,", "Software,MPPCC 1.2,")))
+
+        Assert.Equal("1.2", data.getControllerMppccVersion)
+    End Sub
+
+    <Fact>
+    Public Sub ValidReportIsReadAfterOneThatFailedValidation()
+        Dim data As New clZallenixAssemblyData
+        data.ReadXmlDataString("<ZallenixAssemblyData><Unknown/></ZallenixAssemblyData>")
+        data.ReadXmlDataString(Report(Record("ControllerComplete,4500100,SN1001", "ControllerMainboard,4500200,MB2002")))
+
+        Assert.Equal("SN1001", data.getControllerSerialNumber)
+    End Sub
+
+    <Fact>
+    Public Sub SecondReportBringsItsOwnDate()
+        Dim data As New clZallenixAssemblyData
+        data.ReadXmlDataString(Report(Record("ControllerComplete,4500100,SN1001", "ControllerMainboard,4500200,MB2002")).Replace("2026-01-05", "2026-01-04"))
+        data.ReadXmlDataString(Report(Record("ControllerComplete,4500100,SN1001", "ControllerMainboard,4500200,MB2002")))
+
+        Assert.Equal(New Date(2026, 1, 5, 10, 0, 0), data.getDate)
+    End Sub
+
+    <Fact>
+    Public Sub TranslatedButtonColumnKeepsItsOwnHeader()
+        Using form As New Form, grid As New DataGridView
+            grid.Columns.Add(New DataGridViewButtonColumn With {.Name = "Abort", .HeaderText = "IP_Adresse", .Text = "Abbruch"})
+            form.Controls.Add(grid)
+            m_Translate.TranslateForm(form)
+
+            Dim column As DataGridViewButtonColumn = CType(grid.Columns("Abort"), DataGridViewButtonColumn)
+            Assert.Equal({m_Translate.TranslateText("IP_Adresse"), m_Translate.TranslateText("Abbruch")}, {column.HeaderText, column.Text})
+        End Using
+    End Sub
+
+    ''' <summary>An assembly report as swUpdateGenerateReport -c gives it.</summary>
+    Private Shared Function Report(ParamArray records() As String) As String
+        Return "<ZallenixAssemblyData>" & String.Concat(records) & "</ZallenixAssemblyData>"
+    End Function
+
+    ''' <summary>
+    ''' A record dated 2026-01-05 10:00 of a base component and its assembled components, each given
+    ''' as "PartType,SapNumber,UniqueSerialNumber" (an empty part gives an empty element).
+    ''' </summary>
+    Private Shared Function Record(base As String, ParamArray components() As String) As String
+        Dim component = Function(tag As String, parts As String)
+                            Dim f() As String = parts.Split(","c)
+                            Return "<" & tag & "><UniqueSerialNumber>" & f(2) & "</UniqueSerialNumber><SapNumber>" & f(1) & "</SapNumber><PartType>" & f(0) & "</PartType></" & tag & ">"
+                        End Function
+        Return "<Record><Date>2026-01-05T10:00:00</Date>" & component("BaseComponent", base) &
+            If(components.Length = 0, "", "<AssembledComponents>" & String.Concat(components.Select(Function(c) component("Component", c))) & "</AssembledComponents>") & "</Record>"
+    End Function
+
     ''' <summary>
     ''' Starts the main window as the program does, on a tree Werk / Halle / one station per address
     ''' (each with a stand-in), and waits for the first refresh run. Returns the station nodes.
