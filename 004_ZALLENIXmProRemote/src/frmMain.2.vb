@@ -616,7 +616,7 @@ Partial Public Class frmMain
 
                                 ' not vital to have two different notices about version-differences for 
                                 ' different files trying to access the same xibase-version on the same machine
-                                xiBase_local_appData = FileVersionInfo.GetVersionInfo(Allgemein.AppPath & "\XIBASE9\BIN32\XiLinkC.exe")
+                                xiBase_local_appData = FileVersionInfo.GetVersionInfo(myFileInfo.FullName)
 
                                 ' FileVersion strings are compared exactly. The header line is
                                 ' added once, then one line per mismatching entry, and everything

@@ -214,6 +214,7 @@ Partial Public Class frmMain
                 End If
             End While
         End If
+        myLoginForm.Dispose()
 
         If bAccessAllowed = True Then
             Dim myEinstForm As New frmEinstellungen(m_Log, m_ZallenixTranslate, m_BackupServiceState)
@@ -252,6 +253,7 @@ Partial Public Class frmMain
                     End SyncLock
                 End If
             End If
+            myEinstForm.Dispose()
         End If
     End Sub
 
@@ -365,6 +367,11 @@ Partial Public Class frmMain
                             'Suche in <AssembledComponents> nach <Component>
                             While aktChildNode IsNot Nothing
                                 'Untere Ebene
+                                strSwComponentSapNr = String.Empty
+                                strSwComponentSerialNr = String.Empty
+                                strSwComponentRootType = String.Empty
+                                strSwComponentName = String.Empty
+                                strSwComponentVersion = String.Empty
                                 aktComponentNode = aktChildNode.FirstChild
                                 While aktComponentNode IsNot Nothing
                                     'Unterste Ebene

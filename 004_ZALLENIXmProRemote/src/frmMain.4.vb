@@ -283,7 +283,7 @@ Partial Public Class frmMain
 							m_Rootfolder = My.Settings.DefaultParameterBackupPath
 						End If
 						If m_Rootfolder = "" Then
-							m_Rootfolder = 0
+							m_Rootfolder = Environment.GetFolderPath(Environment.SpecialFolder.Desktop)
 						End If
 						Dialog.SelectedPath = m_Rootfolder
 						' Only the first selected node is backed up, even when several are

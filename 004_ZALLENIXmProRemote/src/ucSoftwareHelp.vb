@@ -161,8 +161,10 @@ Public Class ucSoftwareHelp
         firstItem.Text = sText
         ' The full path is kept as Key so a click can open the file with its associated program.
         firstItem.Key = sLink
-        firstItem.Settings.AppearancesLarge.Appearance.Image = Icon.ExtractAssociatedIcon(sLink).ToBitmap
-        firstItem.Settings.AppearancesSmall.Appearance.Image = Icon.ExtractAssociatedIcon(sLink).ToBitmap
+        Using FileIcon As Icon = Icon.ExtractAssociatedIcon(sLink)
+            firstItem.Settings.AppearancesLarge.Appearance.Image = FileIcon.ToBitmap
+            firstItem.Settings.AppearancesSmall.Appearance.Image = FileIcon.ToBitmap
+        End Using
 
         DokuBar.Groups(0).Items.AddRange(New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem() {firstItem})
 
