@@ -23,8 +23,8 @@ Public Class clSaveLoadTreeView
     ''' Saves only the active node's cells, and nothing when no node is active.
     ''' </summary>
     Public Sub SaveMProTreeView(TreeAuswahl As Infragistics.Win.UltraWinTree.UltraTree)
-        dsTreeView.Clear()
         If Not IsNothing(TreeAuswahl.ActiveNode) Then
+            dsTreeView.Clear()
             For i As Integer = 0 To TreeAuswahl.ActiveNode.Cells.Count - 1
                 Dim Cell As Infragistics.Win.UltraWinTree.UltraTreeNodeCell = TreeAuswahl.ActiveNode.Cells(i)
                 Dim pos As Integer = Cell.Column.Index

@@ -281,19 +281,16 @@ Partial Public Class frmEinstellungen
 
         If SelNodeKey.StartsWith("STATION;") Then    'ist der aktuell gelöschte Node eine Station , dann die Key einzeln 
 
-            For Each CurrentNode As UltraTreeNode In AktNode.Nodes
-
-                If Not IsNothing(m_AutoBackupPara.AutoBackupSettings(iIndexPlan).Controllers) Then
-                    For Index = m_AutoBackupPara.AutoBackupSettings(iIndexPlan).Controllers.Length - 1 To 0 Step -1
-                        ipAddress = Mid(AktNode.Key, 14).Split(";"c)(0)
-                        ' Matching is by address alone, so every controller entry in this plan
-                        ' with that address is deleted, whatever its name.
-                        If m_AutoBackupPara.AutoBackupSettings(iIndexPlan).Controllers(Index).IpAddress = ipAddress Then
-                            m_AutoBackupPara.DeleteController(iIndexPlan, m_AutoBackupPara.AutoBackupSettings(iIndexPlan).Controllers(Index).Name, m_AutoBackupPara.AutoBackupSettings(iIndexPlan).Controllers(Index).IpAddress)
-                        End If
-                    Next
-                End If
-            Next
+            If Not IsNothing(m_AutoBackupPara.AutoBackupSettings(iIndexPlan).Controllers) Then
+                For Index = m_AutoBackupPara.AutoBackupSettings(iIndexPlan).Controllers.Length - 1 To 0 Step -1
+                    ipAddress = Mid(AktNode.Key, 14).Split(";"c)(0)
+                    ' Matching is by address alone, so every controller entry in this plan
+                    ' with that address is deleted, whatever its name.
+                    If m_AutoBackupPara.AutoBackupSettings(iIndexPlan).Controllers(Index).IpAddress = ipAddress Then
+                        m_AutoBackupPara.DeleteController(iIndexPlan, m_AutoBackupPara.AutoBackupSettings(iIndexPlan).Controllers(Index).Name, m_AutoBackupPara.AutoBackupSettings(iIndexPlan).Controllers(Index).IpAddress)
+                    End If
+                Next
+            End If
         Else    'wenn der zu löschende Node eine Linie ist dann inkl. der vorhanden Substationen delete
 
             ' Lines and groups recurse, so stations at any depth below the deleted node are
@@ -365,7 +362,7 @@ Partial Public Class frmEinstellungen
 
                         If linie1.txtName.Text <> String.Empty Then
                             AktNode.Text = linie1.txtName.Text
-                            AktNode.Key = AktNode.RootNode.Key & "_n_" & linie1.txtName.Text
+                            AktNode.Key = If(AktNode.Parent Is Nothing, "mn_", AktNode.Parent.Key & "_n_") & linie1.txtName.Text
                             StatusBarMsg(String.Format(m_ZallenixTranslate.Translatetext("ChangeItem"), AktNode.Text), LogLevelEnum.Release)
                         End If
                     End If

@@ -126,14 +126,12 @@ Partial Public Class frmEinstellungen
         sNodeKey = AktNode.Key.ToString
 
         If sNodeKey.StartsWith("STATION;") Then
-            ' Found can only be set inside this loop, so a station with no child nodes never
-            ' matches, even when its address is right.
-            For Each OldNode As Infragistics.Win.UltraWinTree.UltraTreeNode In AktNode.Nodes
-                Dim sNodeIp = Mid(AktNode.Key, 14).Split(";"c)(0)
-                If m_AutoBackupPara.AutoBackupSettings(iIndexPlan).Controllers(iIndexStation).IpAddress = sNodeIp Then
-                    Found = True
-                End If
-            Next
+            ' The address comes from the station key, so a station matches with or without its
+            ' parameter node, e.g. one just added by the import.
+            Dim sNodeIp = Mid(AktNode.Key, 14).Split(";"c)(0)
+            If m_AutoBackupPara.AutoBackupSettings(iIndexPlan).Controllers(iIndexStation).IpAddress = sNodeIp Then
+                Found = True
+            End If
             Exit Sub
         End If
 
@@ -150,9 +148,6 @@ Partial Public Class frmEinstellungen
             If Not IsNothing(m_AutoBackupPara.AutoBackupSettings(iIdx).Controllers) Then
                 For iCon As Integer = m_AutoBackupPara.AutoBackupSettings(iIdx).Controllers.Length - 1 To 0 Step -1
                     Dim bFound As Boolean = False
-                    ' Child nodes are still present at this point because btnOK_Click calls this
-                    ' before DeleteControllerNode. Reversing that order would make every
-                    ' controller look missing and delete it.
                     For Each StationNode As Infragistics.Win.UltraWinTree.UltraTreeNode In TreeConfig.Nodes
                         CheckBackupControllerNotInNode(StationNode, iIdx, iCon, bFound)
                     Next
@@ -162,9 +157,6 @@ Partial Public Class frmEinstellungen
                 Next
             End If
         Next
-        ' This save runs while station nodes still carry their parameter children, so the tree
-        ' files written here include them.
-        SaveParameters()
     End Sub
 
     Private Sub btnOK_Click(sender As Object, e As System.EventArgs) Handles btnOK.Click

@@ -197,14 +197,9 @@ Partial Public Class frmEinstellungen
     End Function
     ''' <summary>
     ''' Each assignment raises CheckedChanged. That handler checks the controller name again
-    ''' whenever all four boxes are clear at that moment.
+    ''' whenever all four boxes are clear at that moment, so the controller name is set last.
     ''' </summary>
     Private Sub SetBackupFolderSettings(iBackupFormat As Integer)
-        If iBackupFormat And 1 Then
-            cbControllerName.Checked = True
-        Else
-            cbControllerName.Checked = False
-        End If
         If iBackupFormat And 2 Then
             cbIpAddress.Checked = True
         Else
@@ -219,6 +214,11 @@ Partial Public Class frmEinstellungen
             cbTime.Checked = True
         Else
             cbTime.Checked = False
+        End If
+        If iBackupFormat And 1 Then
+            cbControllerName.Checked = True
+        Else
+            cbControllerName.Checked = False
         End If
     End Sub
 
@@ -680,7 +680,7 @@ Partial Public Class frmEinstellungen
         Try
             listAutoBackupParameter = m_AutoBackupPara.AutoBackupSettings
             If Not (iActiveBackupPlan < 0) Then
-                If (iActiveBackupPlan <= listAutoBackupParameter.Length And
+                If (iActiveBackupPlan < listAutoBackupParameter.Length AndAlso
                     Not (IsNothing(listAutoBackupParameter(iActiveBackupPlan).Controllers))) Then
                     'Plan ist aktiv, wenn es Controller für den Service gibt
                     m_TestBackupPlan = GetActiveTestPlan(iActiveBackupPlan)

@@ -110,16 +110,12 @@ Public Class ucBackupPlan
 
     ''' <summary>
     ''' 0 is read as 1, controller name only. Each Checked change can raise CheckedChanged and
-    ''' rebuild the example label.
+    ''' rebuild the example label. The controller name is set last, as the handler checks it
+    ''' again whenever the other steps leave no box checked.
     ''' </summary>
     Public Sub SetBackupFolderSettingsForService(ByVal iBackupFormat As Integer)
         If iBackupFormat = 0 Then
             iBackupFormat = 1
-        End If
-        If (iBackupFormat And &H1) <> 0 Then
-            cbControllerNameService.Checked = True
-        Else
-            cbControllerNameService.Checked = False
         End If
         If (iBackupFormat And &H2) <> 0 Then
             cbIpAddressService.Checked = True
@@ -135,6 +131,11 @@ Public Class ucBackupPlan
             cbTimeService.Checked = True
         Else
             cbTimeService.Checked = False
+        End If
+        If (iBackupFormat And &H1) <> 0 Then
+            cbControllerNameService.Checked = True
+        Else
+            cbControllerNameService.Checked = False
         End If
     End Sub
 

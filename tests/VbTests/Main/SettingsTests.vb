@@ -219,10 +219,9 @@ Public Class SettingsTests
                           End Sub)
         Click(f, "btnTorqueNetImport")
         Assert.Equal("Hall", Node(f, "STATION;Host:127.0.0.43").Parent.Text)
-        ' OK writes the tree for this user and, allowed to overwrite it (asked twice), the network copy.
+        ' OK writes the tree for this user and, allowed to overwrite it, the network copy.
         M(f, "txtStationPfad").Text = Path.Combine(m_Folder, "net.xml")
         File.WriteAllText(Path.Combine(m_Folder, "net.xml"), "old")
-        m_Answers.Enqueue(Sub(d) d.DialogResult = DialogResult.Yes)
         m_Answers.Enqueue(Sub(d) d.DialogResult = DialogResult.Yes)
         Click(f, "btnOK")
 
@@ -327,7 +326,7 @@ Public Class SettingsTests
         Assert.Equal(1, Node(f, "mn_Line1_n_Cell1").Nodes.Count)
         Click(f, "btnOK")
         Assert.Equal({"127.0.0.41"}, Ips(Plans(0)))
-        ' A line renamed to Line9 keeps its key; a new line Line9 clashes by name, not by key.
+        ' A line renamed to Line9 takes the key of a line Line9; a new line Line9 is refused by its name.
         Node(f, "mn_Line1").Selected = True
         Answer("btnOk", "txtName", "Line9")
         Click(f, "btnEdit")
@@ -372,6 +371,8 @@ Public Class SettingsTests
         Click(BuildStations("127.0.0.40"), "btnOK")
         S.OpcOn = True
         S.OpcUserLevelKey = "Level"
+        ' The rights file the settings name is there already.
+        File.Copy(Path.Combine(Allgemein.AppDataPathCurrentUser(), "Benutzerrechte.xml"), Path.Combine(m_Folder, "Benutzerrechte.xml"))
         OPCAutomation.OPCServer.Items("Level") = "9"
         Dim main As New frmMain()
         Dim opc As New CPTOPC(S.OpcServer, {"Level"}, m_Log)
@@ -395,5 +396,68 @@ Public Class SettingsTests
         Assert.Equal("en-US", S.CultureInfo)
         Assert.Equal("Station 127.0.0.40", Node(main, "mn_Line1_n_Cell1", "TreeAuswahl").Nodes(0).Text)
         main.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub RenamedLineAndGroupTakeTheKeysOfTheirAdding()
+        Dim f As frmEinstellungen = BuildStations()
+        Node(f, "mn_Line1_n_Cell1").Selected = True
+        Answer("btnOk", "txtName", "Sub1")
+        Click(f, "btnAddNode")
+        Answer("btnOk", "txtName", "Sub2")
+        Click(f, "btnEdit")
+        Node(f, "mn_Line1").Selected = True
+        Answer("btnOk", "txtName", "Line9")
+        Click(f, "btnEdit")
+        Assert.Equal({"Sub2", "Line9"}, {Node(f, "mn_Line1_n_Cell1_n_Sub2")?.Text, Node(f, "mn_Line9")?.Text})
+    End Sub
+
+    <Fact>
+    Public Sub ImportedStationsKeepTheirPlanOnOkAndLeaveItWhenDeleted()
+        Click(BuildStations("127.0.0.40", "127.0.0.41"), "btnOK")
+        Dim f As frmEinstellungen = OpenSettings()
+        Assign(f, 0, "mn_Line1")
+        ' The import replaces the cell's stations by ones with the same addresses, without parameter nodes.
+        Dim import As String = Path.Combine(m_Folder, "torquenet.xml")
+        File.WriteAllText(import, "<Rows><Row><Name>Robot</Name><Ip_Address>127.0.0.40</Ip_Address></Row>" &
+                                  "<Row><Name>Press</Name><Ip_Address>127.0.0.41</Ip_Address></Row></Rows>")
+        Node(f, "mn_Line1_n_Cell1").Selected = True
+        m_Answers.Enqueue(Sub(d) d.DialogResult = DialogResult.OK)
+        m_Answers.Enqueue(Sub(d)
+                              M(M(d, "owner"), "fileNameComboBox").Text = import
+                              M(M(d, "owner"), "openSaveButton").PerformClick()
+                          End Sub)
+        Click(f, "btnTorqueNetImport")
+        Node(f, "STATION;Host:127.0.0.40").Selected = True
+        Click(f, "btnDelete")
+        Assert.Equal(-1, Run(f, "GetBackupPlanForController", "Robot", "127.0.0.40"))
+        Click(f, "btnOK")
+
+        Assert.Equal({"127.0.0.41"}, Ips(Plans(0)))
+    End Sub
+
+    <Fact>
+    Public Sub BackupPlanFolderFormatIsLoadedAsStored()
+        Dim f As frmEinstellungen = OpenSettings()
+        Reveal(f, "TabControlBackup").SelectedIndex = 1
+        Reveal(f, "TabControlBackup").SelectedIndex = 0
+        ' A new plan shows the controller name alone; a stored date-only format replaces it.
+        Assert.Equal(1, f.UcBackupPlan1.GetBackupFolderFormatForService())
+        f.UcBackupPlan1.SetBackupFolderSettingsForService(4)
+        Assert.Equal(4, f.UcBackupPlan1.GetBackupFolderFormatForService())
+    End Sub
+
+    <Fact>
+    Public Sub ConfirmedOverwriteWritesTheRightsFile()
+        S.OpcOn = True
+        Dim network As String = Path.Combine(m_Folder, "Benutzerrechte.xml")
+        File.WriteAllText(network, "old")
+        Dim f As frmEinstellungen = OpenSettings()
+        f.DsBenutzerRecht.Benutzerecht(4)("Verwaltung") = True
+        m_Answers.Enqueue(Sub(d) d.DialogResult = DialogResult.Yes)
+        Click(f, "btnOK")
+
+        Assert.Equal(String.Format(m_Translate.TranslateText("FileExistsOverwrite"), S.UserPath), m_Seen(0))
+        Assert.Equal(File.ReadAllText(Path.Combine(Allgemein.AppDataPathCurrentUser(), "Benutzerrechte.xml")), File.ReadAllText(network))
     End Sub
 End Class
