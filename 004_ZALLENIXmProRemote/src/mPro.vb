@@ -25,8 +25,8 @@ Public Class mPro
     Private m_UserName As String
     Private m_UserRights As Short
     ''' <summary>
-    ''' 0 means no user arguments. SetUserRights stores True, which this Short holds as -1, and
-    ''' nothing here sets it back to 0.
+    ''' 0 means no user arguments. SetUserRights stores True, which this Short holds as -1, for a
+    ''' user name and False (0) for an empty one.
     ''' </summary>
     Private m_UseUserRights As Short
     Private m_SerialPort As SerialPort
@@ -99,7 +99,8 @@ Public Class mPro
                 If ShowLog Then
                     RaiseEvent LogMeldung(String.Format(m_ResMgr.GetString("PingIp", m_Ci), reply.Address.ToString), LogLevelEnum.MasterOnly)
                     RaiseEvent LogMeldung(String.Format(m_ResMgr.GetString("PingTime", m_Ci), reply.RoundtripTime.ToString), LogLevelEnum.MasterOnly)
-                    RaiseEvent LogMeldung(String.Format(m_ResMgr.GetString("PingTTL", m_Ci), reply.Options.Ttl.ToString), LogLevelEnum.MasterOnly)
+                    ' An IPv6 reply carries no options, so it has no TTL to show.
+                    If Not IsNothing(reply.Options) Then RaiseEvent LogMeldung(String.Format(m_ResMgr.GetString("PingTTL", m_Ci), reply.Options.Ttl.ToString), LogLevelEnum.MasterOnly)
                 End If
             Else
                 If ShowLog Then RaiseEvent LogMeldung(String.Format(m_ResMgr.GetString("PingError", m_Ci), reply.Status.ToString), LogLevelEnum.MasterOnly)
@@ -154,16 +155,16 @@ Public Class mPro
                 Else
                     ProgrammDatei = String.Format("-host={0} -e ofmpro -u={1} -b={2}", m_HostName, m_UserRights, m_UserName.Trim)
                 End If
-            End If
-            m_Log.Log(String.Format("XiLinkS Parameter: {0}", ProgrammDatei))
-            Dim TcpIpProzessStart = New ProcessStartInfo("XiLinkS.exe", ProgrammDatei)
+                m_Log.Log(String.Format("XiLinkS Parameter: {0}", ProgrammDatei))
+                Dim TcpIpProzessStart = New ProcessStartInfo("XiLinkS.exe", ProgrammDatei)
 
-            m_ClientProzess = System.Diagnostics.Process.Start(TcpIpProzessStart)
-        End If
-        ' This only checks that a process handle is held. Whether the client keeps running is
-        ' reported by ProcessExited.
-        If Not IsNothing(m_ClientProzess) Then
-            StartRemoteTCPIP = True
+                m_ClientProzess = System.Diagnostics.Process.Start(TcpIpProzessStart)
+                ' This only checks that this start gave a process handle. Whether the client keeps
+                ' running is reported by ProcessExited.
+                If Not IsNothing(m_ClientProzess) Then
+                    StartRemoteTCPIP = True
+                End If
+            End If
         End If
     End Function
 
@@ -355,11 +356,12 @@ Public Class mPro
         'Übergebene Rechte haben zunächst Vorrang
         m_UserRights = ValBenutzerRecht
 
-        ' An empty name leaves the flag as it was and only logs, but the rights value is stored
-        ' either way.
+        ' An empty name clears the flag and logs, so the plain arguments are used; the rights
+        ' value is stored either way.
         If m_UserName <> String.Empty Then
             m_UseUserRights = True
         Else
+            m_UseUserRights = False
             RaiseEvent LogMeldung(m_ResMgr.GetString("UserMissing", m_Ci), LogLevelEnum.LogOnly)
         End If
 

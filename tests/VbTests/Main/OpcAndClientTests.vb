@@ -95,6 +95,25 @@ Public Class OpcAndClientTests
     End Sub
 
     <Fact>
+    Public Sub StartRemoteTcpIpWithoutAHostStartsNoClient()
+        Dim controller As New mPro(m_Log)
+
+        Assert.False(StartIn(controller))
+        Assert.True(controller.ProcessExited())
+    End Sub
+
+    <Fact>
+    Public Sub StartRemoteTcpIpToAnUnresolvableHostAfterAnEarlierSessionReportsFailure()
+        Dim controller As New mPro(m_Log) With {.HostName = "127.0.0.152"}
+        Start(controller, "XiBase9")
+        Dim id As Integer = controller.ClientProcessID
+
+        controller.HostName = "station-unknown.invalid"
+        Assert.False(StartIn(controller))
+        Assert.Equal(id, controller.ClientProcessID)
+    End Sub
+
+    <Fact>
     Public Sub PingControllerAnswersForALocalAddressAndFailsForAnUnreachableOne()
         Dim controller As New mPro(m_Log) With {.HostName = "127.0.0.51"}
         Assert.True(controller.PingController(True))
@@ -128,6 +147,18 @@ Public Class OpcAndClientTests
             Threading.Thread.Sleep(100)
         Loop While watch.ElapsedMilliseconds < 10000
         Return Nothing
+    End Function
+
+    ''' <summary>StartRemoteTCPIP from BIN32 as the working folder; a client it starts is ended by Dispose.</summary>
+    Private Function StartIn(controller As mPro) As Boolean
+        Dim current As String = Environment.CurrentDirectory
+        Environment.CurrentDirectory = m_Bin32
+        Try
+            Return controller.StartRemoteTCPIP()
+        Finally
+            Environment.CurrentDirectory = current
+            If Not controller.ProcessExited() AndAlso Not m_Started.Contains(controller.ClientProcessID) Then m_Started.Add(controller.ClientProcessID)
+        End Try
     End Function
 
     ''' <summary>The arguments the stand-in with that name and process id wrote.</summary>
