@@ -124,10 +124,12 @@ Partial Public Class frmMain
                         sc.Start()
                         ' The TimeSpan counts 100 ns ticks: 5 * 10 ^ 6 = 5,000,000 ticks, so the
                         ' wait is half a second. WaitForStatus throws
-                        ' System.ServiceProcess.TimeoutException when that passes, which the
-                        ' InvalidOperationException handler does not catch, so it reaches the
-                        ' outer handler and the toolbar visibility below is skipped.
-                        sc.WaitForStatus(ServiceControllerStatus.Running, New TimeSpan(5 * 10 ^ 6))
+                        ' System.ServiceProcess.TimeoutException when that passes; a service still
+                        ' starting then is reported below and the toolbar visibility still applied.
+                        Try
+                            sc.WaitForStatus(ServiceControllerStatus.Running, New TimeSpan(5 * 10 ^ 6))
+                        Catch ex As System.ServiceProcess.TimeoutException
+                        End Try
                         sc.Refresh()
                         If sc.Status = ServiceControllerStatus.Running Then
                             m_Log.Log("ZALLENIX Parameter Backup Service started!", LogLevelEnum.Warnung)
@@ -210,7 +212,8 @@ Partial Public Class frmMain
                 End If
             End If
         Catch ex As Exception
-            Log(ex.ToString, LogLevelEnum.Fehler)
+            ' Only to the log book: Log would come back here and throw again.
+            m_Log.Log(ex.ToString, LogLevelEnum.Fehler)
         End Try
     End Sub
 
@@ -347,7 +350,7 @@ Partial Public Class frmMain
                 ' Grafik anpassen, laufend
                 If controller.ProcessExited Then
                     Log(String.Format(m_ZallenixTranslate.TranslateText("RemoteRestart"), sResultTxt), LogLevelEnum.Info)
-                    boResult = controller.StartRemoteTCPIP
+                    boResult = controller.StartRemoteSeriell
                 Else
                     Log(String.Format(m_ZallenixTranslate.TranslateText("RemoteConnected"), sResultTxt), LogLevelEnum.Info)
                     MsgBox(String.Format(m_ZallenixTranslate.TranslateText("RemoteConnected"), sResultTxt))

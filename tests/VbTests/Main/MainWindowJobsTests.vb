@@ -127,6 +127,23 @@ Public Class MainWindowJobsTests
     End Sub
 
     <Fact>
+    Public Sub AStatusBarMessageFromAJobThreadAfterTheWindowClosedEndsQuietly()
+        Open()
+        m_Form.Close()
+        Dim Failure As Exception = Nothing
+        Dim Job As New Threading.Thread(Sub()
+                                            Try
+                                                GetType(frmMain).GetMethod("LogStatusBarMsg", Flags).Invoke(m_Form, {"Ping 127.0.0.31"})
+                                            Catch ex As Exception
+                                                Failure = ex
+                                            End Try
+                                        End Sub)
+        Job.Start()
+        Job.Join()
+        Assert.Null(Failure)
+    End Sub
+
+    <Fact>
     Public Sub RemoteStartsTheClientWithATileThatStopsItAndAsksBeforeASecondStart()
         Open()
         Remote("127.0.0.33")
