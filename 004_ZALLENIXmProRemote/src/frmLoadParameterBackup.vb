@@ -86,9 +86,14 @@ Public Class frmLoadParameterBackup
 #Region "GUI-Update"
     Private Sub RefreshInfoTable()
         ' This is reached from backup threads through OnInfoMessage. Invoke runs it synchronously
-        ' on the UI thread, so the grid is only touched there.
+        ' on the UI thread, so the grid is only touched there. Once the form is closed, stations
+        ' still running or waiting report on; Invoke then throws and the message is only logged.
         If InvokeRequired Then
-            Invoke(New dlgRefreshInfoTable(AddressOf RefreshInfoTable))
+            Try
+                Invoke(New dlgRefreshInfoTable(AddressOf RefreshInfoTable))
+            Catch ex As InvalidOperationException
+                Logbuch_m.Log(ex.ToString, ZallenixLib.LogLevelEnum.Warning, "")
+            End Try
             Exit Sub
         End If
         ' Counts the stations that have ended: success, error, abort, or a thread that is no
@@ -211,9 +216,13 @@ Public Class frmLoadParameterBackup
         semaphore.WaitOne()
         AddHandler strBackupStations_m(index).ParameterBackup.OnInfoMessage, AddressOf GetMessageFromBackupClass
         Logbuch_m.Log(String.Format("Creating a parameter backup from Controller {0} (IP: {1}) on {2}", strBackupStations_m(index).HostName, strBackupStations_m(index).HostIP, DestFolder_m), ZallenixLib.LogLevelEnum.Debug, "")
-        strBackupStations_m(index).ParameterBackup.CopyParameters(strBackupStations_m(index).HostIP, strBackupStations_m(index).HostName, User_m, Password_m, DestFolder_m, "/h0/mypara", My.Settings.ParameterBackupFolderFormat)
-        ' Frees the slot for the next waiting station.
-        semaphore.Release(1)
+        Try
+            strBackupStations_m(index).ParameterBackup.CopyParameters(strBackupStations_m(index).HostIP, strBackupStations_m(index).HostName, User_m, Password_m, DestFolder_m, "/h0/mypara", My.Settings.ParameterBackupFolderFormat)
+        Finally
+            ' Frees the slot for the next waiting station, also when the copy throws or the
+            ' station is aborted.
+            semaphore.Release(1)
+        End Try
     End Sub
 
     ''' <summary>

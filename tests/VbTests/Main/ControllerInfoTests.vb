@@ -11,7 +11,7 @@ Imports ZALLENIX.ZallenixLib
 ''' <summary>
 ''' The main window's controller info (software report and last backup per station), the export of
 ''' a controller's exception log and the parameter backup, against controller stand-ins on
-''' 127.0.0.52-60. The tree is the user's mProTree.xml under a temporary AppData folder.
+''' 127.0.0.52-60 (none on 127.0.0.150). The tree is the user's mProTree.xml under a temporary AppData folder.
 ''' </summary>
 <Collection("MainWindow")>
 Public Class ControllerInfoTests
@@ -192,6 +192,39 @@ Public Class ControllerInfoTests
                    End Function)
             Assert.False(form.Visible)
         End Using
+    End Sub
+
+    <Fact>
+    Public Sub ParameterBackupClosedWhileAStationWaitsForItsTurnLetsThatStationEnd()
+        Dim hall As UltraTreeNode = New UltraTree().Nodes.Add("mn_Werk", "Werk").Nodes.Add("mn_Werk_n_Halle", "Halle")
+        ' No controller answers at 127.0.0.150.
+        hall.Nodes.Add("STATION;Host:127.0.0.150", "Station 150")
+        Dim target As String = Path.Combine(m_Folder, "Parameter")
+        Directory.CreateDirectory(target)
+        Dim station As Object
+        Dim slots As Threading.Semaphore
+
+        Using form As New frmLoadParameterBackup(hall, target, frmMain.mPro400User, frmMain.mPro400Password, m_Log, m_Translate)
+            ' The ten slots are taken, as by ten stations still copying, so the station waits.
+            slots = CType(Field(form, "semaphore"), Threading.Semaphore)
+            For i As Integer = 1 To 10
+                slots.WaitOne()
+            Next
+            form.Show()
+            station = CType(Field(form, "strBackupStations_m"), Array).GetValue(0)
+            Answer(Sub() form.btnCancel.PerformClick(),
+                   Function(dialog)
+                       dialog.DialogResult = DialogResult.Yes
+                       Return True
+                   End Function)
+            Assert.False(form.Visible)
+        End Using
+
+        ' The slots come free after the close; the station takes its turn and reports to the closed form.
+        slots.Release(10)
+        Dim thread As Threading.Thread = CType(Field(station, "BackupThread"), Threading.Thread)
+        Assert.True(WaitFor(Function() Not thread.IsAlive))
+        Assert.Equal("Connecting to 127.0.0.150 not possible!", CType(Field(station, "ParameterBackup"), ZALLENIX.IxnoLor.ZallenixRemoteBackup).LastInfoMsg)
     End Sub
 
     ''' <summary>
