@@ -553,7 +553,7 @@ Partial Public Class frmMain
                     TreeStatusBar.Panels("LastRunTime").Visible = False
                     TreeStatusBar.Panels("btnStartNextRun").Visible = False
                 Else
-                    TreeStatusBar.Panels("NextRunProgressBar").Visible = False
+                    TreeStatusBar.Panels("NextRunProgressBar").Visible = True
                     ' Once the value reaches the maximum, the panels keep their previous text
                     ' until the next run starts.
                     If NextRunProgressBarValue < NextRunProgressBarMaxValue Then
@@ -562,7 +562,7 @@ Partial Public Class frmMain
                         TreeStatusBar.Panels("ProgressBarInfo").Text = sInfo & String.Format(" {0:D2}:{1:D2}", tsTimeSpan.Minutes + (tsTimeSpan.Hours * 60), tsTimeSpan.Seconds)
                         TreeStatusBar.Panels("NextRunProgressBar").ProgressBarInfo.Maximum = NextRunProgressBarMaxValue
                         TreeStatusBar.Panels("NextRunProgressBar").ProgressBarInfo.Value = NextRunProgressBarValue
-                        TreeStatusBar.Panels("NextRunProgressBar").ProgressBarInfo.Label = String.Format(" {0:D2}:{1:D2}", tsTimeSpan.Minutes, tsTimeSpan.Seconds)
+                        TreeStatusBar.Panels("NextRunProgressBar").ProgressBarInfo.Label = String.Format(" {0:D2}:{1:D2}", tsTimeSpan.Minutes + (tsTimeSpan.Hours * 60), tsTimeSpan.Seconds)
                         TreeStatusBar.Panels("LastRunTime").Visible = True
                         TreeStatusBar.Panels("LastRunTime").Text = m_ZallenixTranslate.TranslateText("Stand", "") & " " & LastEndDate.ToString()
                         TreeStatusBar.Panels("btnStartNextRun").Visible = True
