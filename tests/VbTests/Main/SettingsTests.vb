@@ -304,7 +304,9 @@ Public Class SettingsTests
         Assert.True(M(f, "m_TestBackupActivated"))
         Pump(800)
         Assert.Equal(1, service.BackupPlanNoActive)
+        ' The service resets both plan numbers; the memory may hold a test plan of a former run.
         service.TestBackupPlanState = SharedMemoryClass.BackupStatusEnum.Succeeded
+        service.TestPlanNo = 0
         service.BackupPlanNoActive = 0
         Pump(800)
         Run(f, "tmrTimeout_Tick", Nothing, EventArgs.Empty)
