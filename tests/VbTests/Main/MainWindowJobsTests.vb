@@ -70,6 +70,8 @@ Public Class MainWindowJobsTests
                 Try
                     Process.GetProcessById(CInt(Line.Split(" "c)(0))).Kill()
                 Catch ex As ArgumentException
+                Catch ex As InvalidOperationException
+                    ' The client ended between the two calls.
                 End Try
             Next
         Next

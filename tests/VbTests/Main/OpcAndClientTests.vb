@@ -24,6 +24,8 @@ Public Class OpcAndClientTests
             Try
                 Process.GetProcessById(id).Kill()
             Catch ex As ArgumentException
+            Catch ex As InvalidOperationException
+                ' The client ended between the two calls.
             End Try
         Next
         ZALLENIX.mProRemote.My.MySettings.Default.StartXiSeverWithDebug = False
