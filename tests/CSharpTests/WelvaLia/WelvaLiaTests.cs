@@ -59,7 +59,7 @@ namespace CSharpTests.WelvaLiaTests
             shell.SendCommand("swUpdateGenerateReport -c", 0);
             var report = new XmlDocument();
             report.LoadXml(shell.GetLastReturnValue());
-            report.Schemas.Add(null, F.RepoFile("004_ZALLENIXmProRemote/src/ZallenixAssemblyData-1.0.xsd"));
+            report.Schemas.Add(null, F.RepoFile("ZALLENIXmProRemote/src/ZallenixAssemblyData-1.0.xsd"));
             report.Validate(null);
             Assert.Equal("MB2002", report.SelectSingleNode("//Record[2]/BaseComponent/UniqueSerialNumber").InnerText);
             shell.Disconnect();
