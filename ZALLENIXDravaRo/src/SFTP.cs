@@ -272,9 +272,8 @@ namespace ZALLENIX.DravaRo
                 {
 
                     var files = SFtpClient_m.ListDirectory(SFtpRemoteSourceFolder);
-                    foreach (var File_ in files)
+                    foreach (var file in files)
                     {
-                        SftpFile file = (SftpFile)File_;
                         if (!IsPlainFileName(file.Name))
                             continue;
                         nFolderSize = 0;
