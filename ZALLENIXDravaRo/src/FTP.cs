@@ -81,8 +81,7 @@ namespace ZALLENIX.DravaRo
             ftpWebResponse = (FtpWebResponse)ftpWebRequest_m.GetResponse();
             Stream rs_ = ftpWebResponse.GetResponseStream();
             StreamReader streamReader = new StreamReader(rs_);
-            string files_ = streamReader.ReadToEnd();
-            string[] files = files_.Split('\r');
+            string[] files = streamReader.ReadToEnd().Split('\r');
 
             foreach (string file in files)
             {
@@ -405,7 +404,7 @@ namespace ZALLENIX.DravaRo
             try
             {
                 // Versuch auf den Ordner zuzugreifen:
-                List<FileListInfo> file_list = GetFolderInfoList(strFullFolderName);
+                GetFolderInfoList(strFullFolderName);
                 bFolderExists = true;
             }
             catch (WebException)

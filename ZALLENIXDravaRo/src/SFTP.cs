@@ -150,7 +150,7 @@ namespace ZALLENIX.DravaRo
                         // Test of the Directory
                         try
                         {
-                            List<FileListInfo> file_list = GetFolderInfoList(strSFtpRemoteDestinationDir);
+                            GetFolderInfoList(strSFtpRemoteDestinationDir);
                             using (FileStream fileStreamSource = localFile.OpenRead())
                             {
                                 SFtpClient_m.UploadFile(fileStreamSource, SFtpRemoteDestinationFile);
