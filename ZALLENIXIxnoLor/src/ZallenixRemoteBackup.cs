@@ -184,13 +184,11 @@ namespace ZALLENIX.IxnoLor
 
         public bool AbortParaSave()
         {
-            bool retValue = false;
-
             // Only reports the Abort state to listeners and always returns false; m_boAbort is
             // readonly and stays false.
             SendInfoMessage("Abort Auftrag!", ZallenixRemoteBackupState.Abort);
 
-            return retValue;
+            return false;
         }
 
         /// <summary>
@@ -208,25 +206,17 @@ namespace ZALLENIX.IxnoLor
 
         private string GenerateDateKey()
         {
-            string dateKey = String.Empty;
-
             // D2 pads to at least two digits and the width pads with spaces; a four-digit year
             // needs no padding, so March 7 gives "2024-03-07". DateTime.Now is read three times,
             // so a call across midnight can mix days.
-            dateKey = String.Format("{0,4:D2}-{1,2:D2}-{2,2:D2}", DateTime.Now.Year, DateTime.Now.Month, DateTime.Now.Day);
-
-            return dateKey;
+            return String.Format("{0,4:D2}-{1,2:D2}-{2,2:D2}", DateTime.Now.Year, DateTime.Now.Month, DateTime.Now.Day);
         }
 
         private string GenerateTimeKey()
         {
-            string timeKey = String.Empty;
-
             // Hyphens instead of colons keep the key usable in a Windows folder name; 9:05:03
             // gives "09-05-03".
-            timeKey = String.Format("{0,2:D2}-{1,2:D2}-{2,2:D2}", DateTime.Now.Hour, DateTime.Now.Minute, DateTime.Now.Second);
-
-            return timeKey;
+            return String.Format("{0,2:D2}-{1,2:D2}-{2,2:D2}", DateTime.Now.Hour, DateTime.Now.Minute, DateTime.Now.Second);
         }
 
         private bool CreateFolderNameFormat(string ip, string name, int format)
@@ -285,11 +275,9 @@ namespace ZALLENIX.IxnoLor
         {
             bool retvalue = false;
 
-            DirectoryInfo dirInfo = default(DirectoryInfo);
-
             // Order matters: a stale "_TMP" from an earlier run is deleted first so the rename
             // below has a free target; otherwise MoveTo throws if the path exists.
-            dirInfo = new DirectoryInfo(m_FullDestinationFolder + "_TMP");
+            DirectoryInfo dirInfo = new DirectoryInfo(m_FullDestinationFolder + "_TMP");
 
             if (dirInfo.Exists)
             {
@@ -328,9 +316,7 @@ namespace ZALLENIX.IxnoLor
         {
             try
             {
-                DirectoryInfo dirInfo = default(DirectoryInfo);
-
-                dirInfo = new DirectoryInfo(m_FullDestinationFolder + "_TMP");
+                DirectoryInfo dirInfo = new DirectoryInfo(m_FullDestinationFolder + "_TMP");
                 if (dirInfo.Exists)
                 {
                     dirInfo.Delete(true);
@@ -350,9 +336,7 @@ namespace ZALLENIX.IxnoLor
         {
             try
             {
-                DirectoryInfo dirInfo = default(DirectoryInfo);
-
-                dirInfo = new DirectoryInfo(m_FullDestinationFolder);
+                DirectoryInfo dirInfo = new DirectoryInfo(m_FullDestinationFolder);
                 if (dirInfo.Exists)
                 {
                     dirInfo.Delete(true);
