@@ -200,8 +200,8 @@ namespace ZALLENIX.IxnoLor
         {
             m_RemoteBackupState = BackupState;
             m_LastInfoMsg = value;
-            InfoMessage ifo = OnInfoMessage;
-            if (ifo != null) { ifo(this, value, m_RemoteBackupState); }
+            InfoMessage handler = OnInfoMessage;
+            if (handler != null) { handler(this, value, m_RemoteBackupState); }
         }
 
         private string GenerateDateKey()
