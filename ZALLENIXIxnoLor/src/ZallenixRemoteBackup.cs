@@ -132,7 +132,7 @@ namespace ZALLENIX.IxnoLor
                     // A state of zero or below counts as no connection; the freshly created
                     // destination folder is then removed and any earlier backup moved back by
                     // RevertTempFolder.
-                    if (m_ZallenixFileTransfer.GetState() > 0)
+                    if (m_ZallenixFileTransfer.GetState() > ZALLENIX.DravaRo.ConnectionType.CONNECTION_TYPE_NOT_CONNECTED)
                     {
                         if (!m_boAbort)
                         {
