@@ -175,7 +175,7 @@ namespace ZALLENIX.IxnoLor
                 // SendInfoMessage stores the same value again.
                 SendInfoMessage(e.ToString(), m_RemoteBackupState = ZallenixRemoteBackupState.Error);
                 // Can disconnect an instance left from an earlier call if the exception came
-                // before line 123 in this one.
+                // before the new DravaRo was created in this one.
                 if (m_ZallenixFileTransfer != null) { m_ZallenixFileTransfer.Disconnect(); }
             }
 
