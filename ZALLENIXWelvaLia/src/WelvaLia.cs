@@ -78,8 +78,7 @@ namespace ZALLENIX.WelvaLia
         /// <returns>WelcomeInfo</returns>
         public string Connect()
         {
-            string strWelcomInfoTelnet = string.Empty;
-            string strWelcomInfoSsh = string.Empty;
+            string strWelcomInfo = string.Empty;
             string strExceptionMessageSsh = string.Empty;
             string strExceptionMessageTelnet = string.Empty;
 
@@ -96,7 +95,7 @@ namespace ZALLENIX.WelvaLia
                         if (m_Ssh.Connect(m_strAddress, m_strUser, m_strPassword))
                         {
                             //Get the welcome Info
-                            strWelcomInfoTelnet += m_Ssh.SendCommand("", 10);
+                            strWelcomInfo += m_Ssh.SendCommand("", 10);
                             m_ConnectionTyp = ConnectionType.CONNECTION_TYPE_SSH;
                             bSshSuccess = true;
                         }
@@ -115,17 +114,17 @@ namespace ZALLENIX.WelvaLia
                         if (m_Telnet.Connect(m_strAddress, 23))
                         {
                             //Login on Telnet connection
-                            strWelcomInfoTelnet += m_Telnet.SendCommand(m_strUser, 0);
-                            strWelcomInfoTelnet += m_Telnet.SendCommand(m_strPassword, 0);
-                            strWelcomInfoTelnet += m_Telnet.SendCommand("", 1);
+                            strWelcomInfo += m_Telnet.SendCommand(m_strUser, 0);
+                            strWelcomInfo += m_Telnet.SendCommand(m_strPassword, 0);
+                            strWelcomInfo += m_Telnet.SendCommand("", 1);
 
-                            if (strWelcomInfoTelnet.IndexOf("Timeout!") > 0)
+                            if (strWelcomInfo.IndexOf("Timeout!") > 0)
                             {
-                                strExceptionMessageTelnet = strWelcomInfoTelnet;
+                                strExceptionMessageTelnet = strWelcomInfo;
                             }
                             else
                             {
-                                if (strWelcomInfoTelnet.IndexOf("Password: Invalid password") <= 0)
+                                if (strWelcomInfo.IndexOf("Password: Invalid password") <= 0)
                                 {
                                     bTelnetSuccess = true;
                                 }
@@ -139,7 +138,7 @@ namespace ZALLENIX.WelvaLia
                     strExceptionMessageTelnet = Exception.Message;
                 }
 
-                m_strPrompt = SearchPrompt(strWelcomInfoTelnet);
+                m_strPrompt = SearchPrompt(strWelcomInfo);
 
                 if (bSshSuccess == true && strExceptionMessageSsh == string.Empty)
                 {
@@ -153,7 +152,7 @@ namespace ZALLENIX.WelvaLia
                 else
                 {
                     m_strPrompt = string.Empty;
-                    strWelcomInfoTelnet = "Telnet Error: " + strExceptionMessageTelnet + Environment.NewLine + "SSH Error: " + strExceptionMessageSsh;
+                    strWelcomInfo = "Telnet Error: " + strExceptionMessageTelnet + Environment.NewLine + "SSH Error: " + strExceptionMessageSsh;
                     m_ConnectionTyp = ConnectionType.CONNECTION_TYPE_NOT_CONNECT;
                 }
             }
@@ -163,7 +162,7 @@ namespace ZALLENIX.WelvaLia
                 throw Exception;
             }
 
-            return strWelcomInfoTelnet;
+            return strWelcomInfo;
         }
 
         /// <summary>
