@@ -23,13 +23,10 @@ namespace ZALLENIX.WelvaLia
         /// <returns>true / false</returns>
         public bool Connect(string address, int port)
         {
-            bool bSuccess = false;
-
             m_TcpClient = new TcpClient();
             m_TcpClient.Connect(IPAddress.Parse(address), port);
             m_NetworkStream = m_TcpClient.GetStream();
-            bSuccess = true;
-            return bSuccess;
+            return true;
 }
 
         /// <summary>
