@@ -149,7 +149,6 @@ Public Class SharedMemoryClass
         Return created
     End Function
     Private Function WriteSharedMemory() As Boolean
-        Dim writed As Boolean = False
         If IsNothing(m_MappedFile) = False Then
             If IsNothing(m_Accessor) = False Then
                 If m_Accessor.CanWrite = True Then
@@ -158,10 +157,9 @@ Public Class SharedMemoryClass
                 End If
             End If
         End If
-        Return writed
+        Return False
     End Function
     Private Function ReadSharedMemory() As Boolean
-        Dim readed As Boolean = False
         If IsNothing(m_MappedFile) = False Then
             If IsNothing(m_Accessor) = False Then
                 If m_Accessor.CanRead = True Then
@@ -173,10 +171,9 @@ Public Class SharedMemoryClass
                 End If
             End If
         End If
-        Return readed
+        Return False
     End Function
     Private Sub SharedMemoryChanged()
-        Dim data(Marshal.SizeOf(m_SharedMemory) - 1) As Byte
         m_SharedMemory.Idx += 1
         If m_SharedMemory.Idx >= Integer.MaxValue - 1 Then
             m_SharedMemory.Idx = 1
@@ -185,7 +182,6 @@ Public Class SharedMemoryClass
     End Sub
     Private Function CheckSharedMemoryChanged() As Boolean
         Dim changed As Boolean = False
-        Dim data(Marshal.SizeOf(m_SharedMemory) - 1) As Byte
         Dim old As Integer = m_SharedMemory.Idx
 
         ReadSharedMemory()
