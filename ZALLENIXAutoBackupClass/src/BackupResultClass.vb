@@ -71,28 +71,28 @@ Public Class BackupResultClass
     ''' <remarks></remarks>
     Public Sub AddControllerBackupInfo(ByVal ip As String, ByVal name As String, ByVal time As DateTime,
                                        ByVal status As enParameterBackupState, ByVal interval As Integer)
-        Dim controler_idx As Integer
+        Dim controllerId As Integer
         Dim BackupResultId As Integer = 0
         Try
 
             ' GetControllerId inserts the controller when it is not yet known, so a new host gets
             ' a Controllers row here.
-            controler_idx = GetControllerId(ip, name)
-            If controler_idx >= 0 Then
-                Dim obj As Object
-                obj = m_ResultData.BackupResults.Compute("MAX(BackupResultId)", "")
-                If Not (IsNothing(obj)) Then
-                    If Not IsDBNull(obj) Then
+            controllerId = GetControllerId(ip, name)
+            If controllerId >= 0 Then
+                Dim maxId As Object
+                maxId = m_ResultData.BackupResults.Compute("MAX(BackupResultId)", "")
+                If Not (IsNothing(maxId)) Then
+                    If Not IsDBNull(maxId) Then
                         ' Example: existing ids 0, 1 and 4 give 5.
-                        BackupResultId = Convert.ToInt32(obj) + 1
+                        BackupResultId = Convert.ToInt32(maxId) + 1
                     End If
                 End If
                 ' The result is tied to m_BackupRunId. AddBackupRunToDatabase or
                 ' ProcessIfBackupRunIdIsZero has to run first, or results land on run 0 or on an
                 ' older run.
-                m_ResultData.BackupResults.Rows.Add(BackupResultId, m_BackupRunId, controler_idx, time, status)
+                m_ResultData.BackupResults.Rows.Add(BackupResultId, m_BackupRunId, controllerId, time, status)
             Else
-                Throw New Exception(String.Format("Host Index = {0} von Station (Adresse:{1}, Name:{2}) konnte nicht ermittelt werden.", controler_idx, ip, name))
+                Throw New Exception(String.Format("Host Index = {0} von Station (Adresse:{1}, Name:{2}) konnte nicht ermittelt werden.", controllerId, ip, name))
             End If
 
         Catch ex As Exception
@@ -105,12 +105,12 @@ Public Class BackupResultClass
     ''' <remarks></remarks>
     Public Sub DeleteOldBackupResults()
         'old rows to be deleted
-        Dim ct As DateTime = Now.Subtract(New TimeSpan(30, 0, 0, 0))
+        Dim cutoff As DateTime = Now.Subtract(New TimeSpan(30, 0, 0, 0))
 
         ' The cutoff is cut to a date, so only runs that started before midnight of that day
         ' match. Example: Now = 31 May 10:00 gives 1 May 10:00, which removes runs started before
         ' 1 May 00:00.
-        Dim rows() As dsErgData.BackupRunsRow = m_ResultData.BackupRuns.Select("StartDate < #" & ct.ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture) & "#")
+        Dim rows() As dsErgData.BackupRunsRow = m_ResultData.BackupRuns.Select("StartDate < #" & cutoff.ToString("MM/dd/yyyy", Globalization.CultureInfo.InvariantCulture) & "#")
         Dim RowsBSLDeleted As Integer = 0
         Dim RowsBSDeleted As Integer = 0
         For Each r As dsErgData.BackupRunsRow In rows
@@ -188,11 +188,11 @@ Public Class BackupResultClass
     ''' </summary>
     Public Sub ProcessIfBackupRunIdIsZero()
         If m_BackupRunId = 0 Then
-            Dim obj As Object
-            obj = m_ResultData.BackupRuns.Compute("MAX(BackupRunId)", "")
-            If Not (IsNothing(obj)) Then
-                If Not IsDBNull(obj) Then
-                    m_BackupRunId = Convert.ToInt32(obj)
+            Dim maxRunId As Object
+            maxRunId = m_ResultData.BackupRuns.Compute("MAX(BackupRunId)", "")
+            If Not (IsNothing(maxRunId)) Then
+                If Not IsDBNull(maxRunId) Then
+                    m_BackupRunId = Convert.ToInt32(maxRunId)
                 End If
             End If
         End If
@@ -211,11 +211,11 @@ Public Class BackupResultClass
             ' GetBackupPlanId adds the plan when it is not yet stored, so a new plan row can
             ' appear before the run row.
             Dim backupPlanId As Integer = GetBackupPlanId(plan)
-            Dim obj As Object
-            obj = m_ResultData.BackupRuns.Compute("MAX(BackupRunId)", "")
-            If Not (IsNothing(obj)) Then
-                If Not IsDBNull(obj) Then
-                    m_BackupRunId = Convert.ToInt32(obj) + 1
+            Dim maxRunId As Object
+            maxRunId = m_ResultData.BackupRuns.Compute("MAX(BackupRunId)", "")
+            If Not (IsNothing(maxRunId)) Then
+                If Not IsDBNull(maxRunId) Then
+                    m_BackupRunId = Convert.ToInt32(maxRunId) + 1
                 End If
             End If
             m_ResultData.Tables("BackupRuns").Rows.Add(m_BackupRunId, backupPlanId, startDate)
@@ -246,12 +246,12 @@ Public Class BackupResultClass
 
                 If Not ControllerIdx < 0 Then
                     'if controllerId exist get the lastState of parameter backup for this Id
-                    Dim obj As Object
+                    Dim maxTime As Object
                     ' Only the newest result counts. Its time is then used to fetch that one row.
-                    obj = m_ResultData.BackupResults.Compute("MAX(BackupTime)", String.Format("Controller = {0}", ControllerIdx))
-                    If Not (IsNothing(obj)) Then
-                        If Not IsDBNull(obj) Then
-                            BackupTime = Convert.ToDateTime(obj)
+                    maxTime = m_ResultData.BackupResults.Compute("MAX(BackupTime)", String.Format("Controller = {0}", ControllerIdx))
+                    If Not (IsNothing(maxTime)) Then
+                        If Not IsDBNull(maxTime) Then
+                            BackupTime = Convert.ToDateTime(maxTime)
 
                             ' The time is formatted with the table's Locale so the filter reads
                             ' the same way as the stored value.
@@ -290,11 +290,11 @@ Public Class BackupResultClass
             If Not m_ResultData.BackupResults.Rows.Count = 0 Then
                 Dim Criteria As String
                 Criteria = String.Format("Controller = '{0}'", GetExistingControllerId(HostAdress, HostName))
-                Dim obj As Object
-                obj = m_ResultData.BackupResults.Compute("MAX(BackupTime)", Criteria)
-                If Not (IsNothing(obj)) Then
-                    If Not IsDBNull(obj) Then
-                        backupTime = Convert.ToDateTime(obj)
+                Dim maxTime As Object
+                maxTime = m_ResultData.BackupResults.Compute("MAX(BackupTime)", Criteria)
+                If Not (IsNothing(maxTime)) Then
+                    If Not IsDBNull(maxTime) Then
+                        backupTime = Convert.ToDateTime(maxTime)
                     End If
                 End If
             End If
@@ -318,11 +318,11 @@ Public Class BackupResultClass
                 If Not m_ResultData.BackupRuns.Rows.Count = 0 Then
                     Dim Criteria As String
                     Criteria = String.Format("PlanId = '{0}'", backupPlanIdx)
-                    Dim obj As Object
-                    obj = m_ResultData.BackupRuns.Compute("MAX(StartDate)", Criteria)
-                    If Not (IsNothing(obj)) Then
-                        If Not IsDBNull(obj) Then
-                            backupDate = Convert.ToDateTime(obj)
+                    Dim maxStartDate As Object
+                    maxStartDate = m_ResultData.BackupRuns.Compute("MAX(StartDate)", Criteria)
+                    If Not (IsNothing(maxStartDate)) Then
+                        If Not IsDBNull(maxStartDate) Then
+                            backupDate = Convert.ToDateTime(maxStartDate)
                         End If
                     End If
                 End If
@@ -344,17 +344,17 @@ Public Class BackupResultClass
     Private Function GetControllerId(ByVal ip As String, ByVal name As String) As Integer
         ' Never returns -1 for a new host, because the host is inserted. Its id is unknown only if
         ' the lookup throws.
-        Dim iCon As Integer = -1
+        Dim controllerId As Integer = -1
 
         'check for existing of the controller in DB 
-        iCon = GetExistingControllerId(ip, name)
+        controllerId = GetExistingControllerId(ip, name)
 
         'if the controller is not in DB -> add
-        If iCon = -1 Then
-            iCon = InsertController(ip, name)
+        If controllerId = -1 Then
+            controllerId = InsertController(ip, name)
         End If
 
-        Return iCon
+        Return controllerId
     End Function
 
     ''' <summary>BackupResultClass.GetExistingControllerId
@@ -365,7 +365,7 @@ Public Class BackupResultClass
     ''' <returns>Integer: ControllerId or -1 if controller is not in the DB</returns>
     ''' <remarks></remarks>
     Private Function GetExistingControllerId(ByVal ip As String, ByVal name As String) As Integer
-        Dim iCon As Integer = -1
+        Dim controllerId As Integer = -1
         Dim Criteria As String
         Dim rows() As DataRow
         Criteria = String.Format("HostAddress = '{0}' AND HostName = '{1}'", Replace(ip, "'", "''"), Replace(name, "'", "''"))
@@ -375,10 +375,10 @@ Public Class BackupResultClass
                 ' Two rows for one address and name raise this exception instead of choosing one.
                 Throw New DataException()
             ElseIf rows.Length = 1 Then 'only one controller found
-                iCon = CInt(rows(0)("ControllerId"))
+                controllerId = CInt(rows(0)("ControllerId"))
             End If
         End If
-        Return iCon
+        Return controllerId
     End Function
 
     ''' <summary>BackupResultClass.InsertController
@@ -389,18 +389,18 @@ Public Class BackupResultClass
     ''' <returns>Integer: Id of the new controller</returns>
     ''' <remarks>to avoid dupplicate insert - check first if controller is in DB</remarks>
     Private Function InsertController(ByVal ip As String, ByVal name As String) As Integer
-        Dim iCon As Integer = 0
+        Dim controllerId As Integer = 0
 
         'add controller and get new controller Id
-        Dim obj As Object
-        obj = m_ResultData.Controllers.Compute("MAX(ControllerId)", "")
-        If Not (IsNothing(obj)) Then
-            If Not IsDBNull(obj) Then
-                iCon = Convert.ToInt32(obj) + 1
+        Dim maxId As Object
+        maxId = m_ResultData.Controllers.Compute("MAX(ControllerId)", "")
+        If Not (IsNothing(maxId)) Then
+            If Not IsDBNull(maxId) Then
+                controllerId = Convert.ToInt32(maxId) + 1
             End If
         End If
-        m_ResultData.Tables("Controllers").Rows.Add(iCon, ip, name)
-        Return iCon
+        m_ResultData.Tables("Controllers").Rows.Add(controllerId, ip, name)
+        Return controllerId
     End Function
     ''' <summary>BackupResultClass.GetBackupPlanId
     ''' GetIndex of backupPlan
@@ -443,20 +443,20 @@ Public Class BackupResultClass
     End Function
     ''' <summary>BackupResultClass.InsertPlanIdx
     ''' </summary>
-    ''' <param name="strBackupStruct"></param>
+    ''' <param name="plan"></param>
     ''' <returns></returns>
-    Private Function InsertPlanIdx(ByVal strBackupStruct As stAutoBackupData) As Object
+    Private Function InsertPlanIdx(ByVal plan As stAutoBackupData) As Object
         Dim backupPlanId As Integer = 0
-        Dim obj As Object
-        obj = m_ResultData.BackupPlans.Compute("MAX(PlanId)", "")
-        If Not (IsNothing(obj)) Then
-            If Not IsDBNull(obj) Then
-                backupPlanId = Convert.ToInt32(obj) + 1
+        Dim maxId As Object
+        maxId = m_ResultData.BackupPlans.Compute("MAX(PlanId)", "")
+        If Not (IsNothing(maxId)) Then
+            If Not IsDBNull(maxId) Then
+                backupPlanId = Convert.ToInt32(maxId) + 1
             End If
         End If
         ' Column order must match the BackupPlans table: PlanId, PlanNo, PlanName, Interval,
         ' StartTime, BackupPath, PathInfo.
-        m_ResultData.Tables("BackupPlans").Rows.Add(backupPlanId, strBackupStruct.Index + 1, strBackupStruct.PlanName, strBackupStruct.PlanInterval, strBackupStruct.StartTime, strBackupStruct.DestinationPath, strBackupStruct.Format)
+        m_ResultData.Tables("BackupPlans").Rows.Add(backupPlanId, plan.Index + 1, plan.PlanName, plan.PlanInterval, plan.StartTime, plan.DestinationPath, plan.Format)
         Return backupPlanId
     End Function
 

@@ -139,9 +139,9 @@ Public Class SharedMemoryClass
         If IsNothing(m_MappedFile) = False Then
             created = True
             m_Accessor = m_MappedFile.CreateViewAccessor(0, Marshal.SizeOf(m_SharedMemory), System.IO.MemoryMappedFiles.MemoryMappedFileAccess.ReadWrite)
-            Dim sid1 As New SecurityIdentifier(WellKnownSidType.WorldSid, Nothing)
+            Dim mutexSid As New SecurityIdentifier(WellKnownSidType.WorldSid, Nothing)
             Dim mutexSecurity As New MutexSecurity()
-            Dim mutexRule As New System.Security.AccessControl.MutexAccessRule(sid1, MutexRights.FullControl, AccessControlType.Allow)
+            Dim mutexRule As New System.Security.AccessControl.MutexAccessRule(mutexSid, MutexRights.FullControl, AccessControlType.Allow)
             mutexSecurity.AddAccessRule(mutexRule)
             m_MutexLock = New System.Threading.Mutex(False, m_LockedName, m_LockedByMe, mutexSecurity)
         End If
