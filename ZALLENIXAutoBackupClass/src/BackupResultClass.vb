@@ -431,11 +431,11 @@ Public Class BackupResultClass
             ElseIf rows.Length = 1 Then 'exact one plan found -> perfect
                 BPId = CInt(rows(0)("PlanId"))
             Else 'plan not found -> add new plan
-                BPId = CInt(InsertPlanIdx(plan))
+                BPId = InsertPlanIdx(plan)
                 Log(String.Format("Plan (No: {1}, PlanName: {2}, PlanPeriode: {3}, NextRunTime: {4}, BackupPath: {5}, PathInfo: {6}) added to Database new ID = {0})", BPId, plan.Index + 1, plan.PlanName, plan.PlanInterval, plan.StartTime, plan.DestinationPath, plan.Format), LogLevelEnum.enInfo)
             End If
         Else 'no plans found -> add new plan
-            BPId = CInt(InsertPlanIdx(plan))
+            BPId = InsertPlanIdx(plan)
             Log(String.Format("Plan (No: {1}, PlanName: {2}, PlanPeriode: {3}, NextRunDate: {4}, BackupPath: {5}, PathInfo: {6}) added to Database new ID = {0})", BPId, plan.Index + 1, plan.PlanName, plan.PlanInterval, plan.StartTime, plan.DestinationPath, plan.Format), LogLevelEnum.enInfo)
         End If
 
@@ -445,7 +445,7 @@ Public Class BackupResultClass
     ''' </summary>
     ''' <param name="plan"></param>
     ''' <returns></returns>
-    Private Function InsertPlanIdx(ByVal plan As stAutoBackupData) As Object
+    Private Function InsertPlanIdx(ByVal plan As stAutoBackupData) As Integer
         Dim backupPlanId As Integer = 0
         Dim maxId As Object
         maxId = m_ResultData.BackupPlans.Compute("MAX(PlanId)", "")
