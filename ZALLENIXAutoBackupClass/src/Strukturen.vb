@@ -74,12 +74,12 @@ Public Module Strukturen
             End Set
         End Property
 
-        Public Sub DeleteControllers(ByVal controllerList As stControllerInfo)
+        Public Sub DeleteControllers(ByVal controller As stControllerInfo)
             Dim idx As Integer
             Dim foundIdx As Integer = -1
             If IsNothing(Controllers) = False Then
                 For idx = 0 To Controllers.Length - 1
-                    If Controllers(idx).IpAddress = controllerList.IpAddress Or Controllers(idx).Name = controllerList.Name Then
+                    If Controllers(idx).IpAddress = controller.IpAddress Or Controllers(idx).Name = controller.Name Then
                         foundIdx = idx
                         idx = Controllers.Length
                     End If
