@@ -28,8 +28,8 @@ Public Class SwUpdateClass
                    ByRef Logbuch As ZallenixLib.LogBuch)
 
         semaphore_m = semaphore
-        m_mPro400User_m = mPro400User
-        m_mPro400Password_m = mPro400Password
+        mPro400User_m = mPro400User
+        mPro400Password_m = mPro400Password
         HostName_m = HostName
         HostAddress_m = HostAdress
         SwUpdateFile_m = SwUpdateFile
@@ -78,15 +78,15 @@ Public Class SwUpdateClass
 
     Public WriteOnly Property SetPassword As String
         Set(ByVal value As String)
-            m_mPro400Password_m = value
+            mPro400Password_m = value
         End Set
     End Property
     Public Property GetSetUser As String
         Get
-            Return m_mPro400User_m
+            Return mPro400User_m
         End Get
         Set(ByVal value As String)
-            m_mPro400User_m = value
+            mPro400User_m = value
         End Set
     End Property
 
@@ -125,8 +125,8 @@ Public Class SwUpdateClass
     Private SwUpdateFile_m As String
     Private CurrentSoftwareVersion_m As String
     Private CurrentMppccVersion_m As String
-    Private m_mPro400User_m As String
-    Private m_mPro400Password_m As String
+    Private mPro400User_m As String
+    Private mPro400Password_m As String
     Private ErrorMsg_m As String = String.Empty
     ''' <summary>
     ''' By default a backup is created and parameters are not uploaded, unless the setters are
@@ -255,8 +255,8 @@ Public Class SwUpdateClass
 
             'mPRO Update
             If (Not ZallenixRemoteInstall_m.Start(HostAddress_m,
-                                              m_mPro400User_m,
-                                              m_mPro400Password_m,
+                                              mPro400User_m,
+                                              mPro400Password_m,
                                               SwUpdateFile_m,
                                               "",
                                               boParamUpload_m,
