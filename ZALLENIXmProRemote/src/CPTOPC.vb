@@ -243,7 +243,7 @@ Public Class CPTOPC
     End Function
 
 
-    Private Sub tmrStatusBar_Tick(sender As System.Object, e As System.EventArgs) Handles tmrOpcRefresh.Tick
+    Private Sub tmrOpcRefresh_Tick(sender As System.Object, e As System.EventArgs) Handles tmrOpcRefresh.Tick
         Try
 
             ' The timer is stopped while reading so a slow server cannot cause overlapping ticks.

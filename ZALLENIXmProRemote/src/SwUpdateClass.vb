@@ -338,7 +338,7 @@ Public Class SwUpdateClass
     End Function
 
 
-    Private Sub SwUpdateClass_MyEvent(ByVal status As Integer, ByVal UpdateState As ZallenixRemoteInstallLib.EnumRemoteUpdateState, ByVal CanBeAborted As Boolean) Handles ZallenixRemoteInstall_m.OnStatusUpdate
+    Private Sub SwUpdateClass_StatusUpdateEvent(ByVal status As Integer, ByVal UpdateState As ZallenixRemoteInstallLib.EnumRemoteUpdateState, ByVal CanBeAborted As Boolean) Handles ZallenixRemoteInstall_m.OnStatusUpdate
 
         SyncLock SyncLockCanBeAborted_m
             ' Kept under the lock because this handler and Abort can run on different threads.

@@ -57,7 +57,7 @@ Public Class frmLoadParameterBackup
         End If
     End Sub
 
-    Private Sub frmLoadingScreen_Load(sender As Object, e As EventArgs) Handles Me.Load
+    Private Sub frmLoadParameterBackup_Load(sender As Object, e As EventArgs) Handles Me.Load
         ZallenixTranslate_m.TranslateForm(Me)
         'Backup aller Parameterdateien starten
         CreateParameterBackup(TreeNode_m)

@@ -29,7 +29,7 @@ Public Class ucSoftwareHelp
 
     End Sub
 
-    Private Sub frmSoftwareHelp_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub ucSoftwareHelp_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
         Dim sSpache As String = Threading.Thread.CurrentThread.CurrentUICulture.TwoLetterISOLanguageName
         ci = System.Threading.Thread.CurrentThread.CurrentUICulture
