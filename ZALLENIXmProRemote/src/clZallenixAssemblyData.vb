@@ -11,13 +11,13 @@ Public Class clZallenixAssemblyData
         Software
     End Enum
     ''' <summary>
-    ''' One node of the tree. t holds its children and stays Nothing until the first child is added.
+    ''' One node of the tree. Children holds its child nodes and stays Nothing until the first child is added.
     ''' </summary>
     Private Structure AssembledComponent
         Dim UniqueSerialNumber As String
         Dim SapNumber As String
         Dim PartType As ZallenixAssemblyDataPartTyp
-        Dim t() As AssembledComponent
+        Dim Children() As AssembledComponent
     End Structure
 
     Private m_XmlDateStamp As Date = Date.MinValue
@@ -158,20 +158,20 @@ Public Class clZallenixAssemblyData
     End Sub
 
     ''' <summary>
-    ''' Each element child adds one entry to t. ReDim Preserve copies the array, so it grows by one
+    ''' Each element child adds one entry to Children. ReDim Preserve copies the array, so it grows by one
     ''' per element.
     ''' </summary>
     Private Sub ParseAssembledComponents(xml_AssembledComponents As Xml.XmlNode, ByRef BaseComonent As AssembledComponent)
         Dim node As Xml.XmlNode = xml_AssembledComponents.FirstChild
         Do Until node Is Nothing
             If node.NodeType = Xml.XmlNodeType.Element Then
-                If IsNothing(BaseComonent.t) Then
-                    ReDim Preserve BaseComonent.t(0)
+                If IsNothing(BaseComonent.Children) Then
+                    ReDim Preserve BaseComonent.Children(0)
                 Else
-                    ReDim Preserve BaseComonent.t(BaseComonent.t.Count)
+                    ReDim Preserve BaseComonent.Children(BaseComonent.Children.Count)
                 End If
                 ' The new last entry is passed ByRef so it is filled in place.
-                ParseBaseComonent(node, BaseComonent.t(BaseComonent.t.Count - 1))
+                ParseBaseComonent(node, BaseComonent.Children(BaseComonent.Children.Count - 1))
             End If
             node = node.NextSibling
         Loop
@@ -208,10 +208,10 @@ Public Class clZallenixAssemblyData
             ' ReDim without Preserve discards the matched node's children and leaves every slot
             ' empty, so each recursive call takes the new child through the empty-node branch. A
             ' component without assembled components keeps the children it has.
-            If Not IsNothing(NewComponents.t) Then
-                ReDim BaseComponent.t(NewComponents.t.Length - 1)
-                For i As Integer = 0 To NewComponents.t.Length - 1
-                    AddNewComponent(BaseComponent.t(i), NewComponents.t(i))
+            If Not IsNothing(NewComponents.Children) Then
+                ReDim BaseComponent.Children(NewComponents.Children.Length - 1)
+                For i As Integer = 0 To NewComponents.Children.Length - 1
+                    AddNewComponent(BaseComponent.Children(i), NewComponents.Children(i))
                 Next
             End If
             Ok = True
@@ -221,12 +221,12 @@ Public Class clZallenixAssemblyData
             BaseComponent = NewComponents
             Ok = True
         Else
-            If Not IsNothing(BaseComponent.t) Then
-                For i As Integer = 0 To BaseComponent.t.Length - 1
-                    Ok = AddNewComponent(BaseComponent.t(i), NewComponents)
+            If Not IsNothing(BaseComponent.Children) Then
+                For i As Integer = 0 To BaseComponent.Children.Length - 1
+                    Ok = AddNewComponent(BaseComponent.Children(i), NewComponents)
                     ' Setting i past the end stops the loop after the first child that accepted
                     ' the component.
-                    If Ok Then i = BaseComponent.t.Length
+                    If Ok Then i = BaseComponent.Children.Length
                 Next
             End If
         End If
@@ -242,7 +242,7 @@ Public Class clZallenixAssemblyData
         m_BaseComponent.PartType = ZallenixAssemblyDataPartTyp.Unknown
         m_BaseComponent.SapNumber = Nothing
         m_BaseComponent.UniqueSerialNumber = Nothing
-        m_BaseComponent.t = New AssembledComponent() {}
+        m_BaseComponent.Children = New AssembledComponent() {}
     End Sub
 #End Region
 
@@ -258,12 +258,12 @@ Public Class clZallenixAssemblyData
              component.PartType = ZallenixAssemblyDataPartTyp.ControllerComplete) Then
             res = component.UniqueSerialNumber
         Else
-            If Not IsNothing(component.t) Then
-                For i As Integer = 0 To component.t.Length - 1
+            If Not IsNothing(component.Children) Then
+                For i As Integer = 0 To component.Children.Length - 1
                     ' A match with an empty serial leaves res empty, so the search continues with
                     ' the next sibling.
                     If res = String.Empty Then
-                        res = SearchControllerSerialNumber(component.t(i))
+                        res = SearchControllerSerialNumber(component.Children(i))
                     End If
                 Next
             End If
@@ -279,10 +279,10 @@ Public Class clZallenixAssemblyData
         If Component.PartType = ZallenixAssemblyDataPartTyp.ControllerMainboard Then
             res = Component.SapNumber
         Else
-            If Not IsNothing(Component.t) Then
-                For i As Integer = 0 To Component.t.Length - 1
+            If Not IsNothing(Component.Children) Then
+                For i As Integer = 0 To Component.Children.Length - 1
                     If res = String.Empty Then
-                        res = SearchControllerSapNumber(Component.t(i))
+                        res = SearchControllerSapNumber(Component.Children(i))
                     End If
                 Next
             End If
@@ -304,10 +304,10 @@ Public Class clZallenixAssemblyData
              BaseComponent.PartType = ZallenixAssemblyDataPartTyp.ControllerComplete) Then
             res = Component.SapNumber
         Else
-            If Not IsNothing(Component.t) Then
-                For i As Integer = 0 To Component.t.Length - 1
+            If Not IsNothing(Component.Children) Then
+                For i As Integer = 0 To Component.Children.Length - 1
                     If res = String.Empty Then
-                        res = SearchControllerSoftware(Component.t(i), Component)
+                        res = SearchControllerSoftware(Component.Children(i), Component)
                     End If
                 Next
             End If
@@ -332,10 +332,10 @@ Public Class clZallenixAssemblyData
                 End If
             End If
         Else
-            If Not IsNothing(Component.t) Then
-                For i As Integer = 0 To Component.t.Length - 1
+            If Not IsNothing(Component.Children) Then
+                For i As Integer = 0 To Component.Children.Length - 1
                     If res = String.Empty Then
-                        res = SearchControllerSysdiskVersion(Component.t(i), Component)
+                        res = SearchControllerSysdiskVersion(Component.Children(i), Component)
                     End If
                 Next
             End If
@@ -356,10 +356,10 @@ Public Class clZallenixAssemblyData
                 res = component.SapNumber.Substring("MPPCC".Length).Trim()
             End If
         Else
-            If Not IsNothing(component.t) Then
-                For i As Integer = 0 To component.t.Length - 1
+            If Not IsNothing(component.Children) Then
+                For i As Integer = 0 To component.Children.Length - 1
                     If res = String.Empty Then
-                        res = SearchMppccVersion(component.t(i), component)
+                        res = SearchMppccVersion(component.Children(i), component)
                     End If
                 Next
             End If
