@@ -29,9 +29,9 @@ Public Class clSaveLoadTreeView
                 Dim Cell As Infragistics.Win.UltraWinTree.UltraTreeNodeCell = TreeAuswahl.ActiveNode.Cells(i)
                 Dim pos As Integer = Cell.Column.Index
                 Dim Key As String = Cell.Column.Key
-                Dim x As Integer = Cell.Column.LayoutInfo.OriginX
-                Dim y As Integer = Cell.Column.LayoutInfo.PreferredCellSize.Width
-                dsTreeView.AddStationTreeViewRow(pos, Key, x, y)
+                Dim originX As Integer = Cell.Column.LayoutInfo.OriginX
+                Dim width As Integer = Cell.Column.LayoutInfo.PreferredCellSize.Width
+                dsTreeView.AddStationTreeViewRow(pos, Key, originX, width)
             Next i
             ' Writes just this table, so the file then holds only it until SaveXmlFile writes the
             ' whole dataset again.
@@ -52,13 +52,13 @@ Public Class clSaveLoadTreeView
                 Dim Key As String = Cell.Column.Key
 
                 Dim width As Integer = GetColumnWidth(pos, Key)
-                Dim x As Integer = GetColumnPosition(pos, Key)
+                Dim originX As Integer = GetColumnPosition(pos, Key)
                 If Not width < 0 Then
                     Cell.Column.LayoutInfo.PreferredCellSize = New Size(width, 20)
                     Cell.Column.LayoutInfo.PreferredLabelSize = New Size(width, 20)
                 End If
                 ' OriginX is set even without a stored row, which then gives -1.
-                Cell.Column.LayoutInfo.OriginX = x
+                Cell.Column.LayoutInfo.OriginX = originX
             Next
         End If
     End Sub

@@ -156,17 +156,17 @@ Public Class ucSoftwareHelp
 
     Private Sub AddExplorerBarItem(ByVal sText As String, ByVal sLink As String)
 
-        Dim firstItem As New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem
+        Dim newItem As New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem
 
-        firstItem.Text = sText
+        newItem.Text = sText
         ' The full path is kept as Key so a click can open the file with its associated program.
-        firstItem.Key = sLink
+        newItem.Key = sLink
         Using FileIcon As Icon = Icon.ExtractAssociatedIcon(sLink)
-            firstItem.Settings.AppearancesLarge.Appearance.Image = FileIcon.ToBitmap
-            firstItem.Settings.AppearancesSmall.Appearance.Image = FileIcon.ToBitmap
+            newItem.Settings.AppearancesLarge.Appearance.Image = FileIcon.ToBitmap
+            newItem.Settings.AppearancesSmall.Appearance.Image = FileIcon.ToBitmap
         End Using
 
-        DokuBar.Groups(0).Items.AddRange(New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem() {firstItem})
+        DokuBar.Groups(0).Items.AddRange(New Infragistics.Win.UltraWinExplorerBar.UltraExplorerBarItem() {newItem})
 
     End Sub
 

@@ -1,5 +1,5 @@
 Public Class ucSwUpdate
-    Event StopUpdate(ProcessId As String)
+    Event StopUpdate(IpAddress As String)
 
     Sub New(ByVal StationName As String, ByVal IpAddress As String)
         MyBase.New()
