@@ -103,7 +103,6 @@ Public Class ZallenixTranslate
           If tmpControl.GetType.Equals(GetType(System.Windows.Forms.DataGridView)) Then
             Dim dg As System.Windows.Forms.DataGridView = tmpControl
             TranslateGridView(dg)
-            tmpControl = dg
           ElseIf tmpControl.GetType.Equals(GetType(UltraTree)) Then
             Dim UltraTree As UltraTree = tmpControl
           ElseIf tmpControl.GetType.Equals(GetType(UltraStatusBar)) Then
@@ -212,13 +211,11 @@ Public Class ZallenixTranslate
   ''' stay unchanged.
   ''' </summary>
   Public Function CheckLanguage(ByVal CultureInfo As String, ByVal Version As String) As Boolean
-    Dim MyLanguageCheckOK As Boolean
     Dim TestCI_m As Globalization.CultureInfo
     Dim TestResMgr_m As Resources.ResourceManager
     TestCI_m = New Globalization.CultureInfo(CultureInfo)
     TestResMgr_m = New System.Resources.ResourceManager(baseName_m, System.Reflection.Assembly.GetExecutingAssembly)
-    MyLanguageCheckOK = StringResourceForTranslationAvailable(TestResMgr_m, TestCI_m, Version)
-    Return MyLanguageCheckOK
+    Return StringResourceForTranslationAvailable(TestResMgr_m, TestCI_m, Version)
   End Function
 
   Private Function StringResourceForTranslationAvailable(ByRef CheckResMgr As Resources.ResourceManager, ByRef ci As Globalization.CultureInfo, ByVal Version As String) As Boolean

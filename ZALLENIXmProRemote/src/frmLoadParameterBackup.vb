@@ -44,8 +44,7 @@ Public Class frmLoadParameterBackup
         ' btnClose is only enabled once every station has finished. If it is still disabled,
         ' backups are running: Yes asks each of them to abort, and No keeps the form open.
         If Not btnClose.Enabled Then
-            Dim ret As MsgBoxResult = MsgBox(ZallenixTranslate_m.TranslateText("CloseAndAbortBackup", "frmLoadParameterBackup_FormClosing"), MsgBoxStyle.YesNo)
-            If ret = MsgBoxResult.Yes Then
+            If MsgBox(ZallenixTranslate_m.TranslateText("CloseAndAbortBackup", "frmLoadParameterBackup_FormClosing"), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
                 For i = 0 To If(IsNothing(strBackupStations_m), 0, strBackupStations_m.Length) - 1
                     If Not IsNothing(strBackupStations_m) AndAlso Not IsNothing(strBackupStations_m(i).ParameterBackup) Then
                         strBackupStations_m(i).ParameterBackup.AbortParaSave()

@@ -279,7 +279,6 @@ Public Class mPro
                 ' Auflösen des Computernamens
                 ' Wird nur benötigt, um Fehler bei nicht auflösbarem Hostnamen abzufangen
                 Dim MyHostIP As IPHostEntry
-                Dim ComputerName As Boolean = False
                 If m_HostName <> String.Empty Then
                     MyHostIP = Dns.GetHostEntry(m_HostName)
                 End If
