@@ -192,7 +192,7 @@ Public Class CPTOPC
                 OPCMyGroup = OPCMyGroups.Add("Group1")
 
                 'Select users perferences for group data
-                OPCMyGroup.UpdateRate = CInt(Val(OpcUpdateRate))
+                OPCMyGroup.UpdateRate = CInt(OpcUpdateRate)
 
                 ' The group is neither active nor subscribed, so the server sends no change
                 ' events. Values only arrive through Read calls.

@@ -284,7 +284,7 @@ Public Class SwUpdateClass
         Dim retVal As Boolean = False
         Dim Versions() As String
 
-        Versions = Version.Split(CType(".", Char))
+        Versions = Version.Split("."c)
 
         If (Versions.Length >= 3) Then
             MajorVersion = CType(Versions(0), Integer)

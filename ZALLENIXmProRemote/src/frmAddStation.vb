@@ -61,7 +61,7 @@ Public Class frmAddStation
             ' Only keys with at least one part are read, and fields without a matching part keep
             ' their text. Substring lengths 5, 8 and 7 equal the prefix lengths.
             If (ControllerKey.StartsWith("STATION;")) Then
-                Dim arr As String() = ControllerKey.Split(CChar(";"))
+                Dim arr As String() = ControllerKey.Split(";"c)
                 For Each data As String In arr
                     ControllerKey = data
                     If ControllerKey.StartsWith("Host:") Then
