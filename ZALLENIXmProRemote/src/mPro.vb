@@ -287,7 +287,7 @@ Public Class mPro
             HostnameResolveable = True
         Catch ex As Exception
             Dim SocketEx As SocketException = TryCast(ex, SocketException)
-            If SocketEx IsNot Nothing AndAlso SocketEx.ErrorCode = 11001 Then
+            If SocketEx IsNot Nothing AndAlso SocketEx.ErrorCode = SocketError.HostNotFound Then
                 If ShowLog Then
                     RaiseEvent LogMeldung(ex.Message, LogLevelEnum.MasterOnly)
                 End If
