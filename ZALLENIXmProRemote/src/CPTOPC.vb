@@ -176,9 +176,9 @@ Public Class CPTOPC
         'Lokale Variable
         Try
             ' This array is 1-based as well and is sized to match cH.
-            Dim atClientHandles_New(ItemKeys.Length) As String
-            Dim finalSVar As Array = Nothing
-            Dim finalQVar As Array = Nothing
+            Dim ItemIDs(ItemKeys.Length) As String
+            Dim ServerHandles As Array = Nothing
+            Dim Errors As Array = Nothing
 
             Try
                 m_Log.Log(String.Format(m_ResMgr.GetString("OpcOnConnect", ci), OpcServerName, System.Diagnostics.Process.GetCurrentProcess().SessionId.ToString), LogLevelEnum.Debug, "")
@@ -204,20 +204,20 @@ Public Class CPTOPC
                 ' Position iCount holds ItemKeys(iCount - 1), and that position is also used as
                 ' its client handle.
                 For iCount As Integer = 1 To ItemKeys.Length
-                    atClientHandles_New(iCount) = ItemKeys(iCount - 1)
+                    ItemIDs(iCount) = ItemKeys(iCount - 1)
                     cH(iCount) = iCount
-                    m_Log.Log(String.Format(m_ResMgr.GetString("OpcItemAdded", ci), cH(iCount), atClientHandles_New(iCount)), LogLevelEnum.Debug, "")
+                    m_Log.Log(String.Format(m_ResMgr.GetString("OpcItemAdded", ci), cH(iCount), ItemIDs(iCount)), LogLevelEnum.Debug, "")
                 Next
 
-                OPCMyItems.AddItems(ItemKeys.Length, atClientHandles_New, cH, finalSVar, finalQVar)
+                OPCMyItems.AddItems(ItemKeys.Length, ItemIDs, cH, ServerHandles, Errors)
 
 
                 'Auftragen der Fehlermeldungen 
                 For iCount As Integer = 1 To ItemKeys.Length
                     ' A zero entry means the item was added. For a failed item, sH keeps 0 and
                     ' only an error event is raised.
-                    If finalQVar(iCount) = 0 Then
-                        sH(iCount) = finalSVar(iCount)
+                    If Errors(iCount) = 0 Then
+                        sH(iCount) = ServerHandles(iCount)
                     Else
                         RaiseEvent ErrorMsg(String.Format(m_ResMgr.GetString("OpcItemAddError", ci), ItemKeys(iCount - 1)))
                     End If

@@ -211,11 +211,11 @@ Public Class ZallenixTranslate
   ''' stay unchanged.
   ''' </summary>
   Public Function CheckLanguage(ByVal CultureInfo As String, ByVal Version As String) As Boolean
-    Dim TestCI_m As Globalization.CultureInfo
-    Dim TestResMgr_m As Resources.ResourceManager
-    TestCI_m = New Globalization.CultureInfo(CultureInfo)
-    TestResMgr_m = New System.Resources.ResourceManager(baseName_m, System.Reflection.Assembly.GetExecutingAssembly)
-    Return StringResourceForTranslationAvailable(TestResMgr_m, TestCI_m, Version)
+    Dim TestCI As Globalization.CultureInfo
+    Dim TestResMgr As Resources.ResourceManager
+    TestCI = New Globalization.CultureInfo(CultureInfo)
+    TestResMgr = New System.Resources.ResourceManager(baseName_m, System.Reflection.Assembly.GetExecutingAssembly)
+    Return StringResourceForTranslationAvailable(TestResMgr, TestCI, Version)
   End Function
 
   Private Function StringResourceForTranslationAvailable(ByRef CheckResMgr As Resources.ResourceManager, ByRef ci As Globalization.CultureInfo, ByVal Version As String) As Boolean

@@ -117,10 +117,10 @@ Public Class mPro
     Public Function StartRemoteTCPIP() As Boolean
         StartRemoteTCPIP = False
 
-        Dim ProgrammDatei As String
-        ProgrammDatei = String.Empty
-        Dim Pa As String
-        Pa = String.Empty
+        Dim XiLinkParameter As String
+        XiLinkParameter = String.Empty
+        Dim XiBaseParameter As String
+        XiBaseParameter = String.Empty
 
         If HostnameResolveable(True) Then
 
@@ -132,14 +132,14 @@ Public Class mPro
                 ' reuse the running one.
                 If proclist.Length = 0 Then
                     If My.Settings.StartXiSeverWithDebug Then
-                        Pa = "-debug -log"
+                        XiBaseParameter = "-debug -log"
                     Else
-                        Pa = "-log"
+                        XiBaseParameter = "-log"
                     End If
 
-                    m_Log.Log(String.Format("XiBase9 Parameter: {0}", Pa))
+                    m_Log.Log(String.Format("XiBase9 Parameter: {0}", XiBaseParameter))
 
-                    Dim DbProzessStart = New ProcessStartInfo("XiBase9.exe", Pa)
+                    Dim DbProzessStart = New ProcessStartInfo("XiBase9.exe", XiBaseParameter)
 
                     ' This handle is replaced by the XiLinkS process below, so StopRemote and
                     ' ClientProcessID never address XiBase9.
@@ -151,12 +151,12 @@ Public Class mPro
                 ' With 0, Not gives -1 (True) and the plain arguments are used. With -1, Not gives
                 ' 0 and user rights and name are added.
                 If Not m_UseUserRights Then
-                    ProgrammDatei = String.Format("-host={0} -e ofmpro", m_HostName)
+                    XiLinkParameter = String.Format("-host={0} -e ofmpro", m_HostName)
                 Else
-                    ProgrammDatei = String.Format("-host={0} -e ofmpro -u={1} -b={2}", m_HostName, m_UserRights, m_UserName.Trim)
+                    XiLinkParameter = String.Format("-host={0} -e ofmpro -u={1} -b={2}", m_HostName, m_UserRights, m_UserName.Trim)
                 End If
-                m_Log.Log(String.Format("XiLinkS Parameter: {0}", ProgrammDatei))
-                Dim TcpIpProzessStart = New ProcessStartInfo("XiLinkS.exe", ProgrammDatei)
+                m_Log.Log(String.Format("XiLinkS Parameter: {0}", XiLinkParameter))
+                Dim TcpIpProzessStart = New ProcessStartInfo("XiLinkS.exe", XiLinkParameter)
 
                 m_ClientProzess = System.Diagnostics.Process.Start(TcpIpProzessStart)
                 ' This only checks that this start gave a process handle. Whether the client keeps
@@ -175,7 +175,7 @@ Public Class mPro
     ''' <remarks>
     ''' </remarks>
     Public Function StartRemoteSeriell() As Boolean
-        Dim ProgrammDatei As String
+        Dim XiLinkParameter As String
         StartRemoteSeriell = False
         ' Prüfen ob Serielle Schnittstelle genutzt werden kann
         Try
@@ -194,13 +194,13 @@ Public Class mPro
             If Not m_UseUserRights Then
                 ' Spaces in the user name were replaced by SetUserRights, so "-b=" stays one
                 ' argument.
-                ProgrammDatei = "-s=" & m_SerialPortNo & " -baud=38400 -p=8n1 -e ofmpro"
+                XiLinkParameter = "-s=" & m_SerialPortNo & " -baud=38400 -p=8n1 -e ofmpro"
             Else
-                ProgrammDatei = "-s=" & m_SerialPortNo & " -baud=38400 -p=8n1 -e ofmpro -u=" & CStr(m_UserRights) & " -b=" & m_UserName.Trim
+                XiLinkParameter = "-s=" & m_SerialPortNo & " -baud=38400 -p=8n1 -e ofmpro -u=" & CStr(m_UserRights) & " -b=" & m_UserName.Trim
             End If
-            m_Log.Log("Parameter: " & ProgrammDatei)
+            m_Log.Log("Parameter: " & XiLinkParameter)
 
-            Dim XiLinkProzessStart = New ProcessStartInfo("XiLinkS.exe", ProgrammDatei)
+            Dim XiLinkProzessStart = New ProcessStartInfo("XiLinkS.exe", XiLinkParameter)
 
             m_ClientProzess = System.Diagnostics.Process.Start(XiLinkProzessStart)
             If Not IsNothing(m_ClientProzess) Then
