@@ -1,13 +1,10 @@
 Imports System.IO
 Imports System.IO.Ports
 
-Imports ZALLENIX.Stb
 Imports ZALLENIX.ZallenixLib
 Imports ZALLENIX.WelvaLia
 
 Imports ZALLENIX.DravaRo
-Imports ZALLENIX.ZallenixServices
-Imports ZALLENIX.ZallenixFileSystemAccessor
 Imports Infragistics.Win.UltraWinEditors
 Imports Infragistics.Win
 Imports Infragistics.Win.UltraWinGrid
@@ -15,8 +12,6 @@ Imports Infragistics.Win.UltraWinTree
 Imports ZALLENIX.AutoBackupClass
 Imports ZALLENIX.AutoBackupClass.Strukturen
 
-Imports ZALLENIX.CssLicensing
-Imports ZALLENIX.Settings
 Imports System.ServiceProcess
 Imports ZALLENIX.IxnoLor
 Imports Infragistics.Win.SpinEditors

@@ -1,5 +1,4 @@
 Imports System.Data.OleDb
-Imports ZALLENIX.mProRemote.Recipe
 Imports CssLicensing
 Imports System.ServiceProcess
 Partial Public Class frmEinstellungen

@@ -1,8 +1,5 @@
 Imports System.IO
 Imports ZALLENIX.ZallenixLib
-Imports ZALLENIX.ZallenixLib.ZallenixFtp
-Imports IxnoLor
-Imports ZALLENIX.mProRemote.TestToolFrm
 
 Partial Public Class frmEinstellungen
     Inherits System.Windows.Forms.Form

@@ -1,5 +1,4 @@
 Imports System.ServiceProcess
-Imports ZALLENIX.ZallenixTranslate.frmZallenixTranslate
 Imports ZALLENIX.ZallenixLib
 Imports Infragistics.Win
 
