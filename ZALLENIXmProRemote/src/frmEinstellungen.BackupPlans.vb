@@ -304,13 +304,8 @@ Partial Public Class frmEinstellungen
     ''' </summary>
     Private Sub AddControllerForPlan(ByVal SelectedNodes As UltraTreeNode, ByVal iPlanIdx As Integer)
         Dim curNode As UltraTreeNode
-        Dim SelectedElement As String = String.Empty
         Dim strElem As String()
-        Dim Key As String
         Dim Host As String = String.Empty
-        Dim Station As String = String.Empty
-        Dim DataReceiverPort As Integer
-        Dim DataSenderPort As Integer
         Dim BackupPlan As Integer
         Dim doDelete As Boolean = False
 
@@ -360,7 +355,6 @@ Partial Public Class frmEinstellungen
     ''' </summary>
     Private Sub DeleteController(ByVal SelectedNodes As UltraTreeNode)
         Dim curNode As UltraTreeNode
-        Dim SelectedElement As String = String.Empty
         Dim strElem As String()
         Dim Host As String = String.Empty
         Dim iBackupPlan As Integer
@@ -494,7 +488,6 @@ Partial Public Class frmEinstellungen
     ''' </summary>
     Private Sub RefreshBackupPlanColorsForNode(ByVal SelectedNodes As UltraTreeNode)
         Dim curNode As UltraTreeNode
-        Dim SelectedElement As String = String.Empty
         Dim strElem As String()
         Dim Host As String = String.Empty
         Dim iBackupPlan As Integer

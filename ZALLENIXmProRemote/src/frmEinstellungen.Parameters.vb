@@ -100,7 +100,6 @@ Partial Public Class frmEinstellungen
 
     Private Sub DeleteControllerNode(ByRef AktNode As Infragistics.Win.UltraWinTree.UltraTreeNode)
         Dim sNodeKey As String
-        Dim sIpAdresse As String = String.Empty
 
         sNodeKey = AktNode.Key.ToString
 
@@ -243,9 +242,6 @@ Partial Public Class frmEinstellungen
             End If
 
 
-            Dim iSelectedPlan As Integer
-            Dim ucSelectedControl As ucBackupPlan
-
             ' A folder is turned into a file path, so "C:\Data" becomes "C:\Data\mProTree.xml".
             ' The box is updated as well, which stops a later save from appending the name again.
             ' ".xml" is matched in any case.
@@ -326,9 +322,6 @@ Partial Public Class frmEinstellungen
             My.Settings.DefaultParameterBackupPath = txtBackupDest.Text
 
             My.Settings.ParameterBackupFolderFormat = GetBackupFolderFormat()
-
-            iSelectedPlan = GetSelectedPlanIdx()
-            ucSelectedControl = GetBackupPlanControl(iSelectedPlan)
 
 
             RefreshBackupPanel()
