@@ -275,9 +275,7 @@ Partial Public Class frmEinstellungen
                         Dim ModellInfo As New FileInfo(txtStationPfad.Text)
                         Dim bSaveFile As Boolean = True
                         If ModellInfo.Exists Then
-                            Dim Rueck As MsgBoxResult
-                            Rueck = MsgBox(String.Format(m_ZallenixTranslate.TranslateText("FileExistsOverwrite", ""), txtStationPfad.Text), MsgBoxStyle.Question + MsgBoxStyle.YesNo)
-                            If Rueck = MsgBoxResult.No Then bSaveFile = False
+                            If MsgBox(String.Format(m_ZallenixTranslate.TranslateText("FileExistsOverwrite", ""), txtStationPfad.Text), MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.No Then bSaveFile = False
                         End If
                         If bSaveFile Then
                             TreeConfig.SaveAsXml(txtStationPfad.Text)
@@ -301,9 +299,7 @@ Partial Public Class frmEinstellungen
                     Dim ModellInfo As New FileInfo(txtBenutzerRechtePfad.Text)
                     Dim bSaveFile As Boolean = True
                     If ModellInfo.Exists Then
-                        Dim Rueck As MsgBoxResult
-                        Rueck = MsgBox(String.Format(m_ZallenixTranslate.TranslateText("FileExistsOverwrite", ""), txtBenutzerRechtePfad.Text), MsgBoxStyle.Question + MsgBoxStyle.YesNo)
-                        If Rueck = MsgBoxResult.No Then bSaveFile = False
+                        If MsgBox(String.Format(m_ZallenixTranslate.TranslateText("FileExistsOverwrite", ""), txtBenutzerRechtePfad.Text), MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.No Then bSaveFile = False
                     End If
                     If bSaveFile Then
                         DsBenutzerRecht.WriteXml(txtBenutzerRechtePfad.Text)

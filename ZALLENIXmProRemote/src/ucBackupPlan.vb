@@ -168,10 +168,7 @@ Public Class ucBackupPlan
     ''' drops seconds: 1900-01-01 14:35:20 becomes today at 14:35:00.
     ''' </summary>
     Private Sub dtBackupStartValue_ValueChanged(sender As Object, e As EventArgs) Handles dtBackupStartValue.Validating
-        Dim dte As DateTime = dtBackupStartValue.DateTime
-
-        dte = New DateTime(Date.Now.Year, Date.Now.Month, Date.Now.Day, dtBackupStartValue.DateTime.Hour, dtBackupStartValue.DateTime.Minute, 0)
-        dtBackupStartValue.DateTime = dte
+        dtBackupStartValue.DateTime = New DateTime(Date.Now.Year, Date.Now.Month, Date.Now.Day, dtBackupStartValue.DateTime.Hour, dtBackupStartValue.DateTime.Minute, 0)
     End Sub
 
 End Class
