@@ -51,7 +51,7 @@ Partial Public Class frmEinstellungen
 #Region "Methods"
 
     Private Sub ShowControllerNode(ByRef AktNode As Infragistics.Win.UltraWinTree.UltraTreeNode)
-        Dim sNodeKey As String = AktNode.Key.ToString
+        Dim sNodeKey As String = AktNode.Key
 
         ' The recursion stops at a station node and does not descend into its children.
         If sNodeKey.StartsWith("STATION;") Then
@@ -70,7 +70,7 @@ Partial Public Class frmEinstellungen
         Dim sNodeKey As String
         Dim sIpAdresse As String = String.Empty
 
-        sNodeKey = AktNode.Key.ToString
+        sNodeKey = AktNode.Key
 
         If sNodeKey.StartsWith("STATION;") Then
 
@@ -101,7 +101,7 @@ Partial Public Class frmEinstellungen
     Private Sub DeleteControllerNode(ByRef AktNode As Infragistics.Win.UltraWinTree.UltraTreeNode)
         Dim sNodeKey As String
 
-        sNodeKey = AktNode.Key.ToString
+        sNodeKey = AktNode.Key
 
         If sNodeKey.StartsWith("STATION;") Then
             For Each OldNode As Infragistics.Win.UltraWinTree.UltraTreeNode In AktNode.Nodes
@@ -119,7 +119,7 @@ Partial Public Class frmEinstellungen
     Private Sub CheckBackupControllerNotInNode(ByRef AktNode As Infragistics.Win.UltraWinTree.UltraTreeNode, iIndexPlan As Integer, iIndexStation As Integer, ByRef Found As Boolean)
         Dim sNodeKey As String
 
-        sNodeKey = AktNode.Key.ToString
+        sNodeKey = AktNode.Key
 
         If sNodeKey.StartsWith("STATION;") Then
             ' The address comes from the station key, so a station matches with or without its

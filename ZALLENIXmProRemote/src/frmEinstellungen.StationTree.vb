@@ -277,7 +277,7 @@ Partial Public Class frmEinstellungen
         Dim Index As Integer = 0
 
         'Check by Key in mProTreeView
-        Dim SelNodeKey As String = AktNode.Key.ToString
+        Dim SelNodeKey As String = AktNode.Key
 
         If SelNodeKey.StartsWith("STATION;") Then    'ist der aktuell gelöschte Node eine Station , dann die Key einzeln 
 
@@ -539,7 +539,7 @@ Partial Public Class frmEinstellungen
 
         If TreeConfig.SelectedNodes.Count > 0 Then
             Dim AktNode As UltraTreeNode = TreeConfig.SelectedNodes(0)
-            Dim SelNodeKey As String = AktNode.Key.ToString
+            Dim SelNodeKey As String = AktNode.Key
             ' Parameter nodes may not stay selected. Selection moves to the parent, so every
             ' command acts on the owning station, and a PARAMETER node must therefore have a
             ' parent.
@@ -558,7 +558,7 @@ Partial Public Class frmEinstellungen
 
         If AktNode IsNot Nothing Then
             If TreeConfig.SelectedNodes.Count > 0 Then
-                SelNodeKey = AktNode.Key.ToString
+                SelNodeKey = AktNode.Key
                 ' This is the same redirect as in AfterSelect, done before Edit because Edit works
                 ' on SelectedNodes(0).
                 If SelNodeKey.StartsWith("PARAMETER:") Then
