@@ -55,36 +55,36 @@ Public Class ucBackupPlan
     ''' </summary>
     Private Sub cbControllerNameService_CheckedChanged(sender As Object, e As EventArgs) Handles cbControllerNameService.CheckedChanged, cbIpAddressService.CheckedChanged, _
                                                                                              cbDateService.CheckedChanged, cbTimeService.CheckedChanged
-        Dim str As String = String.Empty
+        Dim strExample As String = String.Empty
         If cbControllerNameService.Checked Then
-            str &= String.Format("[ {0} ]", ZallenixTranslate_m.TranslateText("Controllername", "cbAutoBackup_CheckedChanged"))
+            strExample &= String.Format("[ {0} ]", ZallenixTranslate_m.TranslateText("Controllername", "cbAutoBackup_CheckedChanged"))
         End If
         If cbIpAddressService.Checked Then
-            If str.Length > 0 Then
-                str &= "_"
+            If strExample.Length > 0 Then
+                strExample &= "_"
             End If
-            str &= String.Format("[ {0} ]", ZallenixTranslate_m.TranslateText("Host_Addresse", "cbAutoBackup_CheckedChanged"))
+            strExample &= String.Format("[ {0} ]", ZallenixTranslate_m.TranslateText("Host_Addresse", "cbAutoBackup_CheckedChanged"))
         End If
         If cbDateService.Checked Then
-            If str.Length > 0 Then
-                str &= "_"
+            If strExample.Length > 0 Then
+                strExample &= "_"
             End If
-            str &= "[ YYYY-MM-DD ]"
+            strExample &= "[ YYYY-MM-DD ]"
         End If
         If cbTimeService.Checked Then
-            If str.Length > 0 Then
-                str &= "_"
+            If strExample.Length > 0 Then
+                strExample &= "_"
             End If
-            str &= "[ HH-mm-ss ]"
+            strExample &= "[ HH-mm-ss ]"
         End If
         ' With no part checked, the controller name is checked again, so the folder name always
         ' has at least one part. That assignment re-enters this shared handler, which then finds a
         ' part and stops.
-        If str = String.Empty Then
+        If strExample = String.Empty Then
             cbControllerNameService.Checked = True
-            str &= String.Format("[ {0} ]", ZallenixTranslate_m.TranslateText("Controllername", "cbAutoBackup_CheckedChanged"))
+            strExample &= String.Format("[ {0} ]", ZallenixTranslate_m.TranslateText("Controllername", "cbAutoBackup_CheckedChanged"))
         End If
-        lblBackupFolderStyleService.Text = str
+        lblBackupFolderStyleService.Text = strExample
     End Sub
 
     ''' <summary>
@@ -164,10 +164,10 @@ Public Class ucBackupPlan
     End Sub
 
     ''' <summary>
-    ''' Runs on Validating despite its name. Keeps only hour and minute, puts in today's date and
+    ''' Keeps only hour and minute, puts in today's date and
     ''' drops seconds: 1900-01-01 14:35:20 becomes today at 14:35:00.
     ''' </summary>
-    Private Sub dtBackupStartValue_ValueChanged(sender As Object, e As EventArgs) Handles dtBackupStartValue.Validating
+    Private Sub dtBackupStartValue_Validating(sender As Object, e As EventArgs) Handles dtBackupStartValue.Validating
         dtBackupStartValue.DateTime = New DateTime(Date.Now.Year, Date.Now.Month, Date.Now.Day, dtBackupStartValue.DateTime.Hour, dtBackupStartValue.DateTime.Minute, 0)
     End Sub
 
