@@ -72,25 +72,25 @@ Partial Public Class frmEinstellungen
         Dim mainNode As UltraTreeNode
 
         Try
-            Dim mainnode1 As New frmAddLinie(m_ZallenixTranslate)
-            mainnode1.Text = m_ZallenixTranslate.Translatetext("AddMainNode")
+            Dim linie1 As New frmAddLinie(m_ZallenixTranslate)
+            linie1.Text = m_ZallenixTranslate.Translatetext("AddMainNode")
 
-            If mainnode1.ShowDialog = Windows.Forms.DialogResult.OK Then
-                If mainnode1.txtName.Text <> String.Empty Then
-                    Dim ret As Integer = CheckInMainNodesNodeExisting("mn_" & mainnode1.txtName.Text, mainnode1.txtName.Text, TreeConfig)
+            If linie1.ShowDialog = Windows.Forms.DialogResult.OK Then
+                If linie1.txtName.Text <> String.Empty Then
+                    Dim ret As Integer = CheckInMainNodesNodeExisting("mn_" & linie1.txtName.Text, linie1.txtName.Text, TreeConfig)
                     If ret = 1 Then 'do nothing else
                         ' Root keys are "mn_" plus the name, for example "mn_Line1".
-                        mainNode = TreeConfig.Nodes.Add("mn_" & mainnode1.txtName.Text, mainnode1.txtName.Text)
+                        mainNode = TreeConfig.Nodes.Add("mn_" & linie1.txtName.Text, linie1.txtName.Text)
                         mainNode.Selected = True
                         mainNode.Override.NodeAppearance.Image = ImageList.Images.Item(0)
                         mainNode.Override.ItemHeight = 20
                         mainNode.Override.ImageSize = New System.Drawing.Size(20, 20)
-                        StatusBarMsg(String.Format(m_ZallenixTranslate.Translatetext("NewRoot"), mainnode1.txtName.Text), LogLevelEnum.Release)
+                        StatusBarMsg(String.Format(m_ZallenixTranslate.Translatetext("NewRoot"), linie1.txtName.Text), LogLevelEnum.Release)
 
                     ElseIf ret = -1 Then 'NodeKey already exists
-                        StatusBarMsg(String.Format(m_ZallenixTranslate.Translatetext("MainNodeKeyAlreadyExists"), mainnode1.txtName.Text), LogLevelEnum.Warning)
+                        StatusBarMsg(String.Format(m_ZallenixTranslate.Translatetext("MainNodeKeyAlreadyExists"), linie1.txtName.Text), LogLevelEnum.Warning)
                     ElseIf ret = -2 Then 'NodeText already exists
-                        StatusBarMsg(String.Format(m_ZallenixTranslate.Translatetext("MainNodeNameAlreadyExists"), mainnode1.txtName.Text), LogLevelEnum.Warning)
+                        StatusBarMsg(String.Format(m_ZallenixTranslate.Translatetext("MainNodeNameAlreadyExists"), linie1.txtName.Text), LogLevelEnum.Warning)
 
                     Else
                         Throw New Exception("Program Exception. A not expected return value from CheckInMainNodesNodeExisting(): " & ret)
@@ -221,7 +221,7 @@ Partial Public Class frmEinstellungen
         End Try
     End Sub
     Private Function CheckInMainNodesNodeExisting(ByVal StationsKey As String, ByVal StationText As String, ByVal MainNode As UltraTree) As Integer
-        Dim bOK As Integer = 1
+        Dim iResult As Integer = 1
 
         Dim nodeEnumerator As NodeEnumerator = MainNode.Nodes.GetEnumerator()
         While nodeEnumerator.MoveNext()
@@ -229,19 +229,19 @@ Partial Public Class frmEinstellungen
             Dim CurrentNode As UltraTreeNode = nodeEnumerator.Current
             ' This check sits at the top of the loop, so a result from the recursive call stops
             ' the walk before the next root node is tested.
-            If bOK <> 1 Then Exit While
+            If iResult <> 1 Then Exit While
 
-            If CurrentNode.Key = StationsKey Then bOK = -1
-            If CurrentNode.Text = StationText Then bOK = -2
+            If CurrentNode.Key = StationsKey Then iResult = -1
+            If CurrentNode.Text = StationText Then iResult = -2
 
             ' Descends into children only while nothing has matched, so a hit anywhere ends the
             ' walk. Names and keys are therefore checked across the whole tree, not just among
             ' siblings.
-            If bOK = 1 AndAlso CurrentNode.Nodes.Count <> 0 Then bOK = CheckNodeAlreadyExists(StationsKey, StationText, CurrentNode)
+            If iResult = 1 AndAlso CurrentNode.Nodes.Count <> 0 Then iResult = CheckNodeAlreadyExists(StationsKey, StationText, CurrentNode)
 
         End While
 
-        Return bOK
+        Return iResult
 
     End Function
     ''' <summary>
@@ -251,22 +251,22 @@ Partial Public Class frmEinstellungen
     ''' </summary>
     Private Function CheckNodeAlreadyExists(ByVal StationsKey As String, ByVal StationText As String, ByVal MainNode As UltraTreeNode) As Integer
 
-        Dim bOK As Integer = 1
+        Dim iResult As Integer = 1
 
         Dim nodeEnumerator As NodeEnumerator = MainNode.Nodes.GetEnumerator()
         While nodeEnumerator.MoveNext()
 
             Dim CurrentNode As UltraTreeNode = nodeEnumerator.Current
 
-            If CurrentNode.Key = StationsKey Then bOK = -1
-            If CurrentNode.Text = StationText Then bOK = -2
-            If bOK <> 1 Then Exit While
+            If CurrentNode.Key = StationsKey Then iResult = -1
+            If CurrentNode.Text = StationText Then iResult = -2
+            If iResult <> 1 Then Exit While
 
             ' A hit from the subtree ends the loop on the next pass, before any further recursion.
-            If CurrentNode.Nodes.Count <> 0 Then bOK = CheckNodeAlreadyExists(StationsKey, StationText, CurrentNode)
+            If CurrentNode.Nodes.Count <> 0 Then iResult = CheckNodeAlreadyExists(StationsKey, StationText, CurrentNode)
 
         End While
-        Return bOK
+        Return iResult
 
 
     End Function
