@@ -218,13 +218,13 @@ Partial Public Class frmEinstellungen
     End Sub
 
     Private Sub btnAddPlan_Click(sender As Object, e As EventArgs) Handles btnAddPlan.Click
-        For Each SelectedNodes As UltraTreeNode In TreeBackup.SelectedNodes
-            AddController(SelectedNodes, GetActivePlanIdx)
+        For Each Node As UltraTreeNode In TreeBackup.SelectedNodes
+            AddController(Node, GetActivePlanIdx)
         Next
     End Sub
     Private Sub btnDeletePlan_Click(sender As Object, e As EventArgs) Handles btnDeletePlan.Click
-        For Each SelectedNodes As UltraTreeNode In TreeBackup.SelectedNodes
-            DeleteController(SelectedNodes)
+        For Each Node As UltraTreeNode In TreeBackup.SelectedNodes
+            DeleteController(Node)
         Next
     End Sub
 
@@ -274,20 +274,20 @@ Partial Public Class frmEinstellungen
             End If
         End If
     End Sub
-    Private Sub AddController(ByVal SelectedNodes As UltraTreeNode, ByVal iPlanIdx As Integer)
+    Private Sub AddController(ByVal Node As UltraTreeNode, ByVal iPlanIdx As Integer)
         Try
             ' One dialog serves one selected node and all its children, so its result and "use for
             ' all" carry across the recursion and are then discarded. The checkbox is only shown
             ' when the node has more than one child.
             m_frmAcceptCopy = New frmAcceptCopy(m_log, m_ZallenixTranslate)
             m_frmAcceptCopy.cbUseForAllAssignment.Checked = False
-            If SelectedNodes.Nodes.Count > 1 Then
+            If Node.Nodes.Count > 1 Then
                 m_frmAcceptCopy.cbUseForAllAssignment.Visible = True
             Else
                 m_frmAcceptCopy.cbUseForAllAssignment.Visible = False
             End If
 
-            AddControllerForPlan(SelectedNodes, iPlanIdx)
+            AddControllerForPlan(Node, iPlanIdx)
 
             m_frmAcceptCopy = Nothing
         Catch ex As Exception
@@ -302,28 +302,28 @@ Partial Public Class frmEinstellungen
     ''' the shared confirmation dialog. A Cancel there skips every remaining controller in the same
     ''' walk, and "use for all" reuses the last answer without asking again.
     ''' </summary>
-    Private Sub AddControllerForPlan(ByVal SelectedNodes As UltraTreeNode, ByVal iPlanIdx As Integer)
+    Private Sub AddControllerForPlan(ByVal Node As UltraTreeNode, ByVal iPlanIdx As Integer)
         Dim curNode As UltraTreeNode
         Dim strElem As String()
         Dim Host As String = String.Empty
         Dim BackupPlan As Integer
         Dim doDelete As Boolean = False
 
-        If SelectedNodes.Key.StartsWith("STATION;") Then
-            strElem = SelectedNodes.Key.Split(";")
-            For Each FctStr As String In strElem
-                If FctStr.StartsWith("Host:") Then
-                    Host = FctStr.Substring(5)
+        If Node.Key.StartsWith("STATION;") Then
+            strElem = Node.Key.Split(";")
+            For Each KeyPart As String In strElem
+                If KeyPart.StartsWith("Host:") Then
+                    Host = KeyPart.Substring(5)
                 End If
             Next
-            BackupPlan = GetBackupPlanForController(SelectedNodes.Text, Host)
+            BackupPlan = GetBackupPlanForController(Node.Text, Host)
             If BackupPlan = -1 And m_frmAcceptCopy.getDialogResult <> DialogResult.Cancel Then
                 doDelete = True
             Else
                 If Not m_frmAcceptCopy.cbUseForAllAssignment.Checked And m_frmAcceptCopy.getDialogResult <> DialogResult.Cancel Then
                     ' This prompt also appears when the controller already belongs to the target
                     ' plan; Yes then removes it and adds it again to the same plan.
-                    m_frmAcceptCopy.lblInfoText.Text = String.Format(m_ZallenixTranslate.TranslateText("ControllerZuweisungBereitsVorhanden", "frmAcceptCopy_m.lblInfoText"), SelectedNodes.Text, GetPlanName(GetBackupPlanForController(SelectedNodes.Text, Host)), GetPlanName(iPlanIdx))
+                    m_frmAcceptCopy.lblInfoText.Text = String.Format(m_ZallenixTranslate.TranslateText("ControllerZuweisungBereitsVorhanden", "frmAcceptCopy_m.lblInfoText"), Node.Text, GetPlanName(GetBackupPlanForController(Node.Text, Host)), GetPlanName(iPlanIdx))
                     m_frmAcceptCopy.ShowDialog()
                 Else
                 End If
@@ -336,13 +336,13 @@ Partial Public Class frmEinstellungen
             ' A reassignment removes the controller from its current plan before adding it to the
             ' new one, so a controller never sits in two plans through this path.
             If doDelete Then
-                DeleteController(SelectedNodes)
-                m_AutoBackupPara.AddController(iPlanIdx, SelectedNodes.Text, Host)
+                DeleteController(Node)
+                m_AutoBackupPara.AddController(iPlanIdx, Node.Text, Host)
             End If
 
-            RefreshBackupPlanColorsForNode(SelectedNodes)
+            RefreshBackupPlanColorsForNode(Node)
         Else
-            For Each curNode In SelectedNodes.Nodes
+            For Each curNode In Node.Nodes
                 AddControllerForPlan(curNode, iPlanIdx)
             Next
         End If
@@ -353,24 +353,24 @@ Partial Public Class frmEinstellungen
     ''' Removes each station below the node from whichever plan GetBackupPlanForController reports,
     ''' then recolours it.
     ''' </summary>
-    Private Sub DeleteController(ByVal SelectedNodes As UltraTreeNode)
+    Private Sub DeleteController(ByVal Node As UltraTreeNode)
         Dim curNode As UltraTreeNode
         Dim strElem As String()
         Dim Host As String = String.Empty
         Dim iBackupPlan As Integer
 
-        If SelectedNodes.Key.StartsWith("STATION;") Then
-            strElem = SelectedNodes.Key.Split(";")
-            For Each FctStr As String In strElem
-                If FctStr.StartsWith("Host:") Then
-                    Host = FctStr.Substring(5)
+        If Node.Key.StartsWith("STATION;") Then
+            strElem = Node.Key.Split(";")
+            For Each KeyPart As String In strElem
+                If KeyPart.StartsWith("Host:") Then
+                    Host = KeyPart.Substring(5)
                 End If
             Next
-            iBackupPlan = GetBackupPlanForController(SelectedNodes.Text, Host)
-            m_AutoBackupPara.DeleteController(iBackupPlan, SelectedNodes.Text, Host)
-            RefreshBackupPlanColorsForNode(SelectedNodes)
+            iBackupPlan = GetBackupPlanForController(Node.Text, Host)
+            m_AutoBackupPara.DeleteController(iBackupPlan, Node.Text, Host)
+            RefreshBackupPlanColorsForNode(Node)
         Else
-            For Each curNode In SelectedNodes.Nodes
+            For Each curNode In Node.Nodes
                 DeleteController(curNode)
             Next
         End If
@@ -478,15 +478,15 @@ Partial Public Class frmEinstellungen
     End Function
 
     Private Sub RefreshBackupPlanColors()
-        For Each SelectedNodes As UltraTreeNode In TreeBackup.Nodes
-            RefreshBackupPlanColorsForNode(SelectedNodes)
+        For Each Node As UltraTreeNode In TreeBackup.Nodes
+            RefreshBackupPlanColorsForNode(Node)
         Next
     End Sub
     ''' <summary>
     ''' A station node takes the back colour of its plan's tab, and an unassigned one is
     ''' transparent. Group nodes only recurse into their children.
     ''' </summary>
-    Private Sub RefreshBackupPlanColorsForNode(ByVal SelectedNodes As UltraTreeNode)
+    Private Sub RefreshBackupPlanColorsForNode(ByVal Node As UltraTreeNode)
         Dim curNode As UltraTreeNode
         Dim strElem As String()
         Dim Host As String = String.Empty
@@ -495,40 +495,40 @@ Partial Public Class frmEinstellungen
         Dim appSelect As Appearance
         Dim appActive As Appearance
 
-        If SelectedNodes.Key.StartsWith("STATION;") Then
-            strElem = SelectedNodes.Key.Split(";")
-            For Each FctStr As String In strElem
-                If FctStr.StartsWith("Host:") Then
+        If Node.Key.StartsWith("STATION;") Then
+            strElem = Node.Key.Split(";")
+            For Each KeyPart As String In strElem
+                If KeyPart.StartsWith("Host:") Then
                     ' The host is the text after "Host:" in the semicolon-separated node key; it
                     ' stays empty if the key has no such part.
-                    Host = FctStr.Substring(5)
+                    Host = KeyPart.Substring(5)
                 End If
             Next
-            iBackupPlan = GetBackupPlanForController(SelectedNodes.Text, Host)
+            iBackupPlan = GetBackupPlanForController(Node.Text, Host)
             If iBackupPlan >= 0 Then
                 'Forcolor durchreichen
-                appNormal = SelectedNodes.Override.NodeAppearance
+                appNormal = Node.Override.NodeAppearance
                 appNormal.BackColor = TabControlBackup.Tabs(iBackupPlan).Appearance.BackColor
             Else
-                appNormal = SelectedNodes.Override.NodeAppearance
+                appNormal = Node.Override.NodeAppearance
                 appNormal.BackColor = Color.Transparent
             End If
 
             'Active Color - Aktion wenn mouseover
-            appActive = SelectedNodes.Override.ActiveNodeAppearance
+            appActive = Node.Override.ActiveNodeAppearance
             appActive.BackColor = appNormal.BackColor
             appActive.BackColor2 = Color.LightSeaGreen
             appActive.BackGradientStyle = GradientStyle.HorizontalWithMirror
             appActive.BackColorDisabled = change_Color(appActive.BackColor, -10)
 
             'Select Color
-            appSelect = SelectedNodes.Override.SelectedNodeAppearance
+            appSelect = Node.Override.SelectedNodeAppearance
             appSelect.BackColor = change_Color(Color.LightBlue, -10)
             appSelect.BackColorDisabled = change_Color(Color.LightBlue, -15)
             appSelect.BackColorDisabled2 = change_Color(Color.LightBlue, -25)
 
         Else
-            For Each curNode In SelectedNodes.Nodes
+            For Each curNode In Node.Nodes
                 RefreshBackupPlanColorsForNode(curNode)
             Next
         End If
