@@ -158,8 +158,7 @@ Partial Public Class frmEinstellungen
         End If
         ' If no part is selected, the controller name is forced on, so the folder name is never
         ' empty. Setting Checked raises this handler again with the same result.
-        If strExample <> String.Empty Then
-        Else
+        If strExample = String.Empty Then
             cbControllerName.Checked = True
             strExample = strExample & String.Format("[ {0} ]", m_ZallenixTranslate.TranslateText("Controllername", "cbAutoBackup_CheckedChanged"))
         End If
@@ -325,7 +324,6 @@ Partial Public Class frmEinstellungen
                     ' plan; Yes then removes it and adds it again to the same plan.
                     m_frmAcceptCopy.lblInfoText.Text = String.Format(m_ZallenixTranslate.TranslateText("ControllerZuweisungBereitsVorhanden", "frmAcceptCopy_m.lblInfoText"), Node.Text, GetPlanName(GetBackupPlanForController(Node.Text, Host)), GetPlanName(iPlanIdx))
                     m_frmAcceptCopy.ShowDialog()
-                Else
                 End If
 
                 If m_frmAcceptCopy.getDialogResult = DialogResult.Yes Then
