@@ -138,7 +138,7 @@ Partial Public Class frmEinstellungen
             txtBackupDest.Text = frmDlg.SelectedPath
         End If
     End Sub
-    Private Sub cbAutoBackup_CheckedChanged_1(sender As Object, e As EventArgs) Handles cbTime.CheckedChanged, cbDate.CheckedChanged, cbIpAddress.CheckedChanged, cbControllerName.CheckedChanged
+    Private Sub cbControllerName_CheckedChanged(sender As Object, e As EventArgs) Handles cbTime.CheckedChanged, cbDate.CheckedChanged, cbIpAddress.CheckedChanged, cbControllerName.CheckedChanged
         Dim strExample As String = String.Empty
 
         If cbControllerName.Checked Then

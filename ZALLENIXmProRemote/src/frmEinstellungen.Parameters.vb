@@ -66,7 +66,7 @@ Partial Public Class frmEinstellungen
     End Sub
 
     Private Sub WriteParaOnNode(ByRef AktNode As Infragistics.Win.UltraWinTree.UltraTreeNode)
-        Dim asTemp() As String
+        Dim asKeyParts() As String
         Dim sNodeKey As String
         Dim sIpAdresse As String = String.Empty
 
@@ -78,11 +78,11 @@ Partial Public Class frmEinstellungen
             ' station.
             AktNode.Nodes.Clear()
 
-            asTemp = sNodeKey.Split(";")
+            asKeyParts = sNodeKey.Split(";")
 
             ' sNodeKey is reused as the loop variable; the parameter node key takes the full
             ' station key, which is unique in the tree.
-            For Each sNodeKey In asTemp
+            For Each sNodeKey In asKeyParts
                 If sNodeKey.StartsWith("Host:") Then
                     sIpAdresse = sNodeKey.Substring(5)
                 End If
