@@ -1,8 +1,5 @@
 Imports System.IO
 Imports ZALLENIX.ZallenixLib
-Imports ZALLENIX.ZallenixLib.ZallenixFtp
-Imports IxnoLor
-Imports ZALLENIX.mProRemote.TestToolFrm
 
 Partial Public Class frmEinstellungen
     Inherits System.Windows.Forms.Form
@@ -54,7 +51,7 @@ Partial Public Class frmEinstellungen
 #Region "Methods"
 
     Private Sub ShowControllerNode(ByRef AktNode As Infragistics.Win.UltraWinTree.UltraTreeNode)
-        Dim sNodeKey As String = AktNode.Key.ToString
+        Dim sNodeKey As String = AktNode.Key
 
         ' The recursion stops at a station node and does not descend into its children.
         If sNodeKey.StartsWith("STATION;") Then
@@ -69,11 +66,11 @@ Partial Public Class frmEinstellungen
     End Sub
 
     Private Sub WriteParaOnNode(ByRef AktNode As Infragistics.Win.UltraWinTree.UltraTreeNode)
-        Dim asTemp() As String
+        Dim asKeyParts() As String
         Dim sNodeKey As String
         Dim sIpAdresse As String = String.Empty
 
-        sNodeKey = AktNode.Key.ToString
+        sNodeKey = AktNode.Key
 
         If sNodeKey.StartsWith("STATION;") Then
 
@@ -81,11 +78,11 @@ Partial Public Class frmEinstellungen
             ' station.
             AktNode.Nodes.Clear()
 
-            asTemp = sNodeKey.Split(";")
+            asKeyParts = sNodeKey.Split(";")
 
             ' sNodeKey is reused as the loop variable; the parameter node key takes the full
             ' station key, which is unique in the tree.
-            For Each sNodeKey In asTemp
+            For Each sNodeKey In asKeyParts
                 If sNodeKey.StartsWith("Host:") Then
                     sIpAdresse = sNodeKey.Substring(5)
                 End If
@@ -103,9 +100,8 @@ Partial Public Class frmEinstellungen
 
     Private Sub DeleteControllerNode(ByRef AktNode As Infragistics.Win.UltraWinTree.UltraTreeNode)
         Dim sNodeKey As String
-        Dim sIpAdresse As String = String.Empty
 
-        sNodeKey = AktNode.Key.ToString
+        sNodeKey = AktNode.Key
 
         If sNodeKey.StartsWith("STATION;") Then
             For Each OldNode As Infragistics.Win.UltraWinTree.UltraTreeNode In AktNode.Nodes
@@ -123,7 +119,7 @@ Partial Public Class frmEinstellungen
     Private Sub CheckBackupControllerNotInNode(ByRef AktNode As Infragistics.Win.UltraWinTree.UltraTreeNode, iIndexPlan As Integer, iIndexStation As Integer, ByRef Found As Boolean)
         Dim sNodeKey As String
 
-        sNodeKey = AktNode.Key.ToString
+        sNodeKey = AktNode.Key
 
         If sNodeKey.StartsWith("STATION;") Then
             ' The address comes from the station key, so a station matches with or without its
@@ -246,9 +242,6 @@ Partial Public Class frmEinstellungen
             End If
 
 
-            Dim iSelectedPlan As Integer
-            Dim ucSelectedControl As ucBackupPlan
-
             ' A folder is turned into a file path, so "C:\Data" becomes "C:\Data\mProTree.xml".
             ' The box is updated as well, which stops a later save from appending the name again.
             ' ".xml" is matched in any case.
@@ -282,9 +275,7 @@ Partial Public Class frmEinstellungen
                         Dim ModellInfo As New FileInfo(txtStationPfad.Text)
                         Dim bSaveFile As Boolean = True
                         If ModellInfo.Exists Then
-                            Dim Rueck As MsgBoxResult
-                            Rueck = MsgBox(String.Format(m_ZallenixTranslate.TranslateText("FileExistsOverwrite", ""), txtStationPfad.Text), MsgBoxStyle.Question + MsgBoxStyle.YesNo)
-                            If Rueck = MsgBoxResult.No Then bSaveFile = False
+                            If MsgBox(String.Format(m_ZallenixTranslate.TranslateText("FileExistsOverwrite", ""), txtStationPfad.Text), MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.No Then bSaveFile = False
                         End If
                         If bSaveFile Then
                             TreeConfig.SaveAsXml(txtStationPfad.Text)
@@ -308,9 +299,7 @@ Partial Public Class frmEinstellungen
                     Dim ModellInfo As New FileInfo(txtBenutzerRechtePfad.Text)
                     Dim bSaveFile As Boolean = True
                     If ModellInfo.Exists Then
-                        Dim Rueck As MsgBoxResult
-                        Rueck = MsgBox(String.Format(m_ZallenixTranslate.TranslateText("FileExistsOverwrite", ""), txtBenutzerRechtePfad.Text), MsgBoxStyle.Question + MsgBoxStyle.YesNo)
-                        If Rueck = MsgBoxResult.No Then bSaveFile = False
+                        If MsgBox(String.Format(m_ZallenixTranslate.TranslateText("FileExistsOverwrite", ""), txtBenutzerRechtePfad.Text), MsgBoxStyle.Question + MsgBoxStyle.YesNo) = MsgBoxResult.No Then bSaveFile = False
                     End If
                     If bSaveFile Then
                         DsBenutzerRecht.WriteXml(txtBenutzerRechtePfad.Text)
@@ -329,9 +318,6 @@ Partial Public Class frmEinstellungen
             My.Settings.DefaultParameterBackupPath = txtBackupDest.Text
 
             My.Settings.ParameterBackupFolderFormat = GetBackupFolderFormat()
-
-            iSelectedPlan = GetSelectedPlanIdx()
-            ucSelectedControl = GetBackupPlanControl(iSelectedPlan)
 
 
             RefreshBackupPanel()
