@@ -53,7 +53,7 @@ Partial Public Class frmMain
             Dim FILE_NAME As String
             'Lese letzte Treestruktur, wenn aktiviert soll. Falls ein Fehler aufgetreten ist
             'erhält der Aufrufer eine Fehlermeldung-Hinweis
-            Dim iStatus As Boolean
+            Dim FormatOK As Boolean
 
             FILE_NAME = String.Empty
 
@@ -61,7 +61,7 @@ Partial Public Class frmMain
             ' Otherwise the tree stays as it is.
             If My.Settings.AutoLoadConfig = True Then
 
-                LoadTreeConfig(ZALLENIX.ZallenixLib.Allgemein.AppDataPathCurrentUser & "\mProTree.xml", iStatus)
+                LoadTreeConfig(ZALLENIX.ZallenixLib.Allgemein.AppDataPathCurrentUser & "\mProTree.xml", FormatOK)
             End If
 
 
@@ -561,7 +561,7 @@ Partial Public Class frmMain
 
         Dim xiBase_from_path As FileVersionInfo = Nothing
 
-        Dim temp_string As String = String.Empty
+        Dim remaining_path As String = String.Empty
         Dim locationOf_semiColon As Integer = 0
 
         Dim xiBase_local_appData As FileVersionInfo = Nothing
@@ -576,20 +576,20 @@ Partial Public Class frmMain
 
                 ' we do not need to store the path
                 ' but we remove an element as it is being processed -> we exit when nothing is left
-                temp_string = path
+                remaining_path = path
 
                 ' Walks PATH one ";"-separated entry at a time. For "C:\A;D:\XiBase\Bin;E:\B",
                 ' only "D:\XiBase\Bin\" is checked, because the match on XIBASE ignores case.
                 ' Empty entries never match.
-                While temp_string <> String.Empty
+                While remaining_path <> String.Empty
 
                     ' we only project xibase-related versions
                     ' note: the example in initial description contains subfolder \XIBASE-XS   \BIN -> but assume default path as base-path-check
-                    locationOf_semiColon = temp_string.IndexOf(";")
+                    locationOf_semiColon = remaining_path.IndexOf(";")
                     If locationOf_semiColon < 0 Then
-                        path_that_was_checked = temp_string
+                        path_that_was_checked = remaining_path
                     Else
-                        path_that_was_checked = temp_string.Substring(0, locationOf_semiColon)
+                        path_that_was_checked = remaining_path.Substring(0, locationOf_semiColon)
                     End If
 
                     If path_that_was_checked.ToUpper.Contains("XIBASE") Then
@@ -639,13 +639,13 @@ Partial Public Class frmMain
 
                     End If
 
-                    If temp_string.Contains(";") Then
+                    If remaining_path.Contains(";") Then
 
-                        temp_string = temp_string.Substring(temp_string.IndexOf(";") + 1)
+                        remaining_path = remaining_path.Substring(remaining_path.IndexOf(";") + 1)
 
                     Else
 
-                        temp_string = String.Empty
+                        remaining_path = String.Empty
 
                     End If
 

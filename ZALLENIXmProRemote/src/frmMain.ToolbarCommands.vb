@@ -34,7 +34,7 @@ Partial Public Class frmMain
 	Private Sub RefreshNodeSoftwareVersion(ByVal Params() As Object)
 		Dim strIp As String = String.Empty
 		Dim NodeCurrent As UltraTreeNode
-		Dim NodeKey As String = String.Empty
+		Dim StationName As String = String.Empty
 		Dim RemoteShell As WelvaLia.WelvaLia
 		Dim Message As String = String.Empty
 		Dim Data As String
@@ -45,7 +45,7 @@ Partial Public Class frmMain
 			' type or a short array ends in the outer Catch and is only logged.
 			strIp = CType(Params(0), String)
 			NodeCurrent = CType(Params(1), UltraTreeNode)
-			NodeKey = NodeCurrent.Text
+			StationName = NodeCurrent.Text
 
 			' The station is pinged first, and only a checked node is contacted below.
 			' PingTree shows that the checked state tracks whether a station answered.
@@ -108,20 +108,20 @@ Partial Public Class frmMain
 													  "", LogLevelEnum.allg, 30, 30, False)
 								End If
 
-								m_LogStationXmlInfo.Log("New swUpdateGenerateReport received for Controller: " & NodeKey & " IP: " & strIp)
-								m_LogStationXmlInfo.Log("---Begin INFO -------- " & NodeKey & " IP: " & strIp & " ---------------------------------")
+								m_LogStationXmlInfo.Log("New swUpdateGenerateReport received for Controller: " & StationName & " IP: " & strIp)
+								m_LogStationXmlInfo.Log("---Begin INFO -------- " & StationName & " IP: " & strIp & " ---------------------------------")
 								m_LogStationXmlInfo.Log(vbNewLine & Data)
-								m_LogStationXmlInfo.Log("---End INFO ---------- " & NodeKey & " IP: " & strIp & " ---------------------------------")
+								m_LogStationXmlInfo.Log("---End INFO ---------- " & StationName & " IP: " & strIp & " ---------------------------------")
 							End If
 							xmlData.ReadXmlDataString(Data)
 						Catch ex As Exception
-							m_Log.Log($"Controller: {NodeKey} IP: {strIp}: Error while parsing XML-File: {vbNewLine}{ex}{vbNewLine}Data: {Data}", LogLevelEnum.error)
+							m_Log.Log($"Controller: {StationName} IP: {strIp}: Error while parsing XML-File: {vbNewLine}{ex}{vbNewLine}Data: {Data}", LogLevelEnum.error)
 						End Try
 					Else
-						m_Log.Log($"Controller: {NodeKey} IP: {strIp}: Module swUpdateGenerateReport not loaded on Client! Generating SwUpdateReport is not possible.", LogLevelEnum.Warning)
+						m_Log.Log($"Controller: {StationName} IP: {strIp}: Module swUpdateGenerateReport not loaded on Client! Generating SwUpdateReport is not possible.", LogLevelEnum.Warning)
 					End If
 				Else
-					m_Log.Log("Can't connect to " & NodeKey & ":" & vbNewLine & Message, LogLevelEnum.allg)
+					m_Log.Log("Can't connect to " & StationName & ":" & vbNewLine & Message, LogLevelEnum.allg)
 				End If
 			End If
 
@@ -150,7 +150,7 @@ Partial Public Class frmMain
 
 		Catch ex As Exception
 			' Any failure is only logged for this controller. Nothing is shown to the user.
-			m_Log.Log($"Controller: {NodeKey} IP: {strIp}: {vbNewLine}{ex.ToString}", LogLevelEnum.error)
+			m_Log.Log($"Controller: {StationName} IP: {strIp}: {vbNewLine}{ex.ToString}", LogLevelEnum.error)
 		Finally
 			If Not IsNothing(RemoteShell) Then RemoteShell.Disconnect()
 		End Try

@@ -22,7 +22,7 @@ Partial Public Class frmMain
 
     Private Sub ReadOpcKeys()
         Dim i As Integer = 1
-        Dim sTemp As String
+        Dim OpcKey As String
         Dim bSameLanguage As Boolean = True
         ' Removes the controls of an earlier call so repeated calls do not stack duplicate rows in
         ' the panel.
@@ -63,20 +63,20 @@ Partial Public Class frmMain
             Try
                 ' Reads settings OpcKey1, OpcKey2, ... until one is empty. A setting name that
                 ' does not exist throws, which the Catch treats as the end of the list.
-                sTemp = My.Settings("OpcKey" & i)
-                If sTemp = String.Empty Then Exit Do
+                OpcKey = My.Settings("OpcKey" & i)
+                If OpcKey = String.Empty Then Exit Do
                 ReDim Preserve m_OpcKeys(m_OpcKeys.Length)
-                m_OpcKeys(m_OpcKeys.Length - 1) = sTemp
+                m_OpcKeys(m_OpcKeys.Length - 1) = OpcKey
 
                 ReDim Preserve m_OpcInfo(m_OpcInfo.Length)
                 m_OpcInfo(m_OpcInfo.Length - 1) = New ucOpcInfo
                 m_OpcInfo(m_OpcInfo.Length - 1).TxtWert.Text = String.Empty
-                m_OpcInfo(m_OpcInfo.Length - 1).lblKey.Text = sTemp
+                m_OpcInfo(m_OpcInfo.Length - 1).lblKey.Text = OpcKey
                 ' Rows after the fixed ones at 15, 40 and 65: i=1 gives y=127, i=2 gives y=152.
                 m_OpcInfo(m_OpcInfo.Length - 1).Location = New Point(20, ((i * 25) + 102))
                 pnlOPCInfo.Controls.Add(m_OpcInfo(m_OpcInfo.Length - 1))
                 i += 1
-                m_Log.Log(String.Format(m_ZallenixTranslate.TranslateText("OpcKeyAdded"), sTemp), LogLevelEnum.Debug)
+                m_Log.Log(String.Format(m_ZallenixTranslate.TranslateText("OpcKeyAdded"), OpcKey), LogLevelEnum.Debug)
             Catch ex As Exception
                 m_Log.Log("No more OPC keys.", LogLevelEnum.Debug)
                 Exit Do
@@ -89,11 +89,11 @@ Partial Public Class frmMain
     Private Function GetUserRight(Optional ByRef sShortBenutzerrecht As String = "", Optional ByRef ssLongBenutzerrecht As String = "") As SByte
         Dim LevelValue As String = String.Empty
         Dim UserLevel As SByte = 0
-        Dim sValue As String = String.Empty
+        Dim ErrMsg As String = String.Empty
 
         ' ReadValue returning False is the success path here: the level is used only then, and
         ' True leads to the read-error log.
-        If m_OpcServer.ReadValue(My.Settings.OpcUserLevelKey, LevelValue, sValue) = False Then
+        If m_OpcServer.ReadValue(My.Settings.OpcUserLevelKey, LevelValue, ErrMsg) = False Then
             Log(String.Format(m_ZallenixTranslate.TranslateText("KeyLevel"), LevelValue), LogLevelEnum.Debug)
             If LevelValue > 0 Then
                 For i As Integer = 0 To DsBenutzerRecht.Benutzerecht.Count - 1
@@ -139,7 +139,7 @@ Partial Public Class frmMain
                 UserLevel = -1
             End If
         Else
-            Log(String.Format(m_ZallenixTranslate.TranslateText("KeyReadError"), sValue), LogLevelEnum.Error)
+            Log(String.Format(m_ZallenixTranslate.TranslateText("KeyReadError"), ErrMsg), LogLevelEnum.Error)
             UserLevel = -1
         End If
         Return UserLevel
@@ -147,11 +147,11 @@ Partial Public Class frmMain
 
     Private Function GetUserName() As String
         Dim sUserName As String = String.Empty
-        Dim sValue As String = String.Empty
+        Dim ErrMsg As String = String.Empty
         Try
             ' True means the read failed; the name is logged only on success, and whatever
             ' sUserName holds is returned either way.
-            If m_OpcServer.ReadValue(My.Settings.OpcUserNameKey, sUserName, sValue) Then
+            If m_OpcServer.ReadValue(My.Settings.OpcUserNameKey, sUserName, ErrMsg) Then
             Else
                 Log(String.Format(m_ZallenixTranslate.TranslateText("UserName"), sUserName), LogLevelEnum.Debug)
             End If
@@ -165,13 +165,13 @@ Partial Public Class frmMain
         Dim bAccessAllowed As Boolean = False
         Dim myLoginForm As New frmLogin(m_ZallenixTranslate)
         Dim sActualUserLevelDec As String = String.Empty
-        Dim sValue As String = String.Empty
+        Dim ErrMsg As String = String.Empty
 
         m_Log.Log(m_ZallenixTranslate.TranslateText("frmShowParaChange"), LogLevelEnum.Information)
 
         If My.Settings.OpcOn Then
             'ROC8 ist Quelle des UserLevels
-            If m_OpcServer.ReadValue(My.Settings.OpcUserLevelKey, sActualUserLevelDec, sValue) = False Then
+            If m_OpcServer.ReadValue(My.Settings.OpcUserLevelKey, sActualUserLevelDec, ErrMsg) = False Then
                 Dim shActualUserLevel As Short = CShort(sActualUserLevelDec)
 
                 ' With OPC on, a level of 9 or higher skips the password dialog entirely.
@@ -179,8 +179,8 @@ Partial Public Class frmMain
                     bAccessAllowed = True
                 End If
             Else
-                MsgBox(sValue, MsgBoxStyle.Critical)
-                Log(sValue, LogLevelEnum.Error)
+                MsgBox(ErrMsg, MsgBoxStyle.Critical)
+                Log(ErrMsg, LogLevelEnum.Error)
             End If
         End If
 
@@ -423,18 +423,18 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub WriteSwVersionParaOnNode(ByRef AktNode As UltraTreeNode, SwVersion As String)
-        Dim sArrayHost() As String
-        Dim sTemp As String
+        Dim KeyParts() As String
+        Dim NodeKey As String
         Dim sHostIP As String = String.Empty
 
-        sTemp = AktNode.Key.ToString
+        NodeKey = AktNode.Key.ToString
 
-        If sTemp.StartsWith("STATION;") Then
+        If NodeKey.StartsWith("STATION;") Then
             ' Clears the children first so the fixed child key "Softwareversion of:<text>" is not
             ' added a second time.
             AktNode.Nodes.Clear()
-            sArrayHost = sTemp.Split(CChar(";"))
-            For Each bezeichnung As String In sArrayHost
+            KeyParts = NodeKey.Split(CChar(";"))
+            For Each bezeichnung As String In KeyParts
                 If bezeichnung.StartsWith("Host:") = True Then
                     sHostIP = bezeichnung.Substring(bezeichnung.IndexOf(":") + 1)
                 End If
@@ -513,18 +513,18 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub RefreshNodeParaBackupInfo(ByVal Params() As Object)
-        Dim iPEU As String = String.Empty
+        Dim Host As String = String.Empty
         Dim aktNode As UltraTreeNode
         Dim sControllerName As String = String.Empty
         Try
-            iPEU = CStr(Params(0))
+            Host = CStr(Params(0))
             aktNode = CType(Params(1), UltraTreeNode)
 
             sControllerName = aktNode.Text
 
-            Dim dLastBackupTime As Date = m_BackupResult.GetLastHostBackupTime(iPEU, sControllerName)
+            Dim dLastBackupTime As Date = m_BackupResult.GetLastHostBackupTime(Host, sControllerName)
 
-            Dim bBackupState As enParameterBackupState = m_BackupResult.GetLastControllerBackupState(iPEU, sControllerName)
+            Dim bBackupState As enParameterBackupState = m_BackupResult.GetLastControllerBackupState(Host, sControllerName)
 
             ' A Date compared with Nothing tests for the default value, shown as "---" meaning no
             ' backup recorded.
@@ -542,7 +542,7 @@ Partial Public Class frmMain
                 End If
             End If
         Catch ex As Exception
-            m_Log.Log("Controller: " & sControllerName & " IP: " & iPEU & ex.ToString, LogLevelEnum.Error)
+            m_Log.Log("Controller: " & sControllerName & " IP: " & Host & ex.ToString, LogLevelEnum.Error)
         End Try
     End Sub
 

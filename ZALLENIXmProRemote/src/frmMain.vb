@@ -24,7 +24,7 @@ Partial Public Class frmMain
     Private m_BackupServiceState As ServiceProcess.ServiceControllerStatus
     Private m_boTreeUpdateThreadStop As Boolean
     Private m_ZallenixTranslate As ZallenixTranslate
-    Private m_ciSave As System.Globalization.CultureInfo
+    Private m_StartCulture As System.Globalization.CultureInfo
 
     Friend WithEvents SplitContainer1 As System.Windows.Forms.SplitContainer
     Friend WithEvents EventList As ZALLENIX.EventList.ucEventList
@@ -65,7 +65,7 @@ Partial Public Class frmMain
         ' The toolbar layout is kept only while the language is the same as at start; after a
         ' language change the stored file is deleted, so the next start does not load a layout
         ' saved under another language.
-        If m_ciSave.IetfLanguageTag = m_ZallenixTranslate.GetCultureInfo.IetfLanguageTag Then
+        If m_StartCulture.IetfLanguageTag = m_ZallenixTranslate.GetCultureInfo.IetfLanguageTag Then
             ToolbarsManager.SaveAsXml(fnToolbarMnFile, True)
         Else
             Dim fnToolbarMnFileInfo As New IO.FileInfo(fnToolbarMnFile)
@@ -73,8 +73,8 @@ Partial Public Class frmMain
         End If
 
         ' Speichern des Bäumchens
-        Dim p As New clSaveLoadTreeView
-        p.SaveMProTreeView(TreeAuswahl)
+        Dim TreeViewFile As New clSaveLoadTreeView
+        TreeViewFile.SaveMProTreeView(TreeAuswahl)
 
         SaveFormStatus()
         If My.Settings.DeleteXiBaseCache Then DeleteXiBase9Cache()
@@ -92,30 +92,30 @@ Partial Public Class frmMain
 
     Private Sub CheckFunctionActivated()
         ' SwInfo Service ab und anschalten 
-        Dim p As ToolBase = Me.ToolbarsManager.Tools("SwUpdate_Tree")
+        Dim Tool As ToolBase = Me.ToolbarsManager.Tools("SwUpdate_Tree")
         ' A refresh time of 0 hides both the update and the export tools whatever their own
         ' settings are.
         If (Not My.Settings.SwUpdate) Or My.Settings.SwInfoRefreshTime = 0 Then
-            p.SharedProps.Visible = False
+            Tool.SharedProps.Visible = False
         Else
-            p.SharedProps.Visible = True
+            Tool.SharedProps.Visible = True
         End If
-        p = Me.ToolbarsManager.Tools("Excel_Export")
+        Tool = Me.ToolbarsManager.Tools("Excel_Export")
         If (Not My.Settings.ExcelExport) Or My.Settings.SwInfoRefreshTime = 0 Then
-            p.SharedProps.Visible = False
+            Tool.SharedProps.Visible = False
             Me.lblSoftwareversion.Visible = False
         Else
-            p.SharedProps.Visible = True
+            Tool.SharedProps.Visible = True
             Me.lblSoftwareversion.Visible = True
         End If
     End Sub
 
     Private Sub ActivatemProParaBackupFunction()
-        Dim p As ToolBase
+        Dim Tool As ToolBase
         Try
             Dim sc As New ServiceController("ZALLENIX Parameter Backup Service")
 
-            p = Me.ToolbarsManager.Tools("Parameter_Backup_mn")
+            Tool = Me.ToolbarsManager.Tools("Parameter_Backup_mn")
             Try
                 If Not IsNothing(sc.Status) Then
                     ' Update Backup Service when necessary
@@ -149,9 +149,9 @@ Partial Public Class frmMain
             End Try
             'check function activated
             If Not My.Settings.AutoBackup Then
-                p.SharedProps.Visible = False
+                Tool.SharedProps.Visible = False
             Else
-                p.SharedProps.Visible = True
+                Tool.SharedProps.Visible = True
             End If
         Catch ex As Exception
             Log(ex.ToString, LogLevelEnum.Fehler)
@@ -160,10 +160,10 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub DeactivatemProParaBackupFunction()
-        Dim p As ToolBase
+        Dim Tool As ToolBase
         Dim sc As New ServiceController("ZALLENIX Parameter Backup Service")
         Try
-            p = Me.ToolbarsManager.Tools("Parameter_Backup_mn")
+            Tool = Me.ToolbarsManager.Tools("Parameter_Backup_mn")
 
             If Not IsNothing(sc.Status) Then
                 ' Update Backup Service when necessary
@@ -295,20 +295,20 @@ Partial Public Class frmMain
                 Log(String.Format(m_ZallenixTranslate.TranslateText("RemoteConnected"), HostName), LogLevelEnum.Info)
             End If
         Else
-            Dim intTmp As Integer = m_mProController.Count
+            Dim NewIndex As Integer = m_mProController.Count
             m_mProController.Add(New mPro(m_Log))
-            AddHandler m_mProController(intTmp).LogMeldung, AddressOf Controller_LogMeldung
+            AddHandler m_mProController(NewIndex).LogMeldung, AddressOf Controller_LogMeldung
             If Not HostName = String.Empty Then
-                m_mProController(intTmp).HostName = HostName
+                m_mProController(NewIndex).HostName = HostName
                 sResultTxt &= "Host = " & HostName & " "
             End If
             Log(String.Format(m_ZallenixTranslate.TranslateText("StartRemote"), sResultTxt), LogLevelEnum.Info)
-            If My.Settings.OpcOn Then m_mProController(intTmp).SetUserRights(GetUserName(), GetUserRight("", ""))
-            result = m_mProController(intTmp).StartRemoteTCPIP()
+            If My.Settings.OpcOn Then m_mProController(NewIndex).SetUserRights(GetUserName(), GetUserRight("", ""))
+            result = m_mProController(NewIndex).StartRemoteTCPIP()
             If result Then
                 If My.Settings.CloseClientOnStop Then
                     Dim mProStation As New ucStation(Name, HostName)
-                    mProStation.ProcessId = m_mProController(intTmp).ClientProcessID
+                    mProStation.ProcessId = m_mProController(NewIndex).ClientProcessID
                     ' Tiles are stacked 33 px apart starting at y = 10, with online tiles first
                     ' and update tiles after, e.g. two online and one update tile put the new one
                     ' at y = 3 * 33 + 10 = 109.
@@ -319,9 +319,9 @@ Partial Public Class frmMain
                 End If
             Else
                 Log(String.Format(m_ZallenixTranslate.TranslateText("StartRemoteNoConnection"), HostName), LogLevelEnum.Warnung)
-                ' intTmp is still the index of the controller added above, because nothing else
+                ' NewIndex is still the index of the controller added above, because nothing else
                 ' adds to the list in between; a failed start leaves no entry behind.
-                m_mProController.RemoveAt(intTmp)
+                m_mProController.RemoveAt(NewIndex)
             End If
         End If
 
@@ -357,16 +357,16 @@ Partial Public Class frmMain
                 End If
             Else
                 Log(String.Format(m_ZallenixTranslate.TranslateText("StartRemote"), sResultTxt), LogLevelEnum.Info)
-                Dim intTmp As Integer = m_mProController.Count
+                Dim NewIndex As Integer = m_mProController.Count
                 m_mProController.Add(New mPro(m_Log))
-                AddHandler m_mProController(intTmp).LogMeldung, AddressOf Controller_LogMeldung
-                m_mProController(intTmp).ComPortNo = Port
-                If My.Settings.OpcOn Then m_mProController(intTmp).SetUserRights(GetUserName(), GetUserRight("", ""))
-                boResult = m_mProController(intTmp).StartRemoteSeriell()
+                AddHandler m_mProController(NewIndex).LogMeldung, AddressOf Controller_LogMeldung
+                m_mProController(NewIndex).ComPortNo = Port
+                If My.Settings.OpcOn Then m_mProController(NewIndex).SetUserRights(GetUserName(), GetUserRight("", ""))
+                boResult = m_mProController(NewIndex).StartRemoteSeriell()
                 If boResult Then
                     If My.Settings.CloseClientOnStop Then
                         Dim mProStation As New ucStation("Serial", "COM" & Port)
-                        mProStation.ProcessId = m_mProController(intTmp).ClientProcessID
+                        mProStation.ProcessId = m_mProController(NewIndex).ClientProcessID
                         mProStation.Location = New Point(20, (m_mProOnlineList.Count + m_mProUpdateList.Count) * 33 + 10)
                         pnlOnlineÜbersicht.Controls.Add(mProStation)
                         AddHandler mProStation.StopRemote, AddressOf StopRemote
@@ -374,7 +374,7 @@ Partial Public Class frmMain
                     End If
                 Else
                     Log(String.Format(m_ZallenixTranslate.TranslateText("StartRemoteNoConnection"), sResultTxt), LogLevelEnum.Warnung)
-                    m_mProController.RemoveAt(intTmp)
+                    m_mProController.RemoveAt(NewIndex)
                 End If
             End If
         Else
@@ -401,9 +401,9 @@ Partial Public Class frmMain
                     m_mProController.Remove(ctrl)
                     Log(String.Format(m_ZallenixTranslate.TranslateText("StopRemote"), ctrl.HostName), LogLevelEnum.Info)
                     'Grafik anpassen, beendet
-                    For Each mucs As ucStation In m_mProOnlineList
-                        If mucs.ProcessId = PocessId Then
-                            m_mProOnlineList.Remove(mucs)
+                    For Each Station As ucStation In m_mProOnlineList
+                        If Station.ProcessId = PocessId Then
+                            m_mProOnlineList.Remove(Station)
                             RefreshOnlineStatus()
                             Exit For
                         End If
@@ -481,13 +481,13 @@ Partial Public Class frmMain
             My.Settings.WindowState = WindowState
             My.Settings.WindowSize = Size.Width & ";" & Size.Height
             My.Settings.WindowPos = Location.X & ";" & Location.Y
-            Dim p As New clSaveLoadTreeView
-            p.SaveSizeInfo("EventList", SplitContainer1.SplitterDistance)
-            p.SaveSizeInfo("StationTree", SplitContainer2.SplitterDistance)
-            p.SaveSizeInfo("OnlineOverview", scOpc_Online.SplitterDistance)
+            Dim TreeViewFile As New clSaveLoadTreeView
+            TreeViewFile.SaveSizeInfo("EventList", SplitContainer1.SplitterDistance)
+            TreeViewFile.SaveSizeInfo("StationTree", SplitContainer2.SplitterDistance)
+            TreeViewFile.SaveSizeInfo("OnlineOverview", scOpc_Online.SplitterDistance)
             ' The three splitter sizes are written to file only here, after all of them are
             ' collected.
-            p.SaveXmlFile()
+            TreeViewFile.SaveXmlFile()
         Catch ex As Exception
             Log(ex.ToString, LogLevelEnum.Fehler)
         End Try
@@ -525,14 +525,14 @@ Partial Public Class frmMain
                 Location = New Point(PosX, PosY)
             End If
 
-            Dim p As New clSaveLoadTreeView
-            Dim splitterDistance As Integer = p.LoadSizeInfo("EventList")
+            Dim TreeViewFile As New clSaveLoadTreeView
+            Dim splitterDistance As Integer = TreeViewFile.LoadSizeInfo("EventList")
             ' EventList is only applied for positive values; the other two splitters take anything
             ' except -1.
             If splitterDistance > 0 Then SplitContainer1.SplitterDistance = splitterDistance
-            splitterDistance = p.LoadSizeInfo("StationTree")
+            splitterDistance = TreeViewFile.LoadSizeInfo("StationTree")
             If Not splitterDistance = -1 Then SplitContainer2.SplitterDistance = splitterDistance
-            splitterDistance = p.LoadSizeInfo("OnlineOverview")
+            splitterDistance = TreeViewFile.LoadSizeInfo("OnlineOverview")
             If Not splitterDistance = -1 Then scOpc_Online.SplitterDistance = splitterDistance
         Catch ex As Exception
             Log(ex.ToString, LogLevelEnum.Fehler)
@@ -572,27 +572,27 @@ Partial Public Class frmMain
                         TreeAuswahl.Dock = DockStyle.Fill
 
                         'set the column informations 
-                        Dim xtmp As New UltraTreeColumnSet
-                        xtmp.Columns.Add("sIconBennung")
-                        xtmp.Columns.Add("iIdx")
-                        xtmp.Columns.Add("sControllerName")
-                        xtmp.Columns.Add("sIpAddress")
-                        xtmp.Columns.Add("sControllerSoftwareInfo")
-                        xtmp.Columns.Add("sControllerSysdiskVersion")
-                        xtmp.Columns.Add("sControllerSeriellNumber")
-                        xtmp.Columns.Add("sControllerSapNumber")
-                        xtmp.Columns.Add("sControllerMppccVersion")
-                        xtmp.Columns.Add("dInfoDate")
-                        xtmp.Columns.Add("dtControllerParaBackupInfo")
-                        xtmp.AllowSorting = DefaultableBoolean.False
+                        Dim ColumnSet As New UltraTreeColumnSet
+                        ColumnSet.Columns.Add("sIconBennung")
+                        ColumnSet.Columns.Add("iIdx")
+                        ColumnSet.Columns.Add("sControllerName")
+                        ColumnSet.Columns.Add("sIpAddress")
+                        ColumnSet.Columns.Add("sControllerSoftwareInfo")
+                        ColumnSet.Columns.Add("sControllerSysdiskVersion")
+                        ColumnSet.Columns.Add("sControllerSeriellNumber")
+                        ColumnSet.Columns.Add("sControllerSapNumber")
+                        ColumnSet.Columns.Add("sControllerMppccVersion")
+                        ColumnSet.Columns.Add("dInfoDate")
+                        ColumnSet.Columns.Add("dtControllerParaBackupInfo")
+                        ColumnSet.AllowSorting = DefaultableBoolean.False
 
-                        For Each uctCol As UltraTreeNodeColumn In xtmp.Columns
+                        For Each uctCol As UltraTreeNodeColumn In ColumnSet.Columns
                             ' Column keys double as translation keys for the header text.
                             uctCol.Text = m_ZallenixTranslate.TranslateText(uctCol.Key)
                         Next
 
-                        TreeAuswahl.ColumnSettings.RootColumnSet = xtmp
-                        xtmp.Columns("sIconBennung").CanShowExpansionIndicator = DefaultableBoolean.True
+                        TreeAuswahl.ColumnSettings.RootColumnSet = ColumnSet
+                        ColumnSet.Columns("sIconBennung").CanShowExpansionIndicator = DefaultableBoolean.True
 
                         'TreeView ViewDefinition
                         TreeAuswahl.ViewStyle = Infragistics.Win.UltraWinTree.ViewStyle.OutlookExpress
@@ -606,7 +606,7 @@ Partial Public Class frmMain
                             ' wrong nodes.
                             If TreeAuswahl.Nodes.Count = tmpTree.Nodes.Count Then
                                 If TreeAuswahl.Nodes(i).Cells.Count Then
-                                    CopyNodesViewStyle(TreeAuswahl.Nodes(i), tmpTree.Nodes(i), i.ToString, xtmp)
+                                    CopyNodesViewStyle(TreeAuswahl.Nodes(i), tmpTree.Nodes(i), i.ToString, ColumnSet)
                                 End If
                             Else
                                 TreeAuswahl.Nodes.Clear()
@@ -637,9 +637,9 @@ Partial Public Class frmMain
         m_Log = New LogBuch
         m_ZallenixTranslate = New ZallenixTranslate(m_Log, "ZALLENIX.mProRemote.Strings", My.Settings.CultureInfo, My.Application.Info.Version.ToString)
         ' The start-up language, compared on closing with the one then in force.
-        m_ciSave = m_ZallenixTranslate.GetCultureInfo
-        Threading.Thread.CurrentThread.CurrentUICulture = m_ciSave
-        Threading.Thread.CurrentThread.CurrentCulture = m_ciSave
+        m_StartCulture = m_ZallenixTranslate.GetCultureInfo
+        Threading.Thread.CurrentThread.CurrentUICulture = m_StartCulture
+        Threading.Thread.CurrentThread.CurrentCulture = m_StartCulture
         m_mProController = New List(Of mPro)
         m_mProOnlineList = New List(Of ucStation)
         m_mProUpdateList = New List(Of ucSwUpdate)
