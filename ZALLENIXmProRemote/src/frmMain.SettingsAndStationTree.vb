@@ -211,16 +211,12 @@ Partial Public Class frmMain
             ' Only names ending in lower-case ".atgr" are read. EndsWith here is case-sensitive.
             If Path.GetFileName(fileNameWithPath).EndsWith(".atgr") Then
 
-                Dim FILE_NAME As String
-
-                FILE_NAME = fileNameWithPath
-
                 Dim doc As New XmlDocument()
                 ' With no resolver, DTDs and external entities referenced by the file are not
                 ' fetched.
                 doc.XmlResolver = Nothing
 
-                doc.Load(FILE_NAME)
+                doc.Load(fileNameWithPath)
 
                 Dim nodeRoot As XmlNode = doc.DocumentElement
                 ' Only the first child of the root is read as the station. Unknown elements are
@@ -231,16 +227,16 @@ Partial Public Class frmMain
                 While nodeChild IsNot Nothing
 
 
-                    Select Case (nodeChild.Name.ToString)
+                    Select Case (nodeChild.Name)
 
                         Case "IP"
-                            stationTCPIP = nodeChild.InnerText.ToString
+                            stationTCPIP = nodeChild.InnerText
 
                         Case "Name"
-                            stationName = nodeChild.InnerText.ToString
+                            stationName = nodeChild.InnerText
 
                         Case "Com"
-                            com = nodeChild.InnerText.ToString
+                            com = nodeChild.InnerText
 
                     End Select
 
@@ -449,7 +445,7 @@ Partial Public Class frmMain
 
             If Me.TreeAuswahl.SelectedNodes.Count > 0 Then
                 Dim CurNode As UltraTreeNode = Me.TreeAuswahl.SelectedNodes(0)
-                Dim NodeKey As String = CurNode.Key.ToString
+                Dim NodeKey As String = CurNode.Key
 
                 If NodeKey.StartsWith("STATION;") Then
                     lblName.Text = CurNode.Text

@@ -165,7 +165,7 @@ Partial Public Class frmMain
 			Select Case e.Tool.Key
 				Case "Ping"
 					'TextBoxTool
-					IpHost = CType(ToolbarsManager.Tools(3), TextBoxTool).Text.Trim.ToString
+					IpHost = CType(ToolbarsManager.Tools(3), TextBoxTool).Text.Trim
 					Ergebnis = Ping(IpHost, True)
 					If Ergebnis = True Then
 						' The first group on both ribbon tabs is coloured so the result shows
@@ -184,7 +184,7 @@ Partial Public Class frmMain
 
 				Case "Remote_TCP_IP"
 					'TextBoxTool
-					IpHost = CType(ToolbarsManager.Tools(3), TextBoxTool).Text.Trim.ToString
+					IpHost = CType(ToolbarsManager.Tools(3), TextBoxTool).Text.Trim
 					If Not IpHost = String.Empty Then
 						StartRemoteTCP(m_ZallenixTranslate.TranslateText("Direktanwahl", ""), IpHost)
 					End If
@@ -381,7 +381,7 @@ Partial Public Class frmMain
 					' An empty host label means no station is shown. The ping then goes
 					' through EditTree on the selected node instead.
 					If Not lblHostname.Text = String.Empty Then
-						Dim Result As Boolean = Ping(lblHostname.Text.Trim.ToString, True)
+						Dim Result As Boolean = Ping(lblHostname.Text.Trim, True)
 						If Result Then
 							' Image 9 marks a station that answered and image 10 one that did
 							' not. The checked state is set to match.
@@ -407,7 +407,7 @@ Partial Public Class frmMain
 
 				Case "RemoteTree"
 					If Not lblHostname.Text = String.Empty Then
-						StartRemoteTCP(lblName.Text, lblHostname.Text.Trim.ToString)
+						StartRemoteTCP(lblName.Text, lblHostname.Text.Trim)
 					Else
 						MsgBox(m_ZallenixTranslate.TranslateText("SelectStation", ""), MsgBoxStyle.Information)
 						Log(m_ZallenixTranslate.TranslateText("SelectStation", ""), LogLevelEnum.tip)

@@ -88,8 +88,6 @@ Partial Public Class frmMain
         Dim MyTable As New System.Data.DataTable("TreeTable")
 
         If nodes IsNot Nothing AndAlso nodes.Count > 0 Then
-            Dim AktDtTable As DataTable = Nothing
-            Dim AktRowHasBreak As String = String.Empty
 
             ' These column names must match the cell keys read in AddNodeToDataSource, and the
             ' order must match the row indexes there.
@@ -284,7 +282,7 @@ Partial Public Class frmMain
         gbStationsÜbersicht.Appearance.BackColor = m_gbColor
         'deaktivieren des Blinkens des Menubuttons wenn mindestens eine Startverbindung erfolgt
         'oder eine Verbindung getrennt wird.
-        CType(CType(CType(ToolbarsManager.Ribbon.Tabs.All(1), RibbonTab).Groups.All(0), RibbonGroup).Settings.Appearance, Infragistics.Win.Appearance).BackColor = Color.Transparent
+        CType(CType(ToolbarsManager.Ribbon.Tabs.All(1), RibbonTab).Groups.All(0), RibbonGroup).Settings.Appearance.BackColor = Color.Transparent
         CType(CType(ToolbarsManager.Ribbon.Tabs.All(0), RibbonTab).Groups.All(0), RibbonGroup).Settings.Appearance.BackColor = Color.Transparent
         ' This is a one-shot timer that resets the group box colour and both ribbon groups
         ' once, then stops.
@@ -339,7 +337,6 @@ Partial Public Class frmMain
     ''' <remarks></remarks>
     Private Sub tmrCheckSwUpdate_Tick(sender As Object, e As EventArgs) Handles tmrCheckSwUpdate.Tick
         Try
-            Dim AktIndex As Integer = 0
             Dim allFinished As Boolean = False
             tmrCheckSwUpdate.Stop()
             tmrCheckSwUpdate.Enabled = False
@@ -382,7 +379,6 @@ Partial Public Class frmMain
                                 'damit wir nicht ein Buffer overrun produzieren, müssen wir das Array an die richtige Größe anpassen.
                                 ReDim Preserve m_SwUpdate(m_SwUpdate.Length - 2)
 
-                                AktIndex += 1
                                 ' This ends the loop after the first removal. The For bound
                                 ' was fixed at the old Count - 1, and the array has just
                                 ' shrunk by one, so this value plus the Next step passes the

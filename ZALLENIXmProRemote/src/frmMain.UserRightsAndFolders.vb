@@ -23,7 +23,6 @@ Partial Public Class frmMain
     Private Sub ReadOpcKeys()
         Dim i As Integer = 1
         Dim OpcKey As String
-        Dim bSameLanguage As Boolean = True
         ' Removes the controls of an earlier call so repeated calls do not stack duplicate rows in
         ' the panel.
         If m_OpcInfo.Length <> 0 Then
@@ -331,7 +330,6 @@ Partial Public Class frmMain
         Dim strSwComponentName As String = String.Empty
         Dim strSwComponentVersion As String = String.Empty
 
-        Dim iTm As Integer = 0
         Try
             'Zuerst Cpt Info verarbeiten
             While (aktNode IsNot Nothing)
@@ -341,7 +339,7 @@ Partial Public Class frmMain
                 ' Only elements with a first child are looked at; the child is the text or
                 ' sub-element that holds the value.
                 If IsNothing(aktChildNode) = False Then
-                    Select Case aktNode.Name.ToString
+                    Select Case aktNode.Name
                         Case "Date"
                             ' If parsing fails, TryParse leaves InfoDate at its default value.
                             DateTime.TryParse(aktChildNode.Value, strConntrollerInfoData.InfoDate)
@@ -353,7 +351,7 @@ Partial Public Class frmMain
 
                                 aktListNode = aktChildNode.FirstChild
                                 If IsNothing(aktListNode) = False Then
-                                    Select Case aktChildNode.Name.ToString
+                                    Select Case aktChildNode.Name
                                         Case "UniqueSerialNumber"
                                             strConntrollerInfoData.ControllerSerialNumber = aktListNode.Value
                                         Case "SapNumber"
@@ -378,7 +376,7 @@ Partial Public Class frmMain
 
                                     aktListNode = aktComponentNode.FirstChild
                                     If IsNothing(aktListNode) = False Then
-                                        Select Case aktComponentNode.Name.ToString
+                                        Select Case aktComponentNode.Name
                                             Case "SapNumber"
                                                 strSwComponentSapNr = aktListNode.Value
                                             Case "PartType"
@@ -427,13 +425,13 @@ Partial Public Class frmMain
         Dim NodeKey As String
         Dim sHostIP As String = String.Empty
 
-        NodeKey = AktNode.Key.ToString
+        NodeKey = AktNode.Key
 
         If NodeKey.StartsWith("STATION;") Then
             ' Clears the children first so the fixed child key "Softwareversion of:<text>" is not
             ' added a second time.
             AktNode.Nodes.Clear()
-            KeyParts = NodeKey.Split(CChar(";"))
+            KeyParts = NodeKey.Split(";"c)
             For Each bezeichnung As String In KeyParts
                 If bezeichnung.StartsWith("Host:") = True Then
                     sHostIP = bezeichnung.Substring(bezeichnung.IndexOf(":") + 1)

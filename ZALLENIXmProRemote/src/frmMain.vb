@@ -468,12 +468,9 @@ Partial Public Class frmMain
     End Sub
 
     Private Function IpAddressValid(ByVal IP As String) As Boolean
-        Dim isValid As Boolean = False
         Dim sRgx As String = "^([1-9]|[1-9][0-9]|1[0-9][0-9]|2[0-4][0-9]|25[0-5])(\.([0-9]|[1-9][0-9]|1[0-9][0-9]|2[0-4][0-9]|25[0-5])){3}$"
         Dim Rgx As New Regex(sRgx)
-        Dim match As Match = Rgx.Match(IP)
-        isValid = match.Success
-        Return isValid
+        Return Rgx.Match(IP).Success
     End Function
 
     Private Sub SaveFormStatus()
