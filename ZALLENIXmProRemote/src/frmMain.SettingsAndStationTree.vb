@@ -518,13 +518,13 @@ Partial Public Class frmMain
             Node = Me.TreeAuswahl.SelectedNodes(0)
             If Not IsNothing(Node) Then
                 Select Case Status
-                    Case 1
+                    Case TreeStatus.Online
                         ChangeTreeNodeImage(Node, Me.ImageList.Images(9))
-                    Case 0
+                    Case TreeStatus.Offline
                         ChangeTreeNodeImage(Node, Me.ImageList.Images(8))
-                    Case 2
+                    Case TreeStatus.UpdateRunning
                         ChangeTreeNodeImage(Node, Me.ImageList.Images(10))
-                    Case 3
+                    Case TreeStatus.UpdateAvailable
                         ChangeTreeNodeImage(Node, Me.ImageList.Images(4))
                 End Select
             End If
@@ -533,13 +533,13 @@ Partial Public Class frmMain
                 Node = m_ActiveUpdatedStationsNodes(i)
                 If Not IsNothing(Node) Then
                     Select Case Status
-                        Case 1
+                        Case TreeStatus.Online
                             ChangeTreeNodeImage(Node, Me.ImageList.Images(9))
-                        Case 0
+                        Case TreeStatus.Offline
                             ChangeTreeNodeImage(Node, Me.ImageList.Images(8))
-                        Case 2
+                        Case TreeStatus.UpdateRunning
                             ChangeTreeNodeImage(Node, Me.ImageList.Images(10))
-                        Case 3
+                        Case TreeStatus.UpdateAvailable
                             ChangeTreeNodeImage(Node, Me.ImageList.Images(4))
                     End Select
                 End If
