@@ -412,7 +412,7 @@ Partial Public Class frmMain
                 Dim CurNode As UltraTreeNode = TreeAuswahl.SelectedNodes(0)
 
                 Dim SwUpdateEnabled As Boolean = True
-                Dim ControlEnabled As Boolean = True
+                Dim ParaBackupEnabled As Boolean = True
                 Dim ExportExceptionLogEnabled As Boolean = True
 
                 ' Non-station nodes always enable all three tools. Only an unchecked station
@@ -422,14 +422,14 @@ Partial Public Class frmMain
                     'A2695 - Begründung, siehe Zallenix_Link: 2224 / 2358
                     If CurNode.CheckedState = CheckState.Unchecked Then
                         SwUpdateEnabled = False
-                        ControlEnabled = False
+                        ParaBackupEnabled = False
                         ExportExceptionLogEnabled = False
                     End If
 
                 End If
 
                 ToolbarsManager.Tools("SwUpdate_Tree").SharedProps.Enabled = SwUpdateEnabled
-                ToolbarsManager.Tools("Parameter_Backup_mn").SharedProps.Enabled = ControlEnabled
+                ToolbarsManager.Tools("Parameter_Backup_mn").SharedProps.Enabled = ParaBackupEnabled
                 ToolbarsManager.Tools("Export_Exception_Log_Tree").SharedProps.Enabled = ExportExceptionLogEnabled
 
             End If

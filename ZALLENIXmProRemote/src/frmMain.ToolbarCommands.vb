@@ -291,8 +291,8 @@ Partial Public Class frmMain
 						If TreeAuswahl.SelectedNodes.All.Length <> 0 Then
 							If Dialog.ShowDialog = Windows.Forms.DialogResult.OK Then
 								m_Rootfolder = Dialog.SelectedPath
-								Dim f As New frmLoadParameterBackup(TreeAuswahl.SelectedNodes(0), Dialog.SelectedPath, mPro400User, mPro400Password, m_Log, m_ZallenixTranslate)
-								f.ShowDialog()
+								Dim BackupForm As New frmLoadParameterBackup(TreeAuswahl.SelectedNodes(0), Dialog.SelectedPath, mPro400User, mPro400Password, m_Log, m_ZallenixTranslate)
+								BackupForm.ShowDialog()
 							End If
 						Else
 							MessageBox.Show(m_ZallenixTranslate.TranslateText("SelectStation", ""))
@@ -421,12 +421,12 @@ Partial Public Class frmMain
 						' Saving the configuration copies the current user's tree file and
 						' overwrites the target. If the file does not exist, only a message is
 						' shown.
-						Dim f As New FileInfo(Allgemein.AppDataPathCurrentUser() & "\mProTree.xml")
-						If f.Exists Then
-							f.CopyTo(SaveFileDialog.FileName, True)
+						Dim TreeFile As New FileInfo(Allgemein.AppDataPathCurrentUser() & "\mProTree.xml")
+						If TreeFile.Exists Then
+							TreeFile.CopyTo(SaveFileDialog.FileName, True)
 							Log(String.Format(m_ZallenixTranslate.TranslateText("SaveConfig", ""), SaveFileDialog.FileName), LogLevelEnum.allg)
 						Else
-							Dim MeldungText As String = String.Format(m_ZallenixTranslate.TranslateText("StationParaNwNotFound", ""), f.Name)
+							Dim MeldungText As String = String.Format(m_ZallenixTranslate.TranslateText("StationParaNwNotFound", ""), TreeFile.Name)
 							Log(MeldungText, LogLevelEnum.allg)
 							MsgBox(MeldungText, MsgBoxStyle.Exclamation)
 						End If

@@ -611,8 +611,8 @@ Partial Public Class frmMain
                         Next
 
                         'Reload the Toplanguage text into the loaded tree (Translation)
-                        Dim SaveMProTree As New clSaveLoadTreeView
-                        SaveMProTree.LoadMProTreeView(TreeAuswahl)
+                        Dim TreeViewFile As New clSaveLoadTreeView
+                        TreeViewFile.LoadMProTreeView(TreeAuswahl)
                     Else
                         TreeStatusBar.Visible = False
                     End If
