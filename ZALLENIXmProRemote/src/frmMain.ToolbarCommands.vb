@@ -4,18 +4,13 @@ Imports System.Linq
 Imports System.Threading
 Imports System.Security.Permissions
 Imports System.Xml
-Imports ZALLENIX.mProRemote.frmMain
 Imports ZALLENIX.IxnoLor
 Imports ZALLENIX.WelvaLia
-Imports ZALLENIX.ZallenixEventList
 Imports System.ComponentModel
-Imports ZALLENIX.mProRemote.clZallenixEventList
 Imports Infragistics.Win.UltraWinToolbars
 Imports Infragistics.Win.UltraWinGrid.ExcelExport
 Imports Infragistics.Win.UltraWinTree
-Imports AutoBackupClass
 Imports Infragistics.Documents.Excel
-Imports DravaRo
 
 Partial Public Class frmMain
 	Inherits System.Windows.Forms.Form

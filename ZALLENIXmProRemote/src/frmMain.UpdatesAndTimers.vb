@@ -1,7 +1,6 @@
 Imports System.IO
 Imports System.Threading
 Imports ZALLENIX.ZallenixLib
-Imports ZALLENIX.ZallenixRemoteInstallLib.RemoteInstall
 Imports ZALLENIX.ZallenixRemoteInstallLib
 Imports Infragistics
 Imports Infragistics.Win

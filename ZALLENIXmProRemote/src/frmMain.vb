@@ -1,4 +1,3 @@
-Imports ZallenixRemoteInstallLib
 Imports Infragistics.Win
 Imports Infragistics.Win.UltraWinTree
 Imports Infragistics.Win.UltraWinToolbars
