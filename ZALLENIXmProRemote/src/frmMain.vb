@@ -389,7 +389,6 @@ Partial Public Class frmMain
     ''' <returns></returns>
     Private Function StopRemote(ByVal PocessId As Object) As Boolean
         Dim boResult As Boolean
-        Dim boIsstopped As Boolean = False
         If m_mProController.Count Then
             For Each ctrl As mPro In m_mProController
                 If ctrl.ClientProcessID = PocessId Then
