@@ -53,7 +53,7 @@ Partial Public Class frmMain
             Dim FILE_NAME As String
             'Lese letzte Treestruktur, wenn aktiviert soll. Falls ein Fehler aufgetreten ist
             'erhält der Aufrufer eine Fehlermeldung-Hinweis
-            Dim iStatus As Boolean
+            Dim FormatOK As Boolean
 
             FILE_NAME = String.Empty
 
@@ -61,7 +61,7 @@ Partial Public Class frmMain
             ' Otherwise the tree stays as it is.
             If My.Settings.AutoLoadConfig = True Then
 
-                LoadTreeConfig(ZALLENIX.ZallenixLib.Allgemein.AppDataPathCurrentUser & "\mProTree.xml", iStatus)
+                LoadTreeConfig(ZALLENIX.ZallenixLib.Allgemein.AppDataPathCurrentUser & "\mProTree.xml", FormatOK)
             End If
 
 
@@ -211,16 +211,12 @@ Partial Public Class frmMain
             ' Only names ending in lower-case ".atgr" are read. EndsWith here is case-sensitive.
             If Path.GetFileName(fileNameWithPath).EndsWith(".atgr") Then
 
-                Dim FILE_NAME As String
-
-                FILE_NAME = fileNameWithPath
-
                 Dim doc As New XmlDocument()
                 ' With no resolver, DTDs and external entities referenced by the file are not
                 ' fetched.
                 doc.XmlResolver = Nothing
 
-                doc.Load(FILE_NAME)
+                doc.Load(fileNameWithPath)
 
                 Dim nodeRoot As XmlNode = doc.DocumentElement
                 ' Only the first child of the root is read as the station. Unknown elements are
@@ -231,16 +227,16 @@ Partial Public Class frmMain
                 While nodeChild IsNot Nothing
 
 
-                    Select Case (nodeChild.Name.ToString)
+                    Select Case (nodeChild.Name)
 
                         Case "IP"
-                            stationTCPIP = nodeChild.InnerText.ToString
+                            stationTCPIP = nodeChild.InnerText
 
                         Case "Name"
-                            stationName = nodeChild.InnerText.ToString
+                            stationName = nodeChild.InnerText
 
                         Case "Com"
-                            com = nodeChild.InnerText.ToString
+                            com = nodeChild.InnerText
 
                     End Select
 
@@ -416,7 +412,7 @@ Partial Public Class frmMain
                 Dim CurNode As UltraTreeNode = TreeAuswahl.SelectedNodes(0)
 
                 Dim SwUpdateEnabled As Boolean = True
-                Dim ControlEnabled As Boolean = True
+                Dim ParaBackupEnabled As Boolean = True
                 Dim ExportExceptionLogEnabled As Boolean = True
 
                 ' Non-station nodes always enable all three tools. Only an unchecked station
@@ -426,14 +422,14 @@ Partial Public Class frmMain
                     'A2695 - Begründung, siehe Zallenix_Link: 2224 / 2358
                     If CurNode.CheckedState = CheckState.Unchecked Then
                         SwUpdateEnabled = False
-                        ControlEnabled = False
+                        ParaBackupEnabled = False
                         ExportExceptionLogEnabled = False
                     End If
 
                 End If
 
                 ToolbarsManager.Tools("SwUpdate_Tree").SharedProps.Enabled = SwUpdateEnabled
-                ToolbarsManager.Tools("Parameter_Backup_mn").SharedProps.Enabled = ControlEnabled
+                ToolbarsManager.Tools("Parameter_Backup_mn").SharedProps.Enabled = ParaBackupEnabled
                 ToolbarsManager.Tools("Export_Exception_Log_Tree").SharedProps.Enabled = ExportExceptionLogEnabled
 
             End If
@@ -449,7 +445,7 @@ Partial Public Class frmMain
 
             If Me.TreeAuswahl.SelectedNodes.Count > 0 Then
                 Dim CurNode As UltraTreeNode = Me.TreeAuswahl.SelectedNodes(0)
-                Dim NodeKey As String = CurNode.Key.ToString
+                Dim NodeKey As String = CurNode.Key
 
                 If NodeKey.StartsWith("STATION;") Then
                     lblName.Text = CurNode.Text
@@ -522,13 +518,13 @@ Partial Public Class frmMain
             Node = Me.TreeAuswahl.SelectedNodes(0)
             If Not IsNothing(Node) Then
                 Select Case Status
-                    Case 1
+                    Case TreeStatus.Online
                         ChangeTreeNodeImage(Node, Me.ImageList.Images(9))
-                    Case 0
+                    Case TreeStatus.Offline
                         ChangeTreeNodeImage(Node, Me.ImageList.Images(8))
-                    Case 2
+                    Case TreeStatus.UpdateRunning
                         ChangeTreeNodeImage(Node, Me.ImageList.Images(10))
-                    Case 3
+                    Case TreeStatus.UpdateAvailable
                         ChangeTreeNodeImage(Node, Me.ImageList.Images(4))
                 End Select
             End If
@@ -537,13 +533,13 @@ Partial Public Class frmMain
                 Node = m_ActiveUpdatedStationsNodes(i)
                 If Not IsNothing(Node) Then
                     Select Case Status
-                        Case 1
+                        Case TreeStatus.Online
                             ChangeTreeNodeImage(Node, Me.ImageList.Images(9))
-                        Case 0
+                        Case TreeStatus.Offline
                             ChangeTreeNodeImage(Node, Me.ImageList.Images(8))
-                        Case 2
+                        Case TreeStatus.UpdateRunning
                             ChangeTreeNodeImage(Node, Me.ImageList.Images(10))
-                        Case 3
+                        Case TreeStatus.UpdateAvailable
                             ChangeTreeNodeImage(Node, Me.ImageList.Images(4))
                     End Select
                 End If
@@ -561,7 +557,7 @@ Partial Public Class frmMain
 
         Dim xiBase_from_path As FileVersionInfo = Nothing
 
-        Dim temp_string As String = String.Empty
+        Dim remaining_path As String = String.Empty
         Dim locationOf_semiColon As Integer = 0
 
         Dim xiBase_local_appData As FileVersionInfo = Nothing
@@ -576,20 +572,20 @@ Partial Public Class frmMain
 
                 ' we do not need to store the path
                 ' but we remove an element as it is being processed -> we exit when nothing is left
-                temp_string = path
+                remaining_path = path
 
                 ' Walks PATH one ";"-separated entry at a time. For "C:\A;D:\XiBase\Bin;E:\B",
                 ' only "D:\XiBase\Bin\" is checked, because the match on XIBASE ignores case.
                 ' Empty entries never match.
-                While temp_string <> String.Empty
+                While remaining_path <> String.Empty
 
                     ' we only project xibase-related versions
                     ' note: the example in initial description contains subfolder \XIBASE-XS   \BIN -> but assume default path as base-path-check
-                    locationOf_semiColon = temp_string.IndexOf(";")
+                    locationOf_semiColon = remaining_path.IndexOf(";")
                     If locationOf_semiColon < 0 Then
-                        path_that_was_checked = temp_string
+                        path_that_was_checked = remaining_path
                     Else
-                        path_that_was_checked = temp_string.Substring(0, locationOf_semiColon)
+                        path_that_was_checked = remaining_path.Substring(0, locationOf_semiColon)
                     End If
 
                     If path_that_was_checked.ToUpper.Contains("XIBASE") Then
@@ -639,13 +635,13 @@ Partial Public Class frmMain
 
                     End If
 
-                    If temp_string.Contains(";") Then
+                    If remaining_path.Contains(";") Then
 
-                        temp_string = temp_string.Substring(temp_string.IndexOf(";") + 1)
+                        remaining_path = remaining_path.Substring(remaining_path.IndexOf(";") + 1)
 
                     Else
 
-                        temp_string = String.Empty
+                        remaining_path = String.Empty
 
                     End If
 

@@ -4,18 +4,13 @@ Imports System.Linq
 Imports System.Threading
 Imports System.Security.Permissions
 Imports System.Xml
-Imports ZALLENIX.mProRemote.frmMain
 Imports ZALLENIX.IxnoLor
 Imports ZALLENIX.WelvaLia
-Imports ZALLENIX.ZallenixEventList
 Imports System.ComponentModel
-Imports ZALLENIX.mProRemote.clZallenixEventList
 Imports Infragistics.Win.UltraWinToolbars
 Imports Infragistics.Win.UltraWinGrid.ExcelExport
 Imports Infragistics.Win.UltraWinTree
-Imports AutoBackupClass
 Imports Infragistics.Documents.Excel
-Imports DravaRo
 
 Partial Public Class frmMain
 	Inherits System.Windows.Forms.Form
@@ -34,7 +29,7 @@ Partial Public Class frmMain
 	Private Sub RefreshNodeSoftwareVersion(ByVal Params() As Object)
 		Dim strIp As String = String.Empty
 		Dim NodeCurrent As UltraTreeNode
-		Dim NodeKey As String = String.Empty
+		Dim StationName As String = String.Empty
 		Dim RemoteShell As WelvaLia.WelvaLia
 		Dim Message As String = String.Empty
 		Dim Data As String
@@ -45,7 +40,7 @@ Partial Public Class frmMain
 			' type or a short array ends in the outer Catch and is only logged.
 			strIp = CType(Params(0), String)
 			NodeCurrent = CType(Params(1), UltraTreeNode)
-			NodeKey = NodeCurrent.Text
+			StationName = NodeCurrent.Text
 
 			' The station is pinged first, and only a checked node is contacted below.
 			' PingTree shows that the checked state tracks whether a station answered.
@@ -108,20 +103,20 @@ Partial Public Class frmMain
 													  "", LogLevelEnum.allg, 30, 30, False)
 								End If
 
-								m_LogStationXmlInfo.Log("New swUpdateGenerateReport received for Controller: " & NodeKey & " IP: " & strIp)
-								m_LogStationXmlInfo.Log("---Begin INFO -------- " & NodeKey & " IP: " & strIp & " ---------------------------------")
+								m_LogStationXmlInfo.Log("New swUpdateGenerateReport received for Controller: " & StationName & " IP: " & strIp)
+								m_LogStationXmlInfo.Log("---Begin INFO -------- " & StationName & " IP: " & strIp & " ---------------------------------")
 								m_LogStationXmlInfo.Log(vbNewLine & Data)
-								m_LogStationXmlInfo.Log("---End INFO ---------- " & NodeKey & " IP: " & strIp & " ---------------------------------")
+								m_LogStationXmlInfo.Log("---End INFO ---------- " & StationName & " IP: " & strIp & " ---------------------------------")
 							End If
 							xmlData.ReadXmlDataString(Data)
 						Catch ex As Exception
-							m_Log.Log($"Controller: {NodeKey} IP: {strIp}: Error while parsing XML-File: {vbNewLine}{ex}{vbNewLine}Data: {Data}", LogLevelEnum.error)
+							m_Log.Log($"Controller: {StationName} IP: {strIp}: Error while parsing XML-File: {vbNewLine}{ex}{vbNewLine}Data: {Data}", LogLevelEnum.error)
 						End Try
 					Else
-						m_Log.Log($"Controller: {NodeKey} IP: {strIp}: Module swUpdateGenerateReport not loaded on Client! Generating SwUpdateReport is not possible.", LogLevelEnum.Warning)
+						m_Log.Log($"Controller: {StationName} IP: {strIp}: Module swUpdateGenerateReport not loaded on Client! Generating SwUpdateReport is not possible.", LogLevelEnum.Warning)
 					End If
 				Else
-					m_Log.Log("Can't connect to " & NodeKey & ":" & vbNewLine & Message, LogLevelEnum.allg)
+					m_Log.Log("Can't connect to " & StationName & ":" & vbNewLine & Message, LogLevelEnum.allg)
 				End If
 			End If
 
@@ -150,7 +145,7 @@ Partial Public Class frmMain
 
 		Catch ex As Exception
 			' Any failure is only logged for this controller. Nothing is shown to the user.
-			m_Log.Log($"Controller: {NodeKey} IP: {strIp}: {vbNewLine}{ex.ToString}", LogLevelEnum.error)
+			m_Log.Log($"Controller: {StationName} IP: {strIp}: {vbNewLine}{ex.ToString}", LogLevelEnum.error)
 		Finally
 			If Not IsNothing(RemoteShell) Then RemoteShell.Disconnect()
 		End Try
@@ -165,7 +160,7 @@ Partial Public Class frmMain
 			Select Case e.Tool.Key
 				Case "Ping"
 					'TextBoxTool
-					IpHost = CType(ToolbarsManager.Tools(3), TextBoxTool).Text.Trim.ToString
+					IpHost = CType(ToolbarsManager.Tools(3), TextBoxTool).Text.Trim
 					Ergebnis = Ping(IpHost, True)
 					If Ergebnis = True Then
 						' The first group on both ribbon tabs is coloured so the result shows
@@ -184,7 +179,7 @@ Partial Public Class frmMain
 
 				Case "Remote_TCP_IP"
 					'TextBoxTool
-					IpHost = CType(ToolbarsManager.Tools(3), TextBoxTool).Text.Trim.ToString
+					IpHost = CType(ToolbarsManager.Tools(3), TextBoxTool).Text.Trim
 					If Not IpHost = String.Empty Then
 						StartRemoteTCP(m_ZallenixTranslate.TranslateText("Direktanwahl", ""), IpHost)
 					End If
@@ -291,8 +286,8 @@ Partial Public Class frmMain
 						If TreeAuswahl.SelectedNodes.All.Length <> 0 Then
 							If Dialog.ShowDialog = Windows.Forms.DialogResult.OK Then
 								m_Rootfolder = Dialog.SelectedPath
-								Dim f As New frmLoadParameterBackup(TreeAuswahl.SelectedNodes(0), Dialog.SelectedPath, mPro400User, mPro400Password, m_Log, m_ZallenixTranslate)
-								f.ShowDialog()
+								Dim BackupForm As New frmLoadParameterBackup(TreeAuswahl.SelectedNodes(0), Dialog.SelectedPath, mPro400User, mPro400Password, m_Log, m_ZallenixTranslate)
+								BackupForm.ShowDialog()
 							End If
 						Else
 							MessageBox.Show(m_ZallenixTranslate.TranslateText("SelectStation", ""))
@@ -381,7 +376,7 @@ Partial Public Class frmMain
 					' An empty host label means no station is shown. The ping then goes
 					' through EditTree on the selected node instead.
 					If Not lblHostname.Text = String.Empty Then
-						Dim Result As Boolean = Ping(lblHostname.Text.Trim.ToString, True)
+						Dim Result As Boolean = Ping(lblHostname.Text.Trim, True)
 						If Result Then
 							' Image 9 marks a station that answered and image 10 one that did
 							' not. The checked state is set to match.
@@ -407,7 +402,7 @@ Partial Public Class frmMain
 
 				Case "RemoteTree"
 					If Not lblHostname.Text = String.Empty Then
-						StartRemoteTCP(lblName.Text, lblHostname.Text.Trim.ToString)
+						StartRemoteTCP(lblName.Text, lblHostname.Text.Trim)
 					Else
 						MsgBox(m_ZallenixTranslate.TranslateText("SelectStation", ""), MsgBoxStyle.Information)
 						Log(m_ZallenixTranslate.TranslateText("SelectStation", ""), LogLevelEnum.tip)
@@ -421,12 +416,12 @@ Partial Public Class frmMain
 						' Saving the configuration copies the current user's tree file and
 						' overwrites the target. If the file does not exist, only a message is
 						' shown.
-						Dim f As New FileInfo(Allgemein.AppDataPathCurrentUser() & "\mProTree.xml")
-						If f.Exists Then
-							f.CopyTo(SaveFileDialog.FileName, True)
+						Dim TreeFile As New FileInfo(Allgemein.AppDataPathCurrentUser() & "\mProTree.xml")
+						If TreeFile.Exists Then
+							TreeFile.CopyTo(SaveFileDialog.FileName, True)
 							Log(String.Format(m_ZallenixTranslate.TranslateText("SaveConfig", ""), SaveFileDialog.FileName), LogLevelEnum.allg)
 						Else
-							Dim MeldungText As String = String.Format(m_ZallenixTranslate.TranslateText("StationParaNwNotFound", ""), f.Name)
+							Dim MeldungText As String = String.Format(m_ZallenixTranslate.TranslateText("StationParaNwNotFound", ""), TreeFile.Name)
 							Log(MeldungText, LogLevelEnum.allg)
 							MsgBox(MeldungText, MsgBoxStyle.Exclamation)
 						End If
