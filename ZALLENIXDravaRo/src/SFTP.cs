@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using Renci.SshNet;
-using Renci.SshNet.Sftp;
 using System.IO;
 
 namespace ZALLENIX.DravaRo
